@@ -1,0 +1,314 @@
+Partial Public Class Script
+
+    ''' <summary>
+    ''' Builds one T-SQL batch that leaves TB_OPERACAO_FISCAL with all of its columns and its
+    ''' primary key. The batch can run again on a database that is already up to date, because each
+    ''' step first checks whether its object already exists.
+    ''' </summary>
+    Private Shared Function Operacao_Fiscal() As String
+
+        Try
+
+            ' Tables are looked up by name only, so a table with this name in any schema counts as
+            ' existing. This text must end right after END so that the ELSE added next belongs to
+            ' this IF.
+            Operacao_Fiscal = " IF NOT EXISTS (SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_OPERACAO_FISCAL')
+ BEGIN
+		CREATE TABLE TB_OPERACAO_FISCAL(
+		COD_CLASSIFICACAO VARCHAR(2) NOT NULL,
+		IDE_CFOP INT NOT NULL,
+		COD_TRIBUTACAO CHAR(1) NOT NULL,
+		COD_SITUACAO VARCHAR(10) NOT NULL,
+		FLG_TIPO_OPERACAO VARCHAR(2) NOT NULL,
+		FLG_OPERACAO VARCHAR(1) NOT NULL,
+		COD_ORIGEM VARCHAR(2),
+		COD_MVA VARCHAR(7),
+		PER_TRIBUTACAO DECIMAL(6,2),
+		PER_SITUACAO DECIMAL (6,2),
+		FLG_CGCPF VARCHAR(1) NOT NULL,
+		FLG_PRINCIPAL VARCHAR(1),
+		FLG_ESTADO VARCHAR(1) NOT NULL,
+		VLR_IPI DECIMAL(11,3),
+		DSC_OPERACAO VARCHAR(100),
+		FLG_DEFAULT VARCHAR(1),
+		COD_PIS VARCHAR(2),
+		FLG_PIS VARCHAR(2),
+		COD_COFINS VARCHAR(2),
+		FLG_COFINS VARCHAR(2),
+		COD_LOJA VARCHAR(10) NOT NULL,
+		DTA_ULT_ALTERACAO DATETIME)
+ END
+"
+
+            ' The ELSE branch runs only when the table already existed. It adds each missing
+            ' column with the same type as in CREATE TABLE. For NOT NULL columns that have a
+            ' DEFAULT, SQL Server fills existing rows with that value, for example '1' in
+            ' COD_CLASSIFICACAO.
+            Operacao_Fiscal += "ELSE
+BEGIN
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_CLASSIFICACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_CLASSIFICACAO VARCHAR(2) NOT NULL DEFAULT('1')
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'IDE_CFOP')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD IDE_CFOP INT NOT NULL
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_TRIBUTACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_TRIBUTACAO CHAR(1) NOT NULL DEFAULT ('T')
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_SITUACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_SITUACAO VARCHAR(10) NOT NULL DEFAULT ('040')
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_TIPO_OPERACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_TIPO_OPERACAO VARCHAR(2) NOT NULL DEFAULT ('V')
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_OPERACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_OPERACAO VARCHAR(1) NOT NULL DEFAULT ('S')
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_ORIGEM')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_ORIGEM VARCHAR(2)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_MVA')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_MVA VARCHAR(7) 
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'PER_TRIBUTACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD PER_TRIBUTACAO DECIMAL(6,2)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'PER_SITUACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD PER_SITUACAO DECIMAL (6,2)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_CGCPF')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_CGCPF VARCHAR(1) NOT NULL
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_PRINCIPAL')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_PRINCIPAL VARCHAR(1)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_ESTADO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_ESTADO VARCHAR(1) NOT NULL 
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'VLR_IPI')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD VLR_IPI DECIMAL(11,3)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'DSC_OPERACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD DSC_OPERACAO VARCHAR(100)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_DEFAULT')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_DEFAULT VARCHAR(1)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_PIS')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_PIS VARCHAR(2)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_PIS')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_PIS VARCHAR(2)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_COFINS')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_COFINS VARCHAR(2)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'FLG_COFINS')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD FLG_COFINS VARCHAR(2)
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'COD_LOJA')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD COD_LOJA VARCHAR(10) NOT NULL
+	   END
+	   IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE OBJECT_ID = 
+									(SELECT OBJECT_ID FROM SYS.TABLES 
+									        WHERE NAME = 'TB_OPERACAO_FISCAL') AND NAME = 'DTA_ULT_ALTERACAO')
+	   BEGIN
+			 ALTER TABLE TB_OPERACAO_FISCAL
+				ADD DTA_ULT_ALTERACAO DATETIME
+	   END
+END
+"
+
+            ' This step comes after the columns are created, because every key column has to exist
+            ' first. All six key columns are NOT NULL, as a primary key requires. Making any of
+            ' them nullable would make this step fail. The check looks for any object with this
+            ' constraint name, so a primary key under another name is not detected.
+            Operacao_Fiscal += " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_OPERACAO_FISCAL_PK')
+ BEGIN
+ 		      ALTER TABLE TB_OPERACAO_FISCAL 
+ 			      ADD CONSTRAINT TB_OPERACAO_FISCAL_PK PRIMARY KEY (COD_CLASSIFICACAO, 
+ 											      			                 FLG_TIPO_OPERACAO, 
+ 													      	                 FLG_OPERACAO, 
+ 														                       FLG_CGCPF, 
+                                                                  FLG_ESTADO, 
+ 														                       COD_LOJA) 
+ END 
+"
+
+        Catch ex As Exception
+
+            ' On any exception the caller gets an empty script rather than a partly built one.
+            Operacao_Fiscal = String.Empty
+
+        End Try
+
+    End Function
+
+    ''' <summary>
+    ''' Builds one T-SQL batch that leaves TB_PADRAO_SELECAO with its four columns and a primary key
+    ''' on (COD_SELECAO, COD_LOJA). The batch can run again on a database that is already up to
+    ''' date.
+    ''' </summary>
+    Private Shared Function Padrao_selecao() As String
+
+        Try
+
+            ' The CREATE branch and the ELSE branch, which adds missing columns, are in a single
+            ' literal, so the IF/ELSE pairing stays inside it. COD_SELECAO and COD_LOJA must stay
+            ' NOT NULL in both branches so the primary key below can be added.
+            Padrao_selecao = " IF NOT EXISTS (SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_PADRAO_SELECAO')  
+ BEGIN 
+ 
+CREATE TABLE TB_PADRAO_SELECAO( 
+			 COD_SELECAO VARCHAR(5) NOT NULL,
+			 DSC_SELECAO VARCHAR(50), 
+			 FLAG_STATUS CHAR(1), 
+			 COD_LOJA VARCHAR(10) NOT NULL) 
+ 
+END 
+ELSE 
+BEGIN 
+ 
+	IF Not EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PADRAO_SELECAO') AND 
+						  NAME = 'COD_SELECAO') 
+		BEGIN   
+			ALTER TABLE  TB_PADRAO_SELECAO 
+				ADD  COD_SELECAO VARCHAR(5) NOT NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PADRAO_SELECAO') AND 
+						  NAME = 'DSC_SELECAO') 
+		BEGIN   
+			ALTER TABLE  TB_PADRAO_SELECAO 
+				ADD  DSC_SELECAO VARCHAR(50) 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PADRAO_SELECAO') AND 
+						  NAME = 'FLAG_STATUS') 
+		BEGIN   
+			ALTER TABLE  TB_PADRAO_SELECAO 
+				ADD  FLAG_STATUS CHAR(1) 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PADRAO_SELECAO') AND 
+						  NAME = 'COD_LOJA') 
+		BEGIN   
+			ALTER TABLE  TB_PADRAO_SELECAO 
+				ADD  COD_LOJA VARCHAR(10) NOT NULL 
+ 
+		END   
+ 
+END 
+"
+
+            ' This runs after the table and column steps, so both key columns already exist. The
+            ' check is by constraint name only.
+            Padrao_selecao += " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_PADRAO_SELECAO_PK') 
+ BEGIN 
+        ALTER TABLE TB_PADRAO_SELECAO 
+	         ADD CONSTRAINT TB_PADRAO_SELECAO_PK PRIMARY KEY (COD_SELECAO,COD_LOJA) 
+ END 
+"
+
+        Catch ex As Exception
+
+            ' On any exception the caller gets an empty script rather than a partly built one.
+            Padrao_selecao = String.Empty
+
+        End Try
+
+    End Function
+
+End Class

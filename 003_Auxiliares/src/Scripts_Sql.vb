@@ -1,0 +1,494 @@
+Partial Public Class Script
+
+    ''' <summary>
+    ''' Builds a rerunnable script for TB_ORCAMENTO_PBM. It creates the table when missing,
+    ''' otherwise adds each missing column by name, then adds the primary key if absent. Existing
+    ''' columns are never altered, so a changed type or length here does not reach databases where
+    ''' the column already exists.
+    ''' </summary>
+    Private Shared Function Orcamento_Pbm() As String
+
+        ' The literal ends with a line break after the last END, which keeps the appended key
+        ' block on its own line.
+        Dim Tabela As String = " IF NOT EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTO_PBM')
+ BEGIN
+	CREATE TABLE TB_ORCAMENTO_PBM(
+				 NRO_ORCAMENTO VARCHAR(15) NOT NULL,
+				 DTA_ORCAMENTO DATETIME NOT NULL,
+				 COD_LOJA VARCHAR(10) NOT NULL,
+				 COD_PBM VARCHAR(2) NOT NULL,
+				 NRO_CARTAO VARCHAR(30),
+				 NRO_AUTORIZACAO VARCHAR(50),
+				 FLG_FIDELIDADE VARCHAR(2),
+				 FLG_PROGRAMA VARCHAR(2),
+				 FLG_SENHA VARCHAR(2),
+				 QTD_PONTOS DECIMAL(12,4),
+				 COD_CONVENIO VARCHAR(10))
+ END
+ ELSE
+ BEGIN
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'NRO_ORCAMENTO' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD  NRO_ORCAMENTO VARCHAR(15) NOT NULL
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'DTA_ORCAMENTO' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD DTA_ORCAMENTO DATETIME NOT NULL
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'COD_LOJA' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD COD_LOJA VARCHAR(10) NOT NULL
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'COD_PBM' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD COD_PBM VARCHAR(2) NOT NULL
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'NRO_CARTAO' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD NRO_CARTAO VARCHAR(30)
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'NRO_AUTORIZACAO' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD NRO_AUTORIZACAO VARCHAR(50)
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'FLG_FIDELIDADE' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD  FLG_FIDELIDADE VARCHAR(2)
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'FLG_PROGRAMA' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD  FLG_PROGRAMA VARCHAR(2)
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'FLG_SENHA' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD FLG_SENHA VARCHAR(2)
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'QTD_PONTOS' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD  QTD_PONTOS DECIMAL(12,4)
+	 END
+	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS 
+						  WHERE 
+						  NAME = 'COD_CONVENIO' AND 
+						  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES 
+											  WHERE NAME = 'TB_ORCAMENTO_PBM'))
+	 BEGIN
+			ALTER TABLE TB_ORCAMENTO_PBM
+				ADD  COD_CONVENIO VARCHAR(10)
+	 END
+ END
+"
+
+
+        ' The key is appended after the create-or-upgrade block so its four columns exist first.
+        ' The check is by constraint name, so rerunning leaves an existing TB_ORCAMENTO_PBM_PK
+        ' untouched.
+        Tabela = Tabela & "IF NOT EXISTS(SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_ORCAMENTO_PBM_PK')
+BEGIN
+		ALTER TABLE TB_ORCAMENTO_PBM
+			ADD CONSTRAINT TB_ORCAMENTO_PBM_PK PRIMARY KEY (NRO_ORCAMENTO, 
+															DTA_ORCAMENTO, 
+															COD_LOJA,
+															COD_PBM)
+END
+"
+
+        ' This builder has no Try block, so an exception here reaches the caller instead of
+        ' becoming an empty string.
+        Return Tabela
+
+    End Function
+    ''' <summary>
+    ''' Same create-or-upgrade pattern for TB_OCORRENCIA. The key is the identity column
+    ''' COD_OCORRENCIA, so rows are numbered by the server starting at 1.
+    ''' </summary>
+    Private Shared Function Ocorrencia() As String
+
+        Dim Tabela As String
+        Try
+            Tabela = "IF NOT EXISTS (SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA')  
+BEGIN 
+CREATE TABLE TB_OCORRENCIA( 
+			 COD_OCORRENCIA INT IDENTITY(1,1) NOT NULL,
+			 DSC_OCORRENCIA TEXT NULL,
+			 DTA_OCORRENCIA DATETIME NULL,
+			 COD_LOJA VARCHAR(10) NULL,
+			 COD_TIPO_OCORRENCIA VARCHAR(2) NOT NULL,
+			 COD_RELACIONADO VARCHAR(14) NULL,
+			 DTA_ULT_ALTERACAO DATETIME NULL, 
+         COD_USUARIO VARCHAR(5) NULL ) 
+ 
+END 
+ELSE 
+BEGIN 
+ 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'COD_OCORRENCIA') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA 
+				ADD  COD_OCORRENCIA INT IDENTITY(1,1) NOT NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'DSC_OCORRENCIA') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA 
+				ADD  DSC_OCORRENCIA TEXT NULL 
+
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'DTA_OCORRENCIA') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA 
+				ADD  DTA_OCORRENCIA DATETIME NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'COD_LOJA') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA 
+				ADD  COD_LOJA VARCHAR(10) NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'COD_TIPO_OCORRENCIA') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA 
+				ADD  COD_TIPO_OCORRENCIA VARCHAR(2) NOT NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'COD_RELACIONADO') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA 
+				ADD  COD_RELACIONADO VARCHAR(14) NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'DTA_ULT_ALTERACAO') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA
+				ADD  DTA_ULT_ALTERACAO DATETIME NULL 
+ 
+		END   
+ 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA') AND 
+						  NAME = 'COD_USUARIO') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA
+				ADD  COD_USUARIO VARCHAR(5) NULL 
+ 
+		END   
+ 
+END 
+"
+
+        ' Appended after the table block so COD_OCORRENCIA exists when the key is added. It is
+        ' skipped when a constraint named TB_OCORRENCIA_PK already exists.
+        Tabela = Tabela & " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_OCORRENCIA_PK') 
+ BEGIN 
+      ALTER TABLE TB_OCORRENCIA 
+	      ADD CONSTRAINT TB_OCORRENCIA_PK PRIMARY KEY (COD_OCORRENCIA)  
+ END 
+"
+
+        Catch ex As Exception
+            ' On any exception the caller receives an empty string, meaning no script to run,
+            ' rather than an error.
+            Tabela = String.Empty
+        End Try
+
+        Return Tabela
+
+    End Function
+    ''' <summary>
+    ''' Builds the script for TB_OCORRENCIA_ESTOQUE, keyed on code plus type.
+    ''' </summary>
+    Private Shared Function Ocorrencia_Estoque() As String
+
+        Dim Tabela As String
+        Try
+            ' Unlike the other builders, existence is checked in SYS.OBJECTS rather than
+            ' SYS.TABLES. Any object named TB_OCORRENCIA_ESTOQUE therefore skips CREATE TABLE and
+            ' goes to the column checks.
+            Tabela = "IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_OCORRENCIA_ESTOQUE') 
+BEGIN 
+CREATE TABLE TB_OCORRENCIA_ESTOQUE( 
+			 COD_OCORRENCIA_ESTOQUE VARCHAR(10) NOT NULL,
+			 DSC_OCORRENCIA_ESTOQUE VARCHAR(50) NOT NULL,
+			 TIP_OCORRENCIA_ESTOQUE CHAR(1) NOT NULL,
+			 DTA_ULT_ALTERACAO DATETIME, 
+			 FLAG_OPERACAO CHAR(1), 
+         FLAG_PSICO CHAR(1)) 
+ 
+END 
+ELSE 
+BEGIN 
+ 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA_ESTOQUE') AND 
+						  NAME = 'COD_OCORRENCIA_ESTOQUE') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA_ESTOQUE 
+				ADD  COD_OCORRENCIA_ESTOQUE VARCHAR(10) NOT NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA_ESTOQUE') AND 
+						  NAME = 'DSC_OCORRENCIA_ESTOQUE') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA_ESTOQUE 
+				ADD  DSC_OCORRENCIA_ESTOQUE VARCHAR(50) NOT NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA_ESTOQUE') AND 
+						  NAME = 'TIP_OCORRENCIA_ESTOQUE') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA_ESTOQUE 
+				ADD  TIP_OCORRENCIA_ESTOQUE CHAR(1) NOT NULL 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA_ESTOQUE') AND 
+						  NAME = 'DTA_ULT_ALTERACAO') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA_ESTOQUE 
+				ADD  DTA_ULT_ALTERACAO DATETIME 
+ 
+		END   
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA_ESTOQUE') AND 
+						  NAME = 'FLAG_OPERACAO') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA_ESTOQUE 
+				ADD  FLAG_OPERACAO CHAR(1) 
+ 
+		END   
+ 
+	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
+					WHERE OBJECT_ID =   
+						 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_OCORRENCIA_ESTOQUE') AND 
+						  NAME = 'FLAG_PSICO') 
+		BEGIN   
+			ALTER TABLE  TB_OCORRENCIA_ESTOQUE 
+				ADD  FLAG_PSICO CHAR(1) 
+ 
+		END   
+ 
+END 
+"
+
+        ' The key pairs code and type, so a code may repeat once per TIP_OCORRENCIA_ESTOQUE value.
+        ' For example, code '10' with type 'A' and code '10' with type 'B' are two distinct rows.
+        Tabela = Tabela & " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_OCORRENCIA_ESTOQUE_PK') 
+ BEGIN 
+     ALTER TABLE TB_OCORRENCIA_ESTOQUE 
+	      ADD CONSTRAINT TB_OCORRENCIA_ESTOQUE_PK PRIMARY KEY (COD_OCORRENCIA_ESTOQUE, TIP_OCORRENCIA_ESTOQUE) 
+ END 
+"
+
+        Catch ex As Exception
+            Tabela = String.Empty
+        End Try
+
+        Return Tabela
+
+    End Function
+
+    ''' <summary>
+    ''' Builds the script for TB_ORIGEM, keyed by the two-character COD_ORIGEM.
+    ''' </summary>
+    Private Shared Function Origem() As String
+
+        Dim Tabela As String
+        Try
+            Tabela = " IF NOT EXISTS (SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM') 
+ BEGIN 
+     CREATE TABLE TB_ORIGEM( 
+     COD_ORIGEM VARCHAR(2) NOT NULL, 
+     DSC_ORIGEM VARCHAR(50)) 
+ END 
+ ELSE 
+ BEGIN 
+     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_ORIGEM' AND 
+	               		OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM')) 
+     BEGIN 
+           ALTER TABLE TB_ORIGEM 
+		      ADD COD_ORIGEM VARCHAR(2) NOT NULL 
+     END 
+     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_ORIGEM' AND 
+              			OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM')) 
+     BEGIN 
+           ALTER TABLE TB_ORIGEM 
+           ADD DSC_ORIGEM VARCHAR(50) 
+     END 
+ END 
+"
+
+        ' Runs after the table block so COD_ORIGEM exists. The name check in SYS.OBJECTS makes a
+        ' rerun add nothing.
+        Tabela = Tabela & " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_ORIGEM_PK') 
+ BEGIN 
+     ALTER TABLE TB_ORIGEM 
+           ADD CONSTRAINT TB_ORIGEM_PK PRIMARY KEY (COD_ORIGEM) 
+ END 
+"
+
+        Catch ex As Exception
+            Tabela = String.Empty
+        End Try
+
+        Return Tabela
+
+    End Function
+    ''' <summary>
+    ''' Builds the script for TB_ORIGEM_DOCUMENTO in three concatenated pieces: create, upgrade and
+    ''' primary key.
+    ''' </summary>
+    Private Shared Function Origem_Documento() As String
+
+        Dim Tabela As String
+        Try
+            ' This piece ends at END with nothing after it; the ELSE appended next belongs to this
+            ' IF.
+            Tabela = " IF NOT EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM_DOCUMENTO') 
+ BEGIN 
+ 			CREATE TABLE TB_ORIGEM_DOCUMENTO( 
+ 						 COD_ORIGEM_DOCUMENTO VARCHAR(7) NOT NULL, 
+ 						 DSC_ORIGEM_DOCUMENTO VARCHAR(30),  
+ 						 DTA_ULT_ALTERACAO DATETIME,  
+ 						 COD_USUARIO VARCHAR(5),  
+ 						 COD_LOJA VARCHAR(10))  
+ END 
+"
+        ' This literal opens with ELSE, which pairs with the IF ... BEGIN ... END in the preceding
+        ' literal. The two must stay joined in this order with no statement between them, or the
+        ' batch will not parse.
+        Tabela = Tabela & " ELSE 
+ BEGIN 
+ 	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_ORIGEM_DOCUMENTO' AND  
+ 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM_DOCUMENTO')) 
+ 	 BEGIN 
+ 			ALTER TABLE TB_ORIGEM_DOCUMENTO 
+ 				ADD COD_ORIGEM_DOCUMENTO VARCHAR(7) NOT NULL 
+ 						  
+ 	 END 
+ 	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_ORIGEM_DOCUMENTO' AND  
+ 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM_DOCUMENTO')) 
+ 	 BEGIN 
+ 			ALTER TABLE TB_ORIGEM_DOCUMENTO 
+ 				ADD DSC_ORIGEM_DOCUMENTO VARCHAR(30) 
+ 	 END 
+ 	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND  
+ 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM_DOCUMENTO')) 
+ 	 BEGIN 
+ 			ALTER TABLE TB_ORIGEM_DOCUMENTO 
+ 				ADD DTA_ULT_ALTERACAO DATETIME 
+ 	 END 
+ 	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_USUARIO' AND  
+ 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM_DOCUMENTO')) 
+ 	 BEGIN 
+ 			ALTER TABLE TB_ORIGEM_DOCUMENTO 
+ 				ADD COD_USUARIO VARCHAR(5) 
+ 						  
+ 	 END 
+ 	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  
+ 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORIGEM_DOCUMENTO')) 
+ 	 BEGIN 
+ 			ALTER TABLE TB_ORIGEM_DOCUMENTO 
+ 				ADD COD_LOJA VARCHAR(10) 
+ 	 END 
+ END 
+"
+
+        ' The key block is a separate statement after the whole IF/ELSE, so it runs on both paths,
+        ' for a new table and for an upgraded one.
+        Tabela = Tabela & " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_ORIGEM_DOCUMENTO_PK' ) 
+ BEGIN 
+ 		ALTER TABLE TB_ORIGEM_DOCUMENTO 
+ 			ADD CONSTRAINT TB_ORIGEM_DOCUMENTO_PK PRIMARY KEY (COD_ORIGEM_DOCUMENTO) 
+ END 
+"
+        Catch ex As Exception
+            ' As in the other builders, a failure yields an empty script instead of an exception.
+            Tabela = String.Empty
+        End Try
+
+        Return Tabela
+
+    End Function
+
+
+End Class
