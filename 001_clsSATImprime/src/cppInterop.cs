@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 
-class cppInterop
+public class cppInterop
 {
     /// <summary>
     /// Returns IntPtr.Zero on failure; SetLastError lets Marshal.GetLastWin32Error read the cause.

@@ -531,11 +531,11 @@ Public Class CreateTableDefault
                     x_Alter.AppendLine("          ADD " & oLin.sNome & " " & oLin.sTipo & " ")
                     x_Alter.AppendLine("    END ")
                 Next
-                ' Each column line ends with ", " plus the two-character line break from
-                ' AppendLine, so removing 2 characters starting 4 from the end drops only the last
-                ' comma and space. For example "NOME VARCHAR(50), \r\n" becomes "NOME
-                ' VARCHAR(50)\r\n".
-                x_Sql.Remove(x_Sql.Length() - 4, 2)
+                ' Each column line ends with ", " plus the line break from AppendLine
+                ' (Environment.NewLine: "\r\n" on Windows, "\n" under Mono), so removing 2
+                ' characters just before that break drops only the last comma and space. For
+                ' example "NOME VARCHAR(50), \r\n" becomes "NOME VARCHAR(50)\r\n".
+                x_Sql.Remove(x_Sql.Length() - Environment.NewLine.Length - 2, 2)
 
                 x_Sql.AppendLine("       ) ")
                 x_Sql.AppendLine(" END ")

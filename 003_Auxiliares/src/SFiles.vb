@@ -19,8 +19,9 @@ Public Class SFiles
 
         'Cria o diretorio caso não mesmo exista
         Dim sDir As String = IO.Path.GetDirectoryName(sFile)
-        ' File.Create needs the folder to exist, so a missing folder is created first.
-        If Not Directory.Exists(sDir) Then Directory.CreateDirectory(sDir)
+        ' File.Create needs the folder to exist, so a missing folder is created first; a bare
+        ' name (no folder part) is a file in the current folder.
+        If sDir <> String.Empty AndAlso Not Directory.Exists(sDir) Then Directory.CreateDirectory(sDir)
 
         'Valores default
         iTimeRef = My.Computer.Clock.TickCount

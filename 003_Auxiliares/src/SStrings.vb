@@ -178,7 +178,7 @@ Public Class SStrings
 	''' The untyped parameter is Object, so IndexOf and Length on it are late-bound. Counting works
 	''' as in the String overload.
 	''' </summary>
-	Public Function Occurs(ByVal sTexto As String, ByVal sDelimitador) As Integer
+	Public Function Occurs(ByVal sTexto As String, ByVal sDelimitador As Object) As Integer
         Dim Pos As Integer
         Dim COccurs As Integer = 0
         Dim sText As String

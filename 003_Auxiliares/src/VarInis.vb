@@ -1,5 +1,6 @@
 Imports System.IO
 Imports Microsoft.Win32
+Imports System.Runtime.InteropServices
 
 Public Class VarInis
 
@@ -8,10 +9,10 @@ Public Class VarInis
 
     ''' <summary>
     ''' These are ANSI entry points, so section, key, value and path are converted through the
-    ''' system code page.
+    ''' system code page. The write takes plain LPStr strings, so Nothing reaches it as NULL (delete).
     ''' </summary>
     Private Declare Function GetPrivateProfile Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Private Declare Function WritePrivateProfile Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Boolean
+    Private Declare Function WritePrivateProfile Lib "kernel32" Alias "WritePrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpApplicationName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Boolean
 
     Private Sections As New ArrayList
     Private objAUX As New Auxiliar
@@ -23,7 +24,7 @@ Public Class VarInis
                            ByVal sChave As String,
                            ByRef pValor As String,
                            ByVal sFileIni As String,
-                           ByVal sFuncao As String) As Boolean
+                           Optional ByVal sFuncao As String = "R") As Boolean
         Return q(sSecao, sChave, pValor, sFileIni, sFuncao)
     End Function
 
@@ -238,7 +239,7 @@ Public Class VarInis
                             bVFile = True
                             sStatus1 = "FF"
                             If sFuncao.IndexOf("R") > -1 Then
-                                pValor = objSTR.RetString(sLinha, cstSeparaChave, 2)
+                                pValor = Mid(sLinha, InStr(sLinha, cstSeparaChave) + 1)
                                 ' Dropping W stops the rewrite, so a found key is never written
                                 ' when R is present. W alone rewrites only when the value differs.
                                 sFuncao = sFuncao.Replace("W", String.Empty)

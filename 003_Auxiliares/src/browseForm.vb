@@ -17,6 +17,24 @@ Public Class browseForm
 
     Private dtAux As New DataTable
 
+    ''' <summary>
+    ''' Layout letter and chosen row under the names SBrowse (frmBrowse) uses.
+    ''' </summary>
+    Public Property cTpBrow As Char
+        Get
+            Return tpChar
+        End Get
+        Set(value As Char)
+            tpChar = value
+        End Set
+    End Property
+
+    Public ReadOnly Property iCurrentRow As Integer
+        Get
+            Return iCurrenRow
+        End Get
+    End Property
+
     Private Sub DataGrid_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGrid.KeyDown
         Select Case e.KeyData
             Case Keys.Enter
@@ -32,6 +50,8 @@ Public Class browseForm
                         Me.CodBrown = "cod_dependente"
                     Case "E"c
                         Me.CodBrown = "nome_fantasia"
+                    Case "F"c
+                        Me.CodBrown = "cd_for"
                     Case "O"c
                         Me.CodBrown = "cd_prd"
                     Case "P"c

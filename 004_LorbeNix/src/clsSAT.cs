@@ -28,7 +28,10 @@ namespace LorbeNix
         {
             modNenhum,
             modcdecl,
-            modstdcall
+            modstdcall,
+            // The caller's names: the library beside the program (SH) and the one of the manual (Outro)
+            SH = modcdecl,
+            Outro = modstdcall
         }
         public enum eMetodos
         {
@@ -48,7 +51,9 @@ namespace LorbeNix
             EnviarDadosVenda,
             ExtrairLogs,
             TesteFimAFim,
-            TrocarCodigoDeAtivacao
+            TrocarCodigoDeAtivacao,
+            // The caller's name for metNenhum
+            Versao = metNenhum
         }
 
         public enum eindRatISSQN
@@ -394,6 +399,7 @@ namespace LorbeNix
             }
             catch (Exception ex)
             {
+                bRetorno = false;
                 // Exception messages are limited to 200 characters. PadRight makes Substring safe
                 // for shorter messages.
                 this.AtualizarRetorno(cstCdException, "EXECUTAR: %1", (ex.Message.PadRight(200)).Substring(0, 200).Trim());
@@ -410,7 +416,7 @@ namespace LorbeNix
             this.oDEST = new clsDEST();
             this.oDet = new clsDet();
             this.oDetPrd = null;
-            this.oDetTot = null;
+            this.oDetTot = new clsDet.clsTotalizar();
             this.oDetPgt = null;
             this.oEMIT = new clsEMIT();
             this.oENTR = new clsENTR();
@@ -910,8 +916,8 @@ namespace LorbeNix
                         {
                             this.oSAT_stdcall.dadosVenda = this.m_dadosVenda;
                             this.pRet = this.oSAT_stdcall.SAT_EnviarDadosVenda();
+                            bRetorno = true;
                         }
-                        bRetorno = true;
                         break;
                     }
             }
@@ -978,8 +984,8 @@ namespace LorbeNix
                         {
                             this.oSAT_cdecl.dadosVenda = this.m_dadosVenda;
                             this.pRet = this.oSAT_cdecl.SAT_TesteFimAFim();
+                            bRetorno = true;
                         }
-                        bRetorno = true;
                         break;
                     }
                 case eModeloDll.modstdcall:
@@ -988,8 +994,8 @@ namespace LorbeNix
                         {
                             this.oSAT_stdcall.dadosVenda = this.m_dadosVenda;
                             this.pRet = this.oSAT_stdcall.SAT_TesteFimAFim();
+                            bRetorno = true;
                         }
-                        bRetorno = true;
                         break;
                     }
             }
@@ -1276,7 +1282,7 @@ namespace LorbeNix
                     oCFeEnv.LoteCFe[0].infCFe.entrega.UF = this.oENTR.UF;
                 }
 
-                // oDetPrd, oDetPgt and oDetTot must have been filled before this point. If any of
+                // oDetPrd and oDetPgt must have been filled before this point. If either of
                 // them is null, the resulting exception is caught below and reported as code
                 // 999999.
                 oCFeEnv.LoteCFe[0].infCFe.det = new envCFeCFeInfCFeDet[this.oDetPrd.Length];
@@ -2454,14 +2460,14 @@ namespace LorbeNix
                                     for (i = 5; i <= asRetorno.Length - 1; i++)
                                     {
                                         String[] asLog = asRetorno[i].Split(cstSepCampos);
+                                        sTexto = string.Empty;
                                         if (asLog.Length > 1)
                                         {
                                             sTexto = asLog[0];
                                             sTexto = sTexto.Substring(6, 2) + "/" + sTexto.Substring(4, 2) + "/" + sTexto.Substring(0, 4) + " " + sTexto.Substring(8, 2) + ":" + sTexto.Substring(10, 2) + ":" + sTexto.Substring(12, 2);
                                             sTexto = "[" + sTexto + "] " + asLog[1] + "-" + asLog[2] + ": " + asLog[3];
                                         }
-                                        // sTexto keeps its previous value when a line has no '|'.
-                                        // Such a line therefore repeats the last formatted entry.
+                                        // A line with no '|' is left out.
                                         if (sTexto != string.Empty)
                                         {
                                             this.oRET.retornoAC = this.oRET.retornoAC + sTexto + '|';

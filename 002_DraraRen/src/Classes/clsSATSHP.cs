@@ -636,7 +636,7 @@ namespace DraraRen.Classes
                         }
                         else
                         {
-                            if (clsPublicas.StrToEnumFuncoesSAT(Funcao) == clsPublicas.eFuncoesSAT.Desconhecido)
+                            if (clsPublicas.StrToEnumFuncoesSAT(Funcao) == clsPublicas.eFuncoesSAT.SATNenhum)
                                 clsPublicas.AtualizarRetorno("888888", "Funcao Desconhecida: %1", Funcao);
                             else
                             {
@@ -1082,7 +1082,7 @@ namespace DraraRen.Classes
                     }
                     // Verificar a funcao de impressao
                     bRet = oSAT.StrToEnumMetodos(Funcao) != clsSAT.eMetodos.Versao ||
-                           clsPublicas.StrToEnumFuncoesSAT(Funcao) != clsPublicas.eFuncoesSAT.Desconhecido;
+                           clsPublicas.StrToEnumFuncoesSAT(Funcao) != clsPublicas.eFuncoesSAT.SATNenhum;
                     // Verificar a funcao de impressao
                     if (bRet == false)
                         clsPublicas.AtualizarRetorno("888888", "Funcao Desconhecida: %1", Funcao);

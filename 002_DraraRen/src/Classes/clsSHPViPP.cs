@@ -149,7 +149,7 @@ namespace DraraRen.Classes
                                 case clsPublicas.eCodigodaLinha._02:
                                     // Recipient lines need at least fourteen fields or the read
                                     // aborts with code 999999.
-                                    var odest = new ShopViPP.clsDest
+                                    oViPP.oDest = new ShopViPP.clsDest
                                     {
                                         CnpjCpf = asCampos[1],
                                         Nome = asCampos[2],
@@ -236,6 +236,8 @@ namespace DraraRen.Classes
                 // becomes the result code unchanged.
                 clsPublicas.AtualizarRetorno(oViPP.oRET.Codigo, (!string.IsNullOrEmpty(oViPP.oRET.mensagem) ? "[" + oViPP.oRET.Codigo + "] " : string.Empty) + oViPP.oRET.mensagem, "");
                 clsPublicas.prcDisplay(sender, 'I', "<< " + oViPP.oRET.mensagem);
+
+                PrepararRetorno();
 
                 bSair = true;
             }

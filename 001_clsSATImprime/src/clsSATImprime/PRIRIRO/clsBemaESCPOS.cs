@@ -159,6 +159,8 @@ namespace clsSATImprime.PRIRIRO
         {
             clsPublicas.AtualizarRetorno("-1", "Create PRIRIRO", "");
             oCOM            = new SerialPort();
+            // ISO-8859-1 writes each character below 256 as that byte (drawer command 0x8C, accents).
+            oCOM.Encoding   = System.Text.Encoding.GetEncoding(28591);
             DLLName         = Path.Combine(Environment.SystemDirectory, "MP2032.dll");
             // Defaults to a sale. ImprimirDanfeSAT prints only for 'V' or 'C'.
             XmlTipo         = 'V';
@@ -429,6 +431,7 @@ namespace clsSATImprime.PRIRIRO
             {
                 clsLerXML oLerXml = new clsLerXML();
                 oLerXml.XmlFile = sStr;
+                if (string.IsNullOrEmpty(XmlFile)) oLerXml.XmlStr = sStr;
                 oLerXml.tpExtrato = tpExtrato;
                 if (oLerXml.Ler())
                 {

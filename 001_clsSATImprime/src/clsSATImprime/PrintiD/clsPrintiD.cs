@@ -14,7 +14,7 @@ namespace clsSATImprime.PrintiD
 
         /// <summary>
         /// Holds the outcome of the last printer call. Each helper sets it to 0 before the call and
-        /// to 1 only after success. Executar uses it as the code when no message was recorded.
+        /// to 1 only after success.
         /// </summary>
         private int iRetImpressora = -999999;
 
@@ -216,10 +216,10 @@ namespace clsSATImprime.PrintiD
                 
                 if (!bret)
                 {
-                    // The generic text is written only when no message is recorded yet, so a
+                    // The generic text is written only while the start code is still there, so a
                     // message set by a failing helper is kept.
-                    if (string.IsNullOrEmpty(clsRetorno.Mensagem) )
-                        clsPublicas.AtualizarRetorno(iRetImpressora.ToString(), "Erro Retornado Pela Impressora", "");
+                    if (clsRetorno.Codigo == "-1")
+                        clsPublicas.AtualizarRetorno(cstImpressoraEr.ToString(), "Erro Retornado Pela Impressora", "");
                 }
                 else
                     clsPublicas.AtualizarRetorno(cstImpressoraOk.ToString(), "Comando Executado com Sucesso", "");
@@ -521,6 +521,7 @@ namespace clsSATImprime.PrintiD
                 oSat.ColunasComprimido = iColunasComprimidos;
                 oSat.ColunasNormal = iColunas;
                 oSat.XmlFile = sStr;
+                if (string.IsNullOrEmpty(XmlFile)) oSat.XmlStr = sStr;
                 oSat.tpExtrato = tpExtrato;
 
                 // Nothing is printed if the XML cannot be read.
