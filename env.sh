@@ -7,3 +7,5 @@ export LANG=pt_BR LC_ALL=pt_BR MONO_IOMAP=all
 for f in "$ROOT"/stubs/out/preload/*.so; do
   [ -f "$f" ] && export LD_PRELOAD="$f${LD_PRELOAD:+:$LD_PRELOAD}"
 done
+# 003's VarInis declares Lib "kernel32" (no ".dll"): Mono looks for libkernel32.so on the library path.
+export LD_LIBRARY_PATH="$ROOT/stubs/out/preload${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"

@@ -1,6 +1,7 @@
 #!/bin/bash
 # Builds every part, the stand-ins of stubs/ and the tests, then runs the tests under Mono and Xvfb.
 set -e
+export DOTNET_CLI_UI_LANGUAGE=en
 ROOT="$(cd "$(dirname "$0")" && pwd)"
 cd "$ROOT"
 make -s -C stubs

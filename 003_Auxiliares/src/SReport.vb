@@ -17,6 +17,13 @@ Public Class SReport
     End Function
 
     ''' <summary>
+    ''' The same entry point with plain ANSI strings, for Mono, which cannot marshal AnsiBStr.
+    ''' </summary>
+    <DllImportAttribute("DNReport.dll", EntryPoint:="SHPDLLReport", CharSet:=CharSet.Ansi, CallingConvention:=CallingConvention.StdCall)>
+    Private Shared Function SHPDLLReportMono(ByVal pRPF As String, ByVal sFile As String, ByVal sDirOut As String, ByVal sPreview As String) As Integer
+    End Function
+
+    ''' <summary>
     ''' Impressão do relatório
     ''' </summary>
     ''' <param name="pRPF">Template do relatório (*.rpf)</param>
@@ -36,7 +43,11 @@ Public Class SReport
             Publicas.objAUX.AjeitaPath(sReportPath, "\")
 
             'Execução do relatório
-            Imprimir = SHPDLLReport(pRPF, sFile, sReportPath, opcRel) <> 0
+            If Type.GetType("Mono.Runtime") Is Nothing Then
+                Imprimir = SHPDLLReport(pRPF, sFile, sReportPath, opcRel) <> 0
+            Else
+                Imprimir = SHPDLLReportMono(pRPF, sFile, sReportPath, opcRel) <> 0
+            End If
 
             'Tratamento de erro
         Catch ex As Exception
