@@ -1,5 +1,6 @@
 // Stand-in for ShopViPP, the outside client library of the postal shipping web service, which
-// cannot be had here. It holds only the members DraraRen calls. Executar checks what it was given
+// cannot be had here. It holds only the members DraraRen calls, and oDest, through
+// which the recipient of request line 02 is handed on. Executar checks what it was given
 // (credentials, recipient, service address), registers the shipment in a local list of postings
 // (ViPP_Postagens.txt in the working folder) and answers the tracking code of the object
 // (UPU S10 layout: 2 letters, 8 digits, check digit, "BR").
@@ -41,6 +42,8 @@ namespace ShopViPP
 
     public class clsViPP
     {
+        private const string cstArquivoPostagens = "ViPP_Postagens.txt";
+
         #region Propriedades
         public string Metodos { get; set; }
         public string Usuario { get; set; }
@@ -54,7 +57,6 @@ namespace ShopViPP
         public string wsMetodo { get; set; }
         public clsDest oDest { get; set; }
         public clsRetornoViPP oRET { get; } = new clsRetornoViPP();
-        public string ArquivoPostagens { get; set; } = "ViPP_Postagens.txt";
         #endregion
 
         /// <summary>
@@ -82,10 +84,10 @@ namespace ShopViPP
 
             try
             {
-                int iSeq = File.Exists(ArquivoPostagens) ? File.ReadAllLines(ArquivoPostagens).Length + 1 : 1;
+                int iSeq = File.Exists(cstArquivoPostagens) ? File.ReadAllLines(cstArquivoPostagens).Length + 1 : 1;
                 string sObjeto = CodigoObjeto(iSeq);
 
-                File.AppendAllText(ArquivoPostagens, string.Join("|", sObjeto, DateTime.Now.ToString("yyyyMMddHHmmss"), Metodos, Usuario,
+                File.AppendAllText(cstArquivoPostagens, string.Join("|", sObjeto, DateTime.Now.ToString("yyyyMMddHHmmss"), Metodos, Usuario,
                     NrContrato, NrCartao, oDest.CnpjCpf, oDest.Nome, oDest.Endereco, oDest.Numero, oDest.Cidade, oDest.UF.Trim(), sCep) + Environment.NewLine);
 
                 oRET.Codigo = "1";
