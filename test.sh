@@ -7,4 +7,4 @@ cd "$ROOT"
 make -s -C stubs
 dotnet build DraraRen.slnx -nologo -v q -clp:ErrorsOnly
 . ./env.sh
-xvfb-run -a -s "-screen 0 1024x768x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; dotnet test DraraRen.slnx --no-build -nologo -v q'
+xvfb-run -a -s "-screen 0 1024x768x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; dotnet test DraraRen.slnx --no-build -nologo -v q -m:1'

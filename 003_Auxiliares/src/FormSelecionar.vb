@@ -131,10 +131,10 @@ Public Class FormSelecionar
 
             If dgvSelecao.Rows.Count > 0 Then
                 ' Picks the sort column by the enum member's name, so Codigo and Descricao must
-                ' keep matching the column names "codigo" and "descricao" (the lookup ignores
-                ' case). Rows are selected only when some exist, because Rows(0) would throw on an
+                ' keep matching the column names "codigo" and "descricao" (lowered, as Mono's lookup
+                ' heeds case). Rows are selected only when some exist, because Rows(0) would throw on an
                 ' empty grid.
-                dgvSelecao.Sort(dgvSelecao.Columns(_Ordenar.ToString), System.ComponentModel.ListSortDirection.Ascending)
+                dgvSelecao.Sort(dgvSelecao.Columns(_Ordenar.ToString.ToLower), System.ComponentModel.ListSortDirection.Ascending)
                 dgvSelecao.ClearSelection()
                 dgvSelecao.Rows(0).Selected = True
                 dgvSelecao.CurrentCell = dgvSelecao.Rows(0).Cells("descricao")

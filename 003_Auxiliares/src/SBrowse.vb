@@ -58,6 +58,10 @@ Public Class SBrowse
                     'Limpa o grid
                     .Columns.Clear()
 
+                    ' Mono rebuilds the bound columns when the grid's handle is made, which would
+                    ' drop the layout set below, so the handle is made before binding.
+                    Dim hGrid As IntPtr = .Handle
+
                     'Preenche o grid com os dados
                     .DataSource = ttDATA.Copy
 

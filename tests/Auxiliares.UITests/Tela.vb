@@ -6,15 +6,53 @@ Imports Xunit
 
 ''' <summary>
 ''' Drives the dialogs as a user does: waits, from the dialog's own message loop, for each new form
-''' of a type to show, then types keys (SendKeys) or clicks the X server's mouse (xdotool) on it.
+''' of a type to show, then types on the X server's keyboard or clicks its mouse (xdotool).
 ''' </summary>
 Public Module Tela
+
+    Private ReadOnly m_filaTela As New Concurrent.BlockingCollection(Of Action)
+    Private ReadOnly m_thrTela As Threading.Thread = fncIniciarTela()
+
+    ''' <summary>
+    ''' Windows Forms wants its windows on one STA thread: every test body that opens one runs on
+    ''' that thread, and its failure is thrown back here.
+    ''' </summary>
+    Public Sub NaTela(ByVal acao As Action)
+        Dim exErro As Exception = Nothing
+        Using oFim As New Threading.ManualResetEventSlim
+            m_filaTela.Add(Sub()
+                               Try
+                                   acao()
+                               Catch ex As Exception
+                                   exErro = ex
+                               End Try
+                               oFim.Set()
+                           End Sub)
+            oFim.Wait()
+        End Using
+        If exErro IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(exErro).Throw()
+    End Sub
+
+    Private Function fncIniciarTela() As Threading.Thread
+        Dim thr As New Threading.Thread(Sub()
+                                            For Each acao In m_filaTela.GetConsumingEnumerable
+                                                acao()
+                                            Next
+                                        End Sub) With {.IsBackground = True}
+        thr.SetApartmentState(Threading.ApartmentState.STA)
+        thr.Start()
+        Return thr
+    End Function
 
     ''' <summary>
     ''' Runs the actions, in turn, on each new visible form of type T. After 15 s without one, every
     ''' open form is closed so a test fails instead of hanging.
     ''' </summary>
     Public Sub Conduzir(Of T As Form)(ParamArray acoes() As Action(Of T))
+        Conduzir(Of T)(Function(frm) True, acoes)
+    End Sub
+
+    Public Sub Conduzir(Of T As Form)(ByVal bEsse As Func(Of T, Boolean), ParamArray acoes() As Action(Of T))
         Dim oTimer As New Timer With {.Interval = 200}
         Dim lstVistos As New List(Of Form)
         Dim iAcao As Integer = 0
@@ -23,7 +61,7 @@ Public Module Tela
             Sub()
                 iVoltas += 1
                 For Each frm As Form In Application.OpenForms
-                    If TypeOf frm Is T AndAlso frm.Visible AndAlso Not lstVistos.Contains(frm) Then
+                    If TypeOf frm Is T AndAlso frm.Visible AndAlso Not lstVistos.Contains(frm) AndAlso bEsse(DirectCast(frm, T)) Then
                         lstVistos.Add(frm)
                         iVoltas = 0
                         iAcao += 1
@@ -43,10 +81,10 @@ Public Module Tela
     End Sub
 
     ''' <summary>
-    ''' Keys to the focused control, in SendKeys notation.
+    ''' Keys of the X server's keyboard to the focused window, as xdotool names them ("Return", "alt+n").
     ''' </summary>
     Public Sub Teclar(ByVal sTeclas As String)
-        SendKeys.SendWait(sTeclas)
+        Xdotool("key --delay 80 " & sTeclas)
     End Sub
 
     ''' <summary>
@@ -54,8 +92,12 @@ Public Module Tela
     ''' </summary>
     Public Sub Clicar(ByVal ctl As Control, Optional ByVal pt As Point? = Nothing, Optional ByVal iCliques As Integer = 1)
         Dim ptTela As Point = ctl.PointToScreen(If(pt, New Point(ctl.Width \ 2, ctl.Height \ 2)))
+        Xdotool(String.Format("mousemove {0} {1} click --repeat {2} --delay 80 1", ptTela.X, ptTela.Y, iCliques))
+    End Sub
+
+    Private Sub Xdotool(ByVal sArgs As String)
         Application.DoEvents()
-        Using oProc As Process = Process.Start(New ProcessStartInfo("xdotool", String.Format("mousemove --sync {0} {1} click --repeat {2} --delay 80 1", ptTela.X, ptTela.Y, iCliques)) With {.UseShellExecute = False})
+        Using oProc As Process = Process.Start(New ProcessStartInfo("xdotool", sArgs) With {.UseShellExecute = False})
             oProc.WaitForExit(5000)
         End Using
     End Sub

@@ -1,0 +1,84 @@
+Imports Auxiliares
+Imports Xunit
+
+''' <summary>
+''' Job 6: SBrowse fills frmBrowse (browseForm) with the layout of each record type, shows only
+''' its columns, spells the status codes out, and returns the row chosen.
+''' </summary>
+Public Class BrowseTests
+
+    Private Shared Function Tabela(ByVal sColunas As String) As DataTable
+        Dim dt As New DataTable
+        For Each sCol In (sColunas & ",oculta").Split(","c)
+            dt.Columns.Add(sCol)
+        Next
+        For iLin = 0 To 2
+            dt.Rows.Add(dt.Columns.Cast(Of DataColumn).Select(Function(c) CObj(c.ColumnName & iLin)).ToArray)
+        Next
+        Return dt
+    End Function
+
+    <Theory>
+    <InlineData("C"c, "cod_cliente,nome_fantasia,dsc_tipo_cliente,status_cliente", "Cód.|Nome do Cliente|Tipo|Status")>
+    <InlineData("D"c, "cod_dependente,nome_consumidor,flag_bloqueio", "Código|Nome do Dependente|Status")>
+    <InlineData("E"c, "nome_fantasia,nome_logradouro", "Nome do Cliente|Endereço")>
+    <InlineData("F"c, "cd_for,ds_fanta,st_reg", "Código|Descrição|Status")>
+    <InlineData("P"c, "cod_produto,dsc_produto", "Código|Nome do Produto")>
+    Public Sub FncBrowse_MostraOLeiauteEDevolveALinhaDoEnter(ByVal cTipo As Char, ByVal sColunas As String, ByVal sTitulos As String)
+        NaTela(
+            Sub()
+                Dim dt = Tabela(sColunas)
+                Dim sStatus = sColunas.Split(","c).Last
+                If sStatus.StartsWith("st") OrElse sStatus = "flag_bloqueio" Then
+                    dt.Rows(0)(sStatus) = "A" : dt.Rows(1)(sStatus) = "B" : dt.Rows(2)(sStatus) = "E"
+                End If
+                Dim sVistas As String = Nothing, sTitulo As String = Nothing, asStatus As String() = Nothing
+                Conduzir(Of frmBrowse)(
+                    Sub(frm)
+                        Dim dgv = DirectCast(Achar(frm, "DataGrid"), DataGridView)
+                        sTitulo = frm.Text
+                        sVistas = String.Join("|", dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText))
+                        asStatus = dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(sStatus).Value)).ToArray
+                        Teclar("Down Return")
+                    End Sub)
+
+                Dim sMsg As String = "", iLinha As Integer
+                Assert.True(New SBrowse().fncBrowse("", dt, "Busca " & cTipo, cTipo, sMsg, iLinha))
+                Assert.Equal(1, iLinha)
+                Assert.Equal("Busca " & cTipo, sTitulo)
+                Assert.Equal(sTitulos, sVistas)
+                If dt.Rows(1)(sStatus) = "B" Then
+                    Assert.Equal({"ATIVO", "BLOQUEADO", "EXCLUÍDO"}, asStatus)
+                    Assert.Equal("B", dt.Rows(1)(sStatus))
+                End If
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FncBrowse_CliqueEEnter_Escape_LeiauteOuColunaErrados()
+        NaTela(
+            Sub()
+                Dim dt = Tabela("cd_for,ds_fanta,st_reg")
+                Conduzir(Of frmBrowse)(
+                    Sub(frm)
+                        Dim dgv = DirectCast(Achar(frm, "DataGrid"), DataGridView)
+                        Dim rc = dgv.GetCellDisplayRectangle(dgv.Columns("ds_fanta").Index, 2, False)
+                        Clicar(dgv, New Point(rc.X + 10, rc.Y + rc.Height \ 2))
+                        Teclar("Return")
+                    End Sub,
+                    Sub(frm) Teclar("Escape"))
+                Dim sMsg As String = "", iLinha As Integer
+                Dim oBrowse As New SBrowse
+
+                Assert.True(oBrowse.fncBrowse("", dt, "Fornecedores", "F"c, sMsg, iLinha))
+                Assert.Equal(2, iLinha)
+                Assert.False(oBrowse.fncBrowse("", dt, "Fornecedores", "F"c, sMsg, iLinha))
+                Assert.Equal(-1, iLinha)
+                Assert.False(oBrowse.fncBrowse("", dt, "Fornecedores", "X"c, sMsg, iLinha))
+                Assert.Equal(-2, iLinha)
+                Assert.False(oBrowse.fncBrowse("", dt, "Produtos", "P"c, sMsg, iLinha))
+                Assert.Equal(-2, iLinha)
+            End Sub)
+    End Sub
+
+End Class
