@@ -6,7 +6,6 @@
 // document comes back in oRET.m_Retorno. Codes follow the authority's status list: 215 XML
 // unreadable, 280 certificate unreadable.
 using System;
-using System.IO;
 using System.Security.Cryptography.X509Certificates;
 using System.Security.Cryptography.Xml;
 using System.Xml;
@@ -43,10 +42,10 @@ namespace ShopSEFAZ
         #endregion
 
         /// <summary>
-        /// bAssinar: sign when a certificate is given; bSalvar: also save the document beside the
-        /// original as "-ass.xml".
+        /// bAssinar: sign when a certificate is given. The second flag of the caller's call is not
+        /// used by this stand-in.
         /// </summary>
-        public bool Executar(bool bAssinar, bool bSalvar)
+        public bool Executar(bool bAssinar, bool bOpcao)
         {
             var oXml = new XmlDocument();
             try
@@ -75,9 +74,6 @@ namespace ShopSEFAZ
 
                 Assinar(oXml, oCert);
             }
-
-            if (bSalvar)
-                oXml.Save(Path.ChangeExtension(PathCompletoXML, null) + "-ass.xml");
 
             oRET.EEEEE = "001";
             oRET.Codigo = "1";
