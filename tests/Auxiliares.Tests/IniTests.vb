@@ -40,6 +40,18 @@ Public Class IniTests
     End Sub
 
     <Fact>
+    Public Sub VarIni_SemChaveListaAsChavesDaSecao()
+        Dim sIni As String = Arq("lista.ini")
+        Dim sValor As String = "1"
+
+        Assert.True(oINI.VarIni("SAT", "Porta", sValor, sIni, "W"))
+        Assert.True(oINI.VarIni("SAT", "Modelo", sValor, sIni, "W"))
+        sValor = ""
+        Assert.True(oINI.VarIni("SAT", Nothing, sValor, sIni))
+        Assert.Equal("Porta" & vbNullChar & "Modelo" & vbNullChar, sValor)
+    End Sub
+
+    <Fact>
     Public Sub VarIni_ErrosDevolvemFalsoSemMexerNoValor()
         Dim sIni As String = Arq("vazio.ini")
         Dim sValor As String = "padrao"
