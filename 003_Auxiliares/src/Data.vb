@@ -2,10 +2,11 @@ Public Class Data
 
     ''' <summary>
     ''' Dif is built fresh for each instance, not taken from the current culture; CultureChange
-    ''' edits it and then installs it as the application's date format.
+    ''' edits it and then installs it as the date format of a copy of the caller's culture.
     ''' </summary>
     Dim Dif As New System.Globalization.DateTimeFormatInfo
     Private vDif As New System.Globalization.NumberFormatInfo
+    Private oCulturas As New Stack(Of System.Globalization.CultureInfo)
 
     Private sSDATE, sLDATE, sSTIME, sLTime, sCulture As String
     Private sDigi, sSepa, sGrup As String
@@ -465,15 +466,15 @@ Public Class Data
         Try
             Select Case cFuncao
                 Case "A"
-                    ' Each "A" stores the current patterns and culture name in these fields, and
-                    ' "V" puts them back, so calls must come in pairs on the same instance. A
-                    ' nested "A", as when CToD calls ValidaData, stores the patterns the outer "A"
-                    ' has already set.
+                    ' Each "A" stores Dif's patterns and the culture in effect, and "V" puts them
+                    ' back, so calls must come in pairs on the same instance. The cultures are
+                    ' stacked, so a nested pair, as when DToST calls DToS, gives back its own.
                     sSDATE = Dif.ShortDatePattern
                     sLDATE = Dif.LongDatePattern
                     sSTIME = Dif.ShortTimePattern
                     sLTime = Dif.LongTimePattern
-                    sCulture = My.Application.Culture.Name
+                    oCulturas.Push(My.Application.Culture)
+                    Threading.Thread.CurrentThread.CurrentCulture = CType(My.Application.Culture.Clone(), System.Globalization.CultureInfo)
                     Dif.ShortDatePattern = "dd/MM/yyyy"
                     Dif.LongDatePattern = "dd/MM/yyyy"
                     Dif.ShortTimePattern = "HH:mm:ss"
@@ -492,19 +493,18 @@ Public Class Data
                     vDif.CurrencyDecimalSeparator = sSepa
                     vDif.CurrencyGroupSeparator = sGrup
                 Case "V"
-                    ' This needs the values saved by an earlier "A"; ChangeCulture and
-                    ' ChangeUICulture receive the saved culture name.
+                    ' This needs the values saved by an earlier "A"; the caller's culture
+                    ' object comes back as it was.
                     Dif.ShortDatePattern = sSDATE
                     Dif.LongDatePattern = sLDATE
                     Dif.ShortTimePattern = sSTIME
                     Dif.LongTimePattern = sLTime
-                    My.Application.ChangeCulture(sCulture)
-                    My.Application.ChangeUICulture(sCulture)
+                    Threading.Thread.CurrentThread.CurrentCulture = oCulturas.Pop()
             End Select
-            ' This runs for every code, "B" and "C" included, so Dif with its present patterns is
-            ' installed as the application's date format on each call. Convert.ToDateTime, CDate
-            ' and DateTime.ToString then use those patterns.
-            My.Application.Culture.DateTimeFormat = Dif
+            ' This runs for every code but "V", "B" and "C" included, so Dif with its present
+            ' patterns is installed as the date format of the culture in effect on each call.
+            ' Convert.ToDateTime, CDate and DateTime.ToString then use those patterns.
+            If cFuncao <> "V"c Then My.Application.Culture.DateTimeFormat = Dif
             CultureChange = True
         Catch ex As Exception
             ' Nothing assigned to a Boolean gives False, so a failed switch reports False instead

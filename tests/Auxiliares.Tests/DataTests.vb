@@ -42,6 +42,23 @@ Public Class DataTests
     End Sub
 
     <Fact>
+    Public Sub CultureChange_VoltaDeixaACulturaDoChamador()
+        Dim oCultura As CultureInfo = CultureInfo.CurrentCulture
+        Dim sLongo As String = oCultura.DateTimeFormat.LongDatePattern
+
+        oData.DToS(dData)
+        oData.DToST(dData)
+        Assert.Equal(dData.Date, oData.SToD("20240305"))
+
+        Assert.Equal(sLongo, CultureInfo.CurrentCulture.DateTimeFormat.LongDatePattern)
+        Assert.Equal("dd/MM/yyyy", CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern)
+        Assert.Equal("05/03/2024 14:30:07", dData.ToString())
+        Assert.Equal(New DateTime(2024, 3, 5), CDate("05/03/2024"))
+        Assert.Equal("março", dData.ToString("MMMM"))
+        Assert.Same(oCultura, CultureInfo.CurrentCulture)
+    End Sub
+
+    <Fact>
     Public Sub Data_DiferencasEDiasEMeses()
         Assert.Equal(4, oData.DifData("20240301", "20240305"))
         Assert.Equal(-4, oData.DifData(dData, dData.AddDays(-4)))
