@@ -97,6 +97,9 @@ Public Class browseForm
             ' Clears columns left from a previous call so they are rebuilt from the new data
             ' source.
             Me.DataGrid.Columns.Clear()
+            ' Mono rebuilds the bound columns when the grid's handle is made, which would drop the
+            ' layout set below, so the handle is made before binding.
+            Dim hGrid As IntPtr = Me.DataGrid.Handle
             ' The grid is bound to a copy, so the status texts written below never reach objData.
             ' The key search after the dialog closes still reads the original values.
             Me.DataGrid.DataSource = objData.Copy
@@ -185,14 +188,14 @@ Public Class browseForm
                     Me.DataGrid.Columns("STATUS_ACOMPANHAMENTO").Width = 86
                 Case "C"c
                     codKey = "cod_cliente"
-                    Me.DataGrid.Columns("Cod_Cliente").Visible = True
-                    Me.DataGrid.Columns("Cod_Cliente").HeaderText = "Cód."
-                    Me.DataGrid.Columns("Cod_Cliente").Width = 60
-                    Me.DataGrid.Columns("Cod_Cliente").HeaderCell.Style.Alignment = DataGridViewContentAlignment.BottomCenter
-                    Me.DataGrid.Columns("Nome_Fantasia").Visible = True
-                    Me.DataGrid.Columns("Nome_Fantasia").HeaderText = "Nome do Cliente"
-                    Me.DataGrid.Columns("Nome_Fantasia").Width = 270
-                    Me.DataGrid.Columns("Nome_Fantasia").HeaderCell.Style.Alignment = DataGridViewContentAlignment.BottomCenter
+                    Me.DataGrid.Columns("COD_CLIENTE").Visible = True
+                    Me.DataGrid.Columns("COD_CLIENTE").HeaderText = "Cód."
+                    Me.DataGrid.Columns("COD_CLIENTE").Width = 60
+                    Me.DataGrid.Columns("COD_CLIENTE").HeaderCell.Style.Alignment = DataGridViewContentAlignment.BottomCenter
+                    Me.DataGrid.Columns("NOME_FANTASIA").Visible = True
+                    Me.DataGrid.Columns("NOME_FANTASIA").HeaderText = "Nome do Cliente"
+                    Me.DataGrid.Columns("NOME_FANTASIA").Width = 270
+                    Me.DataGrid.Columns("NOME_FANTASIA").HeaderCell.Style.Alignment = DataGridViewContentAlignment.BottomCenter
                     Me.DataGrid.Columns("DSC_TIPO_CLIENTE").Visible = True
                     Me.DataGrid.Columns("DSC_TIPO_CLIENTE").HeaderText = "Tipo"
                     Me.DataGrid.Columns("DSC_TIPO_CLIENTE").Width = 95
@@ -220,20 +223,20 @@ Public Class browseForm
                     Me.DataGrid.Columns("COD_DEPENDENTE").Visible = True
                     Me.DataGrid.Columns("COD_DEPENDENTE").HeaderText = "Código"
                     Me.DataGrid.Columns("COD_DEPENDENTE").Width = 60
-                    Me.DataGrid.Columns("Nome_Consumidor").Visible = True
-                    Me.DataGrid.Columns("Nome_Consumidor").HeaderText = "Nome do Dependente"
-                    Me.DataGrid.Columns("Nome_Consumidor").Width = 450
-                    Me.DataGrid.Columns("Flag_Bloqueio").Visible = True
-                    Me.DataGrid.Columns("Flag_Bloqueio").HeaderText = "Status"
-                    Me.DataGrid.Columns("Flag_Bloqueio").Width = 86
-                    Me.DataGrid.Columns("Cod_Dependente").DisplayIndex = 0
-                    Me.DataGrid.Columns("Nome_Consumidor").DisplayIndex = 1
-                    Me.DataGrid.Columns("Flag_Bloqueio").DisplayIndex = 2
+                    Me.DataGrid.Columns("NOME_CONSUMIDOR").Visible = True
+                    Me.DataGrid.Columns("NOME_CONSUMIDOR").HeaderText = "Nome do Dependente"
+                    Me.DataGrid.Columns("NOME_CONSUMIDOR").Width = 450
+                    Me.DataGrid.Columns("FLAG_BLOQUEIO").Visible = True
+                    Me.DataGrid.Columns("FLAG_BLOQUEIO").HeaderText = "Status"
+                    Me.DataGrid.Columns("FLAG_BLOQUEIO").Width = 86
+                    Me.DataGrid.Columns("COD_DEPENDENTE").DisplayIndex = 0
+                    Me.DataGrid.Columns("NOME_CONSUMIDOR").DisplayIndex = 1
+                    Me.DataGrid.Columns("FLAG_BLOQUEIO").DisplayIndex = 2
                 Case "E"c
                     codKey = "nome_fantasia"
-                    Me.DataGrid.Columns("Nome_Fantasia").Visible = True
-                    Me.DataGrid.Columns("Nome_Fantasia").HeaderText = "Nome do Cliente"
-                    Me.DataGrid.Columns("Nome_Fantasia").Width = 185
+                    Me.DataGrid.Columns("NOME_FANTASIA").Visible = True
+                    Me.DataGrid.Columns("NOME_FANTASIA").HeaderText = "Nome do Cliente"
+                    Me.DataGrid.Columns("NOME_FANTASIA").Width = 185
                     Me.DataGrid.Columns("NOME_LOGRADOURO").Visible = True
                     Me.DataGrid.Columns("NOME_LOGRADOURO").HeaderText = "Endereço"
                     Me.DataGrid.Columns("NOME_LOGRADOURO").Width = 250
@@ -246,7 +249,7 @@ Public Class browseForm
                     Me.DataGrid.Columns("NRO_FONE").Visible = True
                     Me.DataGrid.Columns("NRO_FONE").HeaderText = "Tel."
                     Me.DataGrid.Columns("NRO_FONE").Width = 80
-                    Me.DataGrid.Columns("Nome_Fantasia").DisplayIndex = 0
+                    Me.DataGrid.Columns("NOME_FANTASIA").DisplayIndex = 0
                     Me.DataGrid.Columns("NOME_LOGRADOURO").DisplayIndex = 1
                     Me.DataGrid.Columns("NRO_IMOVEL").DisplayIndex = 2
                     Me.DataGrid.Columns("NRO_DDD").DisplayIndex = 3

@@ -54,6 +54,28 @@ Public Class BrowseTests
             End Sub)
     End Sub
 
+    <Theory>
+    <InlineData("C"c, "COD_CLIENTE,NOME_FANTASIA,DSC_TIPO_CLIENTE,NRO_DDD,NRO_FONE,STATUS_CLIENTE", "Cód.|Nome do Cliente|Tipo|DDD|Telefone|Status")>
+    <InlineData("D"c, "COD_DEPENDENTE,NOME_CONSUMIDOR,FLAG_BLOQUEIO", "Código|Nome do Dependente|Status")>
+    <InlineData("E"c, "NOME_FANTASIA,NOME_LOGRADOURO,NRO_IMOVEL,NRO_DDD,NRO_FONE", "Nome do Cliente|Endereço|Nº|DDD|Tel.")>
+    <InlineData("V"c, "NRO_VENDA,DTA_HRA_VENDA,VLR_VENDA,VLR_PAGO,COD_LOJA,COD_CLIENTE", "Código|Data Venda|Valor|Prazo|Loja|Cliente")>
+    <InlineData("P"c, "COD_PRODUTO,DSC_PRODUTO", "Código|Nome do Produto")>
+    Public Sub BrowseTable_MostraOLeiauteEDevolveALinhaDoEnter(ByVal cTipo As Char, ByVal sColunas As String, ByVal sTitulos As String)
+        NaTela(
+            Sub()
+                Dim sVistas As String = Nothing
+                Conduzir(Of browseForm)(
+                    Sub(frm)
+                        Dim dgv = DirectCast(Achar(frm, "DataGrid"), DataGridView)
+                        sVistas = String.Join("|", dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText))
+                        Teclar("Down Return")
+                    End Sub)
+
+                Assert.Equal(1, New browseForm().BrowseTable(Nothing, Tabela(sColunas), "Busca " & cTipo, cTipo))
+                Assert.Equal(sTitulos, sVistas)
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub FncBrowse_CliqueEEnter_Escape_LeiauteOuColunaErrados()
         NaTela(
