@@ -18,6 +18,13 @@ Public Class BrowseTests
         Return dt
     End Function
 
+    ''' <summary>
+    ''' The headers of the visible columns, in their on-screen order.
+    ''' </summary>
+    Private Shared Function Vistas(ByVal dgv As DataGridView) As String
+        Return String.Join("|", dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText))
+    End Function
+
     <Theory>
     <InlineData("C"c, "cod_cliente,nome_fantasia,dsc_tipo_cliente,status_cliente", "Cód.|Nome do Cliente|Tipo|Status")>
     <InlineData("D"c, "cod_dependente,nome_consumidor,flag_bloqueio", "Código|Nome do Dependente|Status")>
@@ -37,7 +44,7 @@ Public Class BrowseTests
                     Sub(frm)
                         Dim dgv = DirectCast(Achar(frm, "DataGrid"), DataGridView)
                         sTitulo = frm.Text
-                        sVistas = String.Join("|", dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText))
+                        sVistas = Vistas(dgv)
                         asStatus = dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(sStatus).Value)).ToArray
                         Teclar("Down Return")
                     End Sub)
@@ -67,7 +74,7 @@ Public Class BrowseTests
                 Conduzir(Of browseForm)(
                     Sub(frm)
                         Dim dgv = DirectCast(Achar(frm, "DataGrid"), DataGridView)
-                        sVistas = String.Join("|", dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).Select(Function(c) c.HeaderText))
+                        sVistas = Vistas(dgv)
                         Teclar("Down Return")
                     End Sub)
 
