@@ -62,7 +62,7 @@ namespace CIDPrinter
 
         #region "Arquivos"
 
-        public static string ArquivoSaida
+        private static string ArquivoSaida
         {
             get
             {
@@ -71,7 +71,7 @@ namespace CIDPrinter
             }
         }
 
-        public static string ArquivoGaveta
+        private static string ArquivoGaveta
         {
             get { return Path.ChangeExtension(ArquivoSaida, ".gaveta"); }
         }

@@ -47,7 +47,7 @@ namespace Correios
         /// <summary>
         /// Service address: CORREIOS_URL, else appSettings "CorreiosUrl", else this machine.
         /// </summary>
-        public static string Endereco()
+        private static string Endereco()
         {
             string sUrl = Environment.GetEnvironmentVariable("CORREIOS_URL");
             if (string.IsNullOrEmpty(sUrl)) sUrl = ConfigurationManager.AppSettings["CorreiosUrl"];
