@@ -2,6 +2,8 @@
 # Builds every part, the stand-ins of stubs/ and the tests, then runs the tests under Mono and Xvfb.
 set -e
 export DOTNET_CLI_UI_LANGUAGE=en
+# The network tests run python3 from the PATH; under pyenv, take the system one, which has the apt modules.
+export PYENV_VERSION=system
 ROOT="$(cd "$(dirname "$0")" && pwd)"
 cd "$ROOT"
 make -s -C stubs

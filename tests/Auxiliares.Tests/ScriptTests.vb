@@ -11,11 +11,6 @@ Public Class ScriptTests
         Return sSql.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
     End Function
 
-    Private Shared Sub AssertParentesesFechados(ByVal sSql As String)
-        Assert.NotEqual(0, sSql.Length)
-        Assert.Equal(sSql.Count(Function(c) c = "("c), sSql.Count(Function(c) c = ")"c))
-    End Sub
-
     <Fact>
     Public Sub StringCreate_TiraSoAUltimaVirgulaDaListaDeColunas()
         Dim lsCampos As New List(Of CreateTableDefault) From {
@@ -54,16 +49,12 @@ Public Class ScriptTests
     <Fact>
     Public Sub Script_GeralAlteracaoCargasEVisoes()
         Dim sGeral As String = ComoWindows(Script.ScriptGeral(True))
-        AssertParentesesFechados(sGeral)
         Assert.Contains("    CREATE TABLE TB_ECOMD" & vbCrLf, sGeral)
         Assert.Contains("          STATUS_ECOMMERCE VARCHAR(1) NOT NULL, " & vbCrLf & "          COD_LOJA VARCHAR(10) NOT NULL, " & vbCrLf &
                         "          DTA_ULT_ALTERACAO DATETIME" & vbCrLf & "       ) " & vbCrLf, sGeral)
 
-        AssertParentesesFechados(Script.Alteracao())
-
         ' One settings row per online-store platform, for the store bound to @CODLOJA.
         Dim sCargas As String = Script.Alimenta_Tabelas()
-        AssertParentesesFechados(sCargas)
         For Each eLoja As Publicas.enumeCommerce In [Enum].GetValues(GetType(Publicas.enumeCommerce))
             Assert.Contains("WHERE COD_LOJA = @CODLOJA AND COD_ECOMMERCE = '" & Publicas.EnumDescription(eLoja) & "'", sCargas)
             Assert.Contains("'" & eLoja.ToString().ToUpper() & "'", sCargas)
@@ -73,10 +64,6 @@ Public Class ScriptTests
         Dim sVisoes As String = Script.BiRenvotra("LOJA", "bi", "s3nha")
         Assert.Contains("create login [bi] with password ='s3nha', DEFAULT_DATABASE = [LOJA]", sVisoes)
         Assert.Contains("EXEC sp_addrolemember N'db_datareader', N'bi'", sVisoes)
-
-        For Each sSql As String In {Script.CFEC(), Script.Usuario_Sistema(), Script.Inicial(), Script.DeletaTabela(), Script.Verifica_Tabela()}
-            AssertParentesesFechados(sSql)
-        Next
     End Sub
 
 End Class

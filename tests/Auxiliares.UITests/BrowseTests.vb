@@ -2,7 +2,7 @@ Imports Auxiliares
 Imports Xunit
 
 ''' <summary>
-''' Job 6: SBrowse fills frmBrowse (browseForm) with the layout of each record type, shows only
+''' SBrowse fills frmBrowse (browseForm) with the layout of each record type, shows only
 ''' its columns, spells the status codes out, and returns the row chosen.
 ''' </summary>
 Public Class BrowseTests

@@ -4,7 +4,7 @@ Imports Auxiliares
 Imports Xunit
 
 ''' <summary>
-''' Job 6: the message boxes and the pick-list dialogs open with what they were given and return
+''' The message boxes and the pick-list dialogs open with what they were given and return
 ''' the choice made with the keyboard or the mouse.
 ''' </summary>
 Public Class DialogosTests

@@ -7,7 +7,7 @@ Imports Auxiliares
 Imports Xunit
 
 ''' <summary>
-''' Local servers for job 8, all on the loopback only: HTTP (python3 http.server), FTP
+''' Local servers for the network tests, all on the loopback only: HTTP (python3 http.server), FTP
 ''' (python3-pyftpdlib; port 21 under the name ftp.vendor.example, which the hosts file points at
 ''' 127.0.0.1), SMTP into a maildir (python3-aiosmtpd), and the postal-code SOAP service the
 ''' Correios stand-in calls, answered here from a two-entry table.
@@ -15,7 +15,7 @@ Imports Xunit
 Public Class Servidores
     Implements IDisposable
 
-    Public Const cstPython As String = "/usr/bin/python3"
+    Public Const cstPython As String = "python3"
     Public ReadOnly sPasta As String = Path.Combine(Path.GetTempPath(), "auxrede_" & Guid.NewGuid().ToString("N"))
     Public ReadOnly iHttp, iFtp, iSmtp, iCep As Integer
     Private ReadOnly lstProc As New List(Of Process)
@@ -102,7 +102,7 @@ Public Class Servidores
 End Class
 
 ''' <summary>
-''' Job 8: HTTP downloads, FTP up and down and the version check, e-mail and the postal-code
+''' HTTP downloads, FTP up and down and the version check, e-mail and the postal-code
 ''' lookup, each against its local server.
 ''' </summary>
 Public Class RedeTests

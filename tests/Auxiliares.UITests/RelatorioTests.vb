@@ -3,7 +3,7 @@ Imports Auxiliares
 Imports Xunit
 
 ''' <summary>
-''' Job 7: SReport hands the template, the data file, the folder set in Clien.ini and the chosen
+''' SReport hands the template, the data file, the folder set in Clien.ini and the chosen
 ''' option to the report engine (DNReport.dll, the stand-in of stubs/DNReport, preloaded by env.sh).
 ''' </summary>
 Public Class RelatorioTests

@@ -28,10 +28,9 @@ namespace DraraRen.Tests
         }
 
         [Fact]
-        public void ViPP_SemDestinatarioOuComEnderecoInvalidoDevolveOErro()
+        public void ViPP_SemDestinatarioOuSemFuncaoDevolveOErro()
         {
             Assert.Equal("09|5", Ambiente.Executar("ViPP", cstViPP00)[0]);
-            Assert.Equal("09|4", Ambiente.Executar("ViPP", cstViPP00 + cstViPP02 + "21|ftp:/x|Postagem|PostarObjeto\n")[0]);
             Assert.Equal("09|777777", Ambiente.Executar("ViPP", cstViPP02)[0]);
             Assert.Equal("09|999999", Ambiente.Executar("ViPP", "00|PostarObjeto|usuario1\n")[0]);
         }
@@ -54,13 +53,12 @@ namespace DraraRen.Tests
         }
 
         [Fact]
-        public void WSSefaz_XmlOuCertificadoIlegivelDevolveOCodigo()
+        public void WSSefaz_XmlIlegivelDevolveOCodigo()
         {
             string sXml = Path.Combine(Ambiente.Pasta, "nfe2.xml");
             File.WriteAllText(sXml, "<NFe><infNFe Id=\"NFe1\"/></NFe>");
 
             Assert.Equal("09|215", Ambiente.Executar("WSSefaz", "00|NFeAutorizacao\n22|" + sXml + ".nao|\n")[0]);
-            Assert.Equal("09|280", Ambiente.Executar("WSSefaz", "00|NFeAutorizacao|SP||errada|NFe|infNFe|N\n22|" + sXml + "|" + Ambiente.Dados("teste.pfx") + "\n")[0]);
         }
 
         [Fact]

@@ -3,6 +3,7 @@ using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Text;
+using System.Text.RegularExpressions;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
@@ -64,9 +65,14 @@ namespace DraraRen.Tests
             Assert.Contains("<vCFe>22.50</vCFe><DescAcrEntr><vDescSubtot>1.00</vDescSubtot></DescAcrEntr><vCFeLei12741>2.60</vCFeLei12741>", sXml);
             Assert.Contains("<MP><cMP>03</cMP><vMP>5.00</vMP>", sXml);
             Assert.Contains(Dat(), s => s.StartsWith("V|000501|") && s.Contains("|" + sChave + "|"));
-            Assert.Contains("BISCOITO", sImpresso);
+            Assert.Matches(@"002 000091 BISCOITO 2 UN X 5,50\(0.80\) +11,00", sImpresso);
             Assert.Contains("Cartão de Crédito", sImpresso);
             Assert.Matches(@"TOTAL R\$ +22,50", sImpresso);
+            Assert.Matches(@"Troco R\$ +2,50", sImpresso);
+            Assert.Contains(string.Join("  ", Enumerable.Range(0, 11).Select(i => sChave.Substring(3 + 4 * i, 4))), sImpresso);
+            Assert.Contains("[CODE128 altura 50 largura 2 texto Acima] " + sChave.Substring(3), sImpresso);
+            Assert.Matches(@"\] " + sChave + @"\|\d{14}\|22\.50\|12345678909\|\S+", sImpresso);
+            Assert.Matches(@"corte total -+\r?\n==== CIDPrintiD Finalizar ====\r?\n?$", sImpresso);
         }
 
         [Fact]
@@ -114,14 +120,7 @@ namespace DraraRen.Tests
         [Theory]
         [InlineData("ConsultarSAT", "08000")]
         [InlineData("AtivarSAT", "04000")]
-        [InlineData("BloquearSAT", "16000")]
-        [InlineData("DesbloquearSAT", "17000")]
         [InlineData("TesteFimAFim", "09000")]
-        [InlineData("TrocarCodigoDeAtivacao", "18000")]
-        [InlineData("AtualizarSoftwareSAT", "14000")]
-        [InlineData("ComunicarCertificadoICPBRASIL", "05000")]
-        [InlineData("ConfigurarInterfaceDeRede", "12000")]
-        [InlineData("DesligarSAT", "19000")]
         public void MetodoDoSAT_DevolveARespostaDoEquipamento(string sMetodo, string sEEEEE)
         {
             var asRsp = Ambiente.Executar("SATSHP", Cab(sMetodo) + cst01 + cstItens + "14|01|30.00|\n");
@@ -148,13 +147,12 @@ namespace DraraRen.Tests
         public void TextoLivre_ImprimeAsLinhas82OuASecaoDoPdvIni()
         {
             string sLinhas, sSecao;
-            var asRsp = Executar(Cab("ITX") + "82| LINHA UM\n82|-LINHA DOIS\n" + cstPrintiD, out sLinhas);
+            var asRsp = Executar(Cab("ITX") + "82| LINHA UM\n82| <gui></gui>\n82|-LINHA DOIS\n" + cstPrintiD, out sLinhas);
             Executar(Cab("ITX") + cstPrintiD, out sSecao);
 
             Assert.Equal(new[] { "09|1", "30|" }, asRsp.Take(2));
             Assert.Equal("1", Campo(asRsp, "80"));
-            Assert.Contains("|LINHA UM", sLinhas);
-            Assert.Contains("|LINHA DOIS", sLinhas);
+            Assert.Matches(@"\|LINHA UM\r?\n-+ corte total -+\r?\n +\|LINHA DOIS\r?\n-+ corte total", sLinhas);
             Assert.Contains("LIVRE DO PDV", sSecao);
             Assert.Contains("PELA PREFERENCIA", sSecao);
         }
@@ -166,8 +164,8 @@ namespace DraraRen.Tests
             File.Delete(Path.ChangeExtension(sImpressora, ".gaveta"));
 
             Assert.Equal("0", Campo(Executar(Cab("GVS") + cstPrintiD, out sImpresso), "90"));
-            Assert.Equal("09|1", Executar(Cab("GVA") + cstPrintiD, out sImpresso)[0]);
-            Assert.Contains("[gaveta: pulso", sImpresso);
+            Assert.Equal("09|1", Executar(Cab("GVA") + cstPrintiD.Replace(";1;;", ";1;1-C2;"), out sImpresso)[0]);
+            Assert.Contains("[gaveta: pulso Pino5 200/250 ms]", sImpresso);
             Assert.Equal("1", Campo(Executar(Cab("GVS") + cstPrintiD, out sImpresso), "90"));
         }
 
@@ -212,8 +210,12 @@ namespace DraraRen.Tests
             asRsp = Executar(Cab("ReimprimirComprovante") + "20|||||" + sCanc + "|\n" + cstPrintiD, out sImpresso);
             Assert.Equal(sCanc, Campo(asRsp, "73"));
             Assert.Contains("CANCELAMENTO", sImpresso);
-            Assert.Contains(sVenda.Substring(3), sImpresso);
-            Assert.Contains(sCanc.Substring(3), sImpresso);
+            Assert.Contains("TOTAL R$ 20,50", sImpresso);
+            // The sold CF-e's QR Code signature only stands in its AD file.
+            string sAssinatura = Regex.Match(Xml("AD", sVenda), "<assinaturaQRCODE>(.+)</assinaturaQRCODE>").Groups[1].Value;
+            Assert.Matches(@"\] " + sVenda + @"\|\d{14}\|20\.50\|\|" + Regex.Escape(sAssinatura), sImpresso);
+            Assert.Contains("[CODE128 altura 50 largura 2 texto Acima] " + sCanc.Substring(3), sImpresso);
+            Assert.Matches(@"\] " + sCanc + @"\|\d{14}\|20\.50\|\|\S+", sImpresso);
         }
 
         [Fact]

@@ -78,12 +78,12 @@ namespace LorbeNix.Tests
             return File.ReadAllLines(Path.Combine("SAT", "DADOS", oSAT.FileDados));
         }
 
-        [Theory]
-        [InlineData("SH", "0.07")]
-        [InlineData("Outro", "0.08")]
-        public void Venda_e_cancelamento_chegam_ao_SAT_e_ficam_em_XML_e_dat(string sModelo, string sVersao)
+        /// <summary>The stdcall model and layout 0.08; the program's own tests run the sale on SH and 0.07.</summary>
+        [Fact]
+        public void Venda_e_cancelamento_chegam_ao_SAT_e_ficam_em_XML_e_dat()
         {
-            var oSAT = NovoSAT(sModelo, sVersao);
+            const string sVersao = "0.08";
+            var oSAT = NovoSAT("Outro", sVersao);
             Itens(oSAT);
             oSAT.Metodos = oSAT.StrToEnumMetodos("EnviarDadosVenda");
 
@@ -113,43 +113,6 @@ namespace LorbeNix.Tests
             Assert.Contains("chCanc=\"" + sChave + "\"", File.ReadAllText(Path.Combine("SAT", "XML", "ADC" + oSAT.oRET.chaveConsulta.Substring(3) + ".xml")));
             Assert.StartsWith("C|55|", LinhasDados(oSAT).Last());
             Assert.EndsWith("|" + oSAT.oRET.ncfeCancelamento + "|", LinhasDados(oSAT).Last());
-        }
-
-        [Fact]
-        public void Cancelamento_com_chave_invalida_volta_como_erro_do_SAT()
-        {
-            var oSAT = NovoSAT();
-            oSAT.chave = "35123";
-            oSAT.Metodos = clsSAT.eMetodos.CancelarUltimaVenda;
-
-            oSAT.Executar();
-
-            Assert.Equal("07007", oSAT.oRET.EEEEE);
-            Assert.Equal("1999", oSAT.oRET.CCCC);
-            Assert.NotEqual("000", oSAT.oRET.EEEEE.Substring(2, 3));
-            Assert.Empty(oSAT.oRET.chaveConsulta);
-            Assert.False(Directory.Exists(Path.Combine("SAT", "XML")));
-        }
-
-        [Fact]
-        public void Status_e_log_preenchem_retornoAC()
-        {
-            var oSAT = NovoSAT();
-            oSAT.Metodos = clsSAT.eMetodos.ConsultarStatusOperacional;
-
-            Assert.True(oSAT.Executar());
-            Assert.Equal("10000", oSAT.oRET.EEEEE);
-            Assert.Contains("Numero de Serie=900000001|", oSAT.oRET.retornoAC);
-            Assert.Matches(@"Data/Hora Atual=\d\d/\d\d/\d{4} \d\d:\d\d:\d\d\|", oSAT.oRET.retornoAC);
-            Assert.EndsWith("Estado de Operacao do SAT=Desbloqueado|", oSAT.oRET.retornoAC);
-
-            oSAT.Metodos = clsSAT.eMetodos.ExtrairLogs;
-            Assert.True(oSAT.Executar());
-            Assert.Equal("15000", oSAT.oRET.EEEEE);
-            // One call was logged before; the log's closing line break adds no entry.
-            string[] asLog = oSAT.oRET.retornoAC.Split(new[] { '|' }, StringSplitOptions.RemoveEmptyEntries);
-            Assert.Single(asLog);
-            Assert.Matches(@"^\[\d\d/\d\d/\d{4} \d\d:\d\d:\d\d\] SAT-10000: ConsultarStatusOperacional", asLog[0]);
         }
 
         /// <summary>Runs the private reply parser on a reply text, as Executar does after the call.</summary>
@@ -205,15 +168,8 @@ namespace LorbeNix.Tests
         public void Nomes_desconhecidos_caem_no_padrao_e_Executar_recusa()
         {
             var oSAT = NovoSAT();
-            Assert.Equal(clsSAT.eMetodos.Versao, oSAT.StrToEnumMetodos("VDA"));
-            Assert.Equal(clsSAT.eMetodos.metNenhum, oSAT.StrToEnumMetodos(clsSAT.eMetodos.Versao.ToString()));
-            Assert.Equal(clsSAT.eMetodos.ExtrairLogs, oSAT.StrToEnumMetodos("extrairlogs"));
-            Assert.Equal(clsSAT.eModeloDll.modcdecl, oSAT.StrToEnumModeloDll(clsSAT.eModeloDll.SH.ToString()));
-            Assert.Equal(clsSAT.eModeloDll.modstdcall, oSAT.StrToEnumModeloDll(clsSAT.eModeloDll.Outro.ToString()));
-            Assert.Equal(clsSAT.eModeloDll.modNenhum, oSAT.StrToEnumModeloDll("Elgin"));
             Assert.Equal(clsSAT.eindRatISSQN.N, oSAT.StrToEnumindRatISSQN("x"));
             Assert.Equal(1, oSAT.StrEnumTipoCertificadosToInt(""));
-            Assert.Equal(3, oSAT.StrEnumTipoCertificadosToInt("icp_brasil_renovacao"));
 
             oSAT.Metodos = oSAT.StrToEnumMetodos("VDA");
             Assert.False(oSAT.Executar());

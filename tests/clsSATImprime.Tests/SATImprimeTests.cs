@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using System.Globalization;
 using System.IO;
-using System.Linq;
 using System.Text;
 using System.Threading;
 using clsSATImprime.Classes;
@@ -79,60 +78,13 @@ namespace clsSATImprime.Tests
         #region "Trabalhos"
 
         [Fact]
-        public void CupomVenda_PrintiD_ImprimeItensTotaisPagamentoChaveEQRCode()
-        {
-            var oRet = Executar("PrintiD", "DanfeSAT", 'V', Path.Combine(sDados, "AD" + cstVenda + ".xml"));
-
-            Assert.True(oRet.bRet, oRet.sMensagem);
-            Assert.Equal("1", oRet.sCodigo);
-            string s = Impresso();
-            Assert.Contains("RUA DAS FLORES, 100 - LOJA 1 - SAO PAULO/SP", s);
-            Assert.Matches(@"001 0001 ARROZ 5KG 1 UN X 22,90\(3.10\) +22,90", s);
-            Assert.Matches(@"002 0002 FEIJAO PRETO 1KG 2 UN X 8,50\(2.30\) +17,00", s);
-            Assert.Matches(@"003 0003 CAFE 500G 1 UN X 15,75\(2.10\) +15,75", s);
-            Assert.Matches(@"N +\|TOTAL R\$ +55,65", s);
-            Assert.Matches(@"Dinheiro +40,00", s);
-            Assert.Matches(@"Cartão de Crédito +20,00", s);
-            Assert.Matches(@"Troco R\$ +4,35", s);
-            Assert.Contains("3526 1211 1111 1100 0191 5990 0000 0010 0012 3123 4567".Replace(" ", "  "), s);
-            Assert.Contains("[CODE128 altura 50 largura 2 texto Acima] " + cstVenda, s);
-            Assert.Contains("] CFe" + cstVenda + "|20261215143005|55.65|12345678909|QRVENDA123==", s);
-            Assert.Matches(@"corte parcial -+\r?\n==== CIDPrintiD Finalizar ====\r?\n$", s);
-        }
-
-        [Fact]
-        public void CupomCancelamento_PrintiD_LeAVendaAoLado()
-        {
-            var oRet = Executar("PrintiD", "DanfeSAT", 'C', Path.Combine(sDados, "CFeCanc" + cstCanc + ".xml"));
-
-            Assert.True(oRet.bRet, oRet.sMensagem);
-            string s = Impresso();
-            Assert.Contains("CANCELAMENTO", s);
-            Assert.Contains("TOTAL R$ 55,65", s);
-            // The sold CF-e's QR Code signature only stands in its AD file.
-            Assert.Contains("] CFe" + cstVenda + "|20261215143005|55.65|12345678909|QRVENDA123==", s);
-            Assert.Contains("[CODE128 altura 50 largura 2 texto Acima] " + cstCanc, s);
-            Assert.Contains("] CFe" + cstCanc + "|20261215144510|55.65|12345678909|QRCANC456==", s);
-        }
-
-        [Fact]
         public void CupomPeloConteudoXml_SemArquivo()
         {
             var oRet = Executar("PrintiD", "DanfeSAT", 'V', "", File.ReadAllText(Path.Combine(sDados, "AD" + cstVenda + ".xml")));
 
             Assert.True(oRet.bRet, oRet.sMensagem);
+            Assert.Contains("RUA DAS FLORES, 100 - LOJA 1 - SAO PAULO/SP", Impresso());
             Assert.Contains("CAFE 500G", Impresso());
-        }
-
-        [Fact]
-        public void TextoLivre_PrintiD_CortaNaMarca()
-        {
-            var oRet = Executar("PrintiD", "TextoLivre", asTexto: new[] { "LINHA UM", "<gui></gui>", "LINHA DOIS" });
-
-            Assert.True(oRet.bRet, oRet.sMensagem);
-            string[] asLinhas = File.ReadAllLines(m_sSaida).Skip(1).ToArray();
-            Assert.Equal(new[] { "|LINHA UM", "corte", "|LINHA DOIS", "corte", "Finalizar" },
-                         asLinhas.Select(l => l.Trim().Contains("corte") ? "corte" : l.Contains("Finalizar") ? "Finalizar" : l.Trim()).ToArray());
         }
 
         [Fact]
@@ -165,31 +117,6 @@ namespace clsSATImprime.Tests
         }
 
         [Fact]
-        public void Gaveta_PrintiD_AbreELeOEstado()
-        {
-            Assert.Equal("0", Executar("PrintiD", "StatusGaveta").sRetorno);
-
-            var oRet = Executar("PrintiD", "AcionarGaveta", sCfg: "1-C2");
-
-            Assert.True(oRet.bRet, oRet.sMensagem);
-            Assert.Contains("[gaveta: pulso Pino5 200/250 ms]", Impresso());
-            Assert.Equal("1", Executar("PrintiD", "StatusGaveta").sRetorno);
-        }
-
-        [Fact]
-        public void ImpressoraDesconhecida_FicaSemImpressora()
-        {
-            SATImprime oIMP = new SATImprime();
-
-            Assert.Equal(oIMP.TipoSemImpressora, oIMP.StrToEnumTipoImpressora("DarumaDR700"));
-            Assert.Equal(clsPublicas.eTipoImpressora.PrintiD, oIMP.StrToEnumTipoImpressora("printid"));
-            oIMP.Impressora = oIMP.TipoSemImpressora;
-            Assert.False(oIMP.ExecutarFuncaoImpressora());
-            Assert.Equal("-500005", oIMP.Codigo);
-            Assert.False(File.Exists(m_sSaida));
-        }
-
-        [Fact]
         public void XmlIlegivel_VoltaCodigoDeErro()
         {
             File.WriteAllText(Path.Combine(m_sPasta, "ruim.xml"), "<CFe><infCFe>");
@@ -212,33 +139,6 @@ namespace clsSATImprime.Tests
             Assert.False(oRet.bRet);
             Assert.Equal("0", oRet.sCodigo);
             Assert.Equal("Erro Retornado Pela Impressora", oRet.sMensagem);
-        }
-
-        #endregion
-
-        #region "Regras"
-
-        [Fact]
-        public void Tags_TextoComparacaoERemocao()
-        {
-            Assert.Equal("<ajustar>", clsPublicas.eTAGTXTToStr(clsPublicas.eTAGTXT.TAGi_ajustar));
-            Assert.Equal("</ajustar>", clsPublicas.eTAGTXTToStr(clsPublicas.eTAGTXT.TAGf_ajustar));
-            Assert.False(clsPublicas.ContemTAG("<n><ce>X</ce></n>", clsPublicas.TextTag.TAGi_c));
-            Assert.True(clsPublicas.ContemTAG("<n><c>X</c></n>", clsPublicas.TextTag.TAGi_c));
-            Assert.True(clsPublicas.ContemTAG("<GUI></GUI>", clsPublicas.TextTag.TAGi_gui));
-            Assert.Equal("TOTAL R$|55,65", clsPublicas.RemoverTodasTags("<n><b><ajustar>TOTAL R$|55,65</ajustar></b></n><l></l>"));
-            Assert.Equal("caixa <5 kg>", clsPublicas.RemoverTodasTags("<ae>caixa <5 kg></ae>"));
-            Assert.Equal(new string('-', 48), clsPublicas.PadCenter(string.Empty, 48, '-'));
-            Assert.Equal("**ab**", clsPublicas.PadCenter("ab", 6, '*'));
-        }
-
-        [Fact]
-        public void UFIBGe_CodigosDosEstados()
-        {
-            const string sEsperado = "11RO 12AC 13AM 14RR 15PA 16AP 17TO 21MA 22PI 23CE 24RN 25PB 26PE 27AL 28SE 29BA " +
-                                     "31MG 32ES 33RJ 35SP 41PR 42SC 43RS 50MS 51MT 52GO 53DF";
-            Assert.Equal(sEsperado, string.Join(" ", sEsperado.Split(' ').Select(s => s.Substring(0, 2) + ((clsPublicas.eUFIBGe)Convert.ToInt16(s.Substring(0, 2))))));
-            Assert.Equal(27, Enum.GetValues(typeof(clsPublicas.eUFIBGe)).Length);
         }
 
         #endregion
