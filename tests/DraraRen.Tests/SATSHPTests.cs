@@ -147,11 +147,12 @@ namespace DraraRen.Tests
         public void TextoLivre_ImprimeAsLinhas82OuASecaoDoPdvIni()
         {
             string sLinhas, sSecao;
-            var asRsp = Executar(Cab("ITX") + "82| LINHA UM\n82| <gui></gui>\n82|-LINHA DOIS\n" + cstPrintiD, out sLinhas);
+            var asRsp = Executar(Cab("ITX") + "82| LINHA UM\n*********\n82| <gui></gui>\n82|-LINHA DOIS\n" + cstPrintiD, out sLinhas);
             Executar(Cab("ITX") + cstPrintiD, out sSecao);
 
             Assert.Equal(new[] { "09|1", "30|" }, asRsp.Take(2));
             Assert.Equal("1", Campo(asRsp, "80"));
+            Assert.DoesNotContain("*********", asRsp);
             Assert.Matches(@"\|LINHA UM\r?\n-+ corte total -+\r?\n +\|LINHA DOIS\r?\n-+ corte total", sLinhas);
             Assert.Contains("LIVRE DO PDV", sSecao);
             Assert.Contains("PELA PREFERENCIA", sSecao);
@@ -219,10 +220,9 @@ namespace DraraRen.Tests
         }
 
         [Fact]
-        public void Erros_FuncaoDesconhecidaLinhaSemBarraECodigoDoEquipamento()
+        public void Erros_FuncaoDesconhecidaECodigoDoEquipamento()
         {
             Assert.Equal(new[] { "09|888888", "30|Funcao Desconhecida: XYZ" }, Ambiente.Executar("SATSHP", Cab("XYZ")).Take(2));
-            Assert.Equal("09|999999", Ambiente.Executar("SATSHP", Cab("ITX") + "*********\n")[0]);
 
             var asRsp = Ambiente.Executar("SATSHP", Cab("EnviarDadosVenda") + cst01 + cstItens + "14|01|5.00|\n");
             Assert.Equal(new[] { "09|06010", "30|[06010] Erro de validacao do conteudo: pagamento menor que o total" }, asRsp.Take(2));

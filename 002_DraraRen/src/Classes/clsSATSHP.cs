@@ -760,7 +760,8 @@ namespace DraraRen.Classes
                         {
                             sLinha = sLeitura;
                             // Trocar o <pipe> por | no campo principal
-                            oPar[1] = oPar[1].Replace("<pipe>", "|");
+                            if (oPar.Length > 1)
+                                oPar[1] = oPar[1].Replace("<pipe>", "|");
 
                             clsPublicas.eCodigodaLinha iCL = clsPublicas.StrToEnumCodigodaLinha(oPar[0]);
                             switch (iCL)
