@@ -183,7 +183,8 @@ namespace DraraRen
                     // this one finishes.
                     if (clsPublicas.LocalizarArquivoEntrada(ref strESAT))
                     {
-                        niTray.Text = "Processando Arquivo: " + strESAT;
+                        string sTray = "Processando Arquivo: " + strESAT;
+                        niTray.Text = sTray.Length > 63 ? sTray.Substring(0, 63) : sTray;
                         clsPublicas.prcDisplay(rtbList, 'C', "");
                         if (oCOM == null)
                             oCOM = new clsDraraRen();

@@ -234,7 +234,9 @@ namespace DraraRen.Tests
         [Fact]
         public void Bandeja_RespondeDuasRequisicoesSeguidasNaPastaDeResposta()
         {
-            string sReq = Path.Combine(Ambiente.Pasta, "Req"), sResp = Path.Combine(Ambiente.Pasta, "Resp");
+            // A request path past the tray tooltip's 63 characters.
+            string sReq = Path.Combine(Ambiente.Pasta, "Requisicoes do caixa 001"), sResp = Path.Combine(Ambiente.Pasta, "Resp");
+            File.WriteAllText(Path.Combine(Ambiente.Pasta, "SHP.INI"), "[SAT]\r\nEnvio=.\\Requisicoes do caixa 001\\\r\nResposta=.\\Resp\\\r\n");
             Directory.CreateDirectory(sReq);
             bool bSegunda = false;
             using (var oForm = new frmMain(new string[0]))
