@@ -386,16 +386,16 @@ namespace clsSATImprime.PRIRIRO
         /// </summary>
         private  bool EnviarCMD(string sCMD)
         {
-            bool bReultado = false;
+            bool bResultado = false;
             try
             {
                 oCOM.Write(sCMD);
-                bReultado = true;
+                bResultado = true;
             }
             catch (Exception)
             {
             }
-            return bReultado;
+            return bResultado;
         }
         
         /// <summary>

@@ -515,26 +515,26 @@ namespace clsSATImprime.PrintiD
             // Any other XmlTipo returns false without printing.
             if (cFuncao == 'V' || cFuncao == 'C')
             {
-                clsLerXML oSat = new clsLerXML();
+                clsLerXML oLerXml = new clsLerXML();
                 // The reader formats lines to these column counts, so they must match the widths
                 // used when printing.
-                oSat.ColunasComprimido = iColunasComprimidos;
-                oSat.ColunasNormal = iColunas;
-                oSat.XmlFile = sStr;
-                if (string.IsNullOrEmpty(XmlFile)) oSat.XmlStr = sStr;
-                oSat.tpExtrato = tpExtrato;
+                oLerXml.ColunasComprimido = iColunasComprimidos;
+                oLerXml.ColunasNormal = iColunas;
+                oLerXml.XmlFile = sStr;
+                if (string.IsNullOrEmpty(XmlFile)) oLerXml.XmlStr = sStr;
+                oLerXml.tpExtrato = tpExtrato;
 
                 // Nothing is printed if the XML cannot be read.
-                if (oSat.Ler())
+                if (oLerXml.Ler())
                 {
-                    this.asTexto = oSat.asTexto;
+                    this.asTexto = oLerXml.asTexto;
 
                     // Only one blank line is fed before the final cut.
                     bret = ImprimirTextoLivre(1, false);
 
 
                 }
-                oSat = null;
+                oLerXml = null;
             }
 
             return bret;
