@@ -42,7 +42,7 @@ namespace DraraRen.Classes
 
             // Codigo starts at "-1" so a run that never reaches an integration still leaves a
             // non-empty code for the response check below.
-            clsRetorno.Codigo = "-1";
+            clsRetorno.Codigo = clsPublicas.cstCdInicioFuncao;
             clsRetorno.Mensagem = "clsDraraRen.fncMain (INICIO)";
             clsRetorno.asRetAC = null;
 
@@ -94,7 +94,7 @@ namespace DraraRen.Classes
                     {
                         // Messages are padded then cut to at most 200 characters, so short
                         // messages are safe for Substring.
-                        clsPublicas.AtualizarRetorno("999999", "FNCMAIN: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                        clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "FNCMAIN: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
                     }
                     break;
                 case eTpInt.tiViPP:
@@ -115,7 +115,7 @@ namespace DraraRen.Classes
                     }
                     catch (Exception e)
                     {
-                        clsPublicas.AtualizarRetorno("999999", "FNCMAIN: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                        clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "FNCMAIN: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
                     }
                     break;
                 case eTpInt.tiWSSefaz:
@@ -136,14 +136,14 @@ namespace DraraRen.Classes
                     }
                     catch (Exception e)
                     {
-                        clsPublicas.AtualizarRetorno("999999", "FNCMAIN: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                        clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "FNCMAIN: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
                     }
                     break;
                 default:
                     // An unknown type still returns false and reports code 777777 instead of
                     // ending the loop.
                     bSair = false;
-                    clsPublicas.AtualizarRetorno("777777", "Integracao Nao Disponivel: %1", ParamTpInt.Trim().ToUpper());
+                    clsPublicas.AtualizarRetorno(clsPublicas.cstCdGenErr, "Integracao Nao Disponivel: %1", ParamTpInt.Trim().ToUpper());
                     clsPublicas.prcDisplay(sender, 'I', "Integração Não Disponível");
                     break;
             }

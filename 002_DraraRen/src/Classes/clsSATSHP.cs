@@ -38,7 +38,7 @@ namespace DraraRen.Classes
         public Boolean Executar()
         {
             Boolean bRet = false;
-            clsPublicas.AtualizarRetorno("-1", "clsSATSHP.Executar (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSATSHP.Executar (%1)", "INICIO");
 
             if (oSAT == null)
                 oSAT = new clsSAT();
@@ -100,43 +100,42 @@ namespace DraraRen.Classes
         private Boolean AcionarImpressora(string ImprimirOque, Char QualDanfe = 'V', string sXML = "", string sXMLFile = "")
         {
             Boolean bRet = false;
-            // This local name hides the clsImpressora type; it refers to the SATImprime instance.
-            SATImprime clsImpressora = new SATImprime();
+            SATImprime oImpressora = new SATImprime();
 
             try
             {
-                clsImpressora.Impressora = clsImpressora.StrToEnumTipoImpressora(oSATIMP.QualImpressora);
+                oImpressora.Impressora = oImpressora.StrToEnumTipoImpressora(oSATIMP.QualImpressora);
                 // Without a printer the step counts as done, so the SAT process goes on.
-                if (clsImpressora.Impressora != clsImpressora.TipoSemImpressora)
+                if (oImpressora.Impressora != oImpressora.TipoSemImpressora)
                 {
-                    clsImpressora.Porta = oSATIMP.Porta;
-                    clsImpressora.PortaCfg = oSATIMP.PortaCfg;
-                    clsImpressora.QualFuncao = clsImpressora.StrToEnumQualFuncao(ImprimirOque);
-                    clsImpressora.tpAcionarGuilhotina = oSATIMP.tpAcionarGuilhotina;
-                    clsImpressora.LogoMarca = oSATIMP.LogoMarca;
-                    clsImpressora.tpExtrato = oSATIMP.tpExtrato;
-                    clsImpressora.ChavedeAcesso = oSAT.oRET.chaveConsulta;
-                    clsImpressora.DadosAdicionaisCfg = oSATIMP.DadosAdicionaisCfg;
-                    clsImpressora.QrCode = oSAT.oRET.QRCodeStr;
-                    clsImpressora.Xml = sXML;
-                    clsImpressora.XmlFile = sXMLFile;
-                    clsImpressora.XmlTipo = QualDanfe;
-                    clsImpressora.tpAmb = oSAT.oRET.tpAmb;
-                    clsImpressora.assinaturaQRCODEVenda = oSAT.oRET.assinaturaQRCODEVenda;
+                    oImpressora.Porta = oSATIMP.Porta;
+                    oImpressora.PortaCfg = oSATIMP.PortaCfg;
+                    oImpressora.QualFuncao = oImpressora.StrToEnumQualFuncao(ImprimirOque);
+                    oImpressora.tpAcionarGuilhotina = oSATIMP.tpAcionarGuilhotina;
+                    oImpressora.LogoMarca = oSATIMP.LogoMarca;
+                    oImpressora.tpExtrato = oSATIMP.tpExtrato;
+                    oImpressora.ChavedeAcesso = oSAT.oRET.chaveConsulta;
+                    oImpressora.DadosAdicionaisCfg = oSATIMP.DadosAdicionaisCfg;
+                    oImpressora.QrCode = oSAT.oRET.QRCodeStr;
+                    oImpressora.Xml = sXML;
+                    oImpressora.XmlFile = sXMLFile;
+                    oImpressora.XmlTipo = QualDanfe;
+                    oImpressora.tpAmb = oSAT.oRET.tpAmb;
+                    oImpressora.assinaturaQRCODEVenda = oSAT.oRET.assinaturaQRCODEVenda;
                     // For the free text function the lines to print are loaded from the command
                     // file or from the INI section.
                     if (clsPublicas.StrToEnumFuncoesSAT(this.Funcao) == clsPublicas.eFuncoesSAT.SATITX)
                     {
                         // Buscar o texto do retorno do SAT
-                        BuscarTexto(clsImpressora);
+                        BuscarTexto(oImpressora);
                     }
 
                     clsPublicas.prcDisplay(this.sender, 'I', ">> Impressora");
-                    bRet = clsImpressora.ExecutarFuncaoImpressora();
+                    bRet = oImpressora.ExecutarFuncaoImpressora();
 
-                    clsPublicas.RetACComCampo(clsPublicas.eCodigodaLinha._80, clsImpressora.Codigo);
-                    clsPublicas.RetACComCampo(clsPublicas.eCodigodaLinha._81, clsImpressora.Mensagem);
-                    clsPublicas.RetACComCampo(clsPublicas.eCodigodaLinha._90, clsImpressora.RetornoImpressora);
+                    clsPublicas.RetACComCampo(clsPublicas.eCodigodaLinha._80, oImpressora.Codigo);
+                    clsPublicas.RetACComCampo(clsPublicas.eCodigodaLinha._81, oImpressora.Mensagem);
+                    clsPublicas.RetACComCampo(clsPublicas.eCodigodaLinha._90, oImpressora.RetornoImpressora);
                 }
                 else
                 {
@@ -152,7 +151,7 @@ namespace DraraRen.Classes
                 clsPublicas.prcDisplay(this.sender, 'I', ex.Message.PadRight(200).Substring(0, 200).Trim());
             }
 
-            clsImpressora.Dispose();
+            oImpressora.Dispose();
 
             return bRet;
         }
@@ -336,7 +335,7 @@ namespace DraraRen.Classes
         /// <returns></returns>
         private Boolean DadosTransacaoVenda(string sVendaCancelamento, int iCdKey, string sInfKey)
         {
-            StreamReader denoFile;
+            StreamReader srDados;
             Boolean bRet = false;
             string sFile = string.Empty;
             string sRead = string.Empty;
@@ -346,9 +345,9 @@ namespace DraraRen.Classes
             if (File.Exists(sFile) && !String.IsNullOrEmpty(sInfKey))
             {
                 sInfKey = sInfKey.Trim();
-                using (denoFile = File.OpenText(sFile))
+                using (srDados = File.OpenText(sFile))
                 {
-                    while ((sRead = denoFile.ReadLine()) != null)
+                    while ((sRead = srDados.ReadLine()) != null)
                     {
                         // Field 1 holds the record type ("V" for a sale, "C" for a cancellation)
                         // and the field numbered by iCdKey must equal the key being searched; the
@@ -565,7 +564,7 @@ namespace DraraRen.Classes
         private Boolean Enviar()
         {
             Boolean bRet = false;
-            clsPublicas.AtualizarRetorno("-1", "clsSATSHP.Enviar (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSATSHP.Enviar (%1)", "INICIO");
 
             try
             {
@@ -637,7 +636,7 @@ namespace DraraRen.Classes
                         else
                         {
                             if (clsPublicas.StrToEnumFuncoesSAT(Funcao) == clsPublicas.eFuncoesSAT.SATNenhum)
-                                clsPublicas.AtualizarRetorno("888888", "Funcao Desconhecida: %1", Funcao);
+                                clsPublicas.AtualizarRetorno(clsPublicas.cstCdSatGenErr, "Funcao Desconhecida: %1", Funcao);
                             else
                             {
                                 // A known local function with no action still succeeds with code
@@ -657,7 +656,7 @@ namespace DraraRen.Classes
             }
             catch (Exception ex)
             {
-                clsPublicas.AtualizarRetorno("999999", "ENVIAR: %1", ex.Message.PadRight(200).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "ENVIAR: %1", ex.Message.PadRight(200).Substring(0, 200).Trim());
             }
             return bRet;
         }
@@ -722,9 +721,9 @@ namespace DraraRen.Classes
         {
             Boolean         bRet = false;
             Boolean         bFinalizado = false;
-            FileStream      denoFile = null;
+            FileStream      fsr = null;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSATSHP.LerArquivo (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSATSHP.LerArquivo (%1)", "INICIO");
 
             try
             {
@@ -734,7 +733,7 @@ namespace DraraRen.Classes
                 this.IniciarVariaveis();
                 // AbrirArquivo gets 5000 as a limit and reports through bFinalizado when the end
                 // of the file is reached.
-                if (sf.AbrirArquivo(Arquivo, ref denoFile, 5000, ref bFinalizado) == true)
+                if (sf.AbrirArquivo(Arquivo, ref fsr, 5000, ref bFinalizado) == true)
                 {
                     string[] oPar = null;
                     string sLeitura;
@@ -750,7 +749,7 @@ namespace DraraRen.Classes
                         // Keeps the window responsive while the file is read.
                         Application.DoEvents();
                         sLeitura = string.Empty;
-                        sf.FGets(ref denoFile, ref sLeitura, ref bFinalizado);
+                        sf.FGets(ref fsr, ref sLeitura, ref bFinalizado);
                         if (sLeitura.Trim() != string.Empty)
                             oPar = sLeitura.Split('|');
                         else
@@ -1086,21 +1085,21 @@ namespace DraraRen.Classes
                            clsPublicas.StrToEnumFuncoesSAT(Funcao) != clsPublicas.eFuncoesSAT.SATNenhum;
                     // Verificar a funcao de impressao
                     if (bRet == false)
-                        clsPublicas.AtualizarRetorno("888888", "Funcao Desconhecida: %1", Funcao);
+                        clsPublicas.AtualizarRetorno(clsPublicas.cstCdSatGenErr, "Funcao Desconhecida: %1", Funcao);
                 }
                 else
-                    clsPublicas.AtualizarRetorno("-2", "Erro na leitura do arquivo: %1", ArquivoTexto);
+                    clsPublicas.AtualizarRetorno(clsPublicas.cstCdArquivoTexto, "Erro na leitura do arquivo: %1", ArquivoTexto);
             }
             catch (Exception ex)
             {
-                clsPublicas.AtualizarRetorno("999999", "LERARQUIVO: %1", ex.Message.PadRight(200).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "LERARQUIVO: %1", ex.Message.PadRight(200).Substring(0, 200).Trim());
             }
 
             // The command file is closed and deleted after each attempt, successful or not, so it
             // is never read twice.
-            if (denoFile != null)
+            if (fsr != null)
             {
-                denoFile.Close();
+                fsr.Close();
                 File.Delete(ArquivoTexto);
             }
 
@@ -1115,7 +1114,7 @@ namespace DraraRen.Classes
         {
             Boolean bRet = false;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSATSHP.LerResposta (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSATSHP.LerResposta (%1)", "INICIO");
 
             try
             {
@@ -1124,7 +1123,7 @@ namespace DraraRen.Classes
                 // EEEEE is padded to 10 so Substring(2, 3) never throws on a short or empty code;
                 // characters 3 to 5 must be "000" for success, so "II000", "GG000", "FF000",
                 // "RR000" and "NN000" set locally by Enviar all count as success.
-                if (oSAT.oRET.EEEEE.PadRight(10).Substring(2, 3).Trim() == "000")     // Codigo 16 a 18 Posicao 3
+                if (oSAT.oRET.EEEEE.PadRight(10).Substring(2, 3).Trim() == clsPublicas.cstCdSATOk)     // Codigo 16 a 18 Posicao 3
                 {
                     clsPublicas.prcDisplay(this.sender, 'I', "<< " + oSAT.oRET.mensagem);
                     DadosUltimaTransacao("W");
@@ -1145,7 +1144,7 @@ namespace DraraRen.Classes
 
                     PrepararRetorno();
 
-                    clsPublicas.AtualizarRetorno("1", (!string.IsNullOrEmpty(oSAT.oRET.mensagem) ? "[" + oSAT.oRET.EEEEE + "] " : string.Empty ) + oSAT.oRET.mensagem);
+                    clsPublicas.AtualizarRetorno(clsPublicas.cstCdOk, (!string.IsNullOrEmpty(oSAT.oRET.mensagem) ? "[" + oSAT.oRET.EEEEE + "] " : string.Empty ) + oSAT.oRET.mensagem);
                 }
                 else
                 {
@@ -1178,7 +1177,7 @@ namespace DraraRen.Classes
             }
             catch (Exception ex)
             {
-                clsPublicas.AtualizarRetorno("999999", "LERRESPOSTA: %1", ex.Message.PadRight(200).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "LERRESPOSTA: %1", ex.Message.PadRight(200).Substring(0, 200).Trim());
             }
 
             return bRet;

@@ -34,7 +34,7 @@ namespace DraraRen.Classes
         {
             var bSair = false;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPSefaz.Executar (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPSefaz.Executar (%1)", "INICIO");
 
             // A new service object per run, so no state carries over between requests.
             oSEF = new ShopSEFAZ.clsSEFAZ();
@@ -63,7 +63,7 @@ namespace DraraRen.Classes
         {
             var bSair = false;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPSefaz.Enviar (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPSefaz.Enviar (%1)", "INICIO");
 
             try
             {
@@ -82,7 +82,7 @@ namespace DraraRen.Classes
             }
             catch (Exception e)
             {
-                clsPublicas.AtualizarRetorno("999999", "clsSHPSefaz.Enviar: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "clsSHPSefaz.Enviar: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
             }
 
             return bSair;
@@ -97,7 +97,7 @@ namespace DraraRen.Classes
             var bRetorno = false;    // False
             var bEOF     = false;    // Fim do Arquivo
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPSefaz.LerArquivo (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPSefaz.LerArquivo (%1)", "INICIO");
 
             try
             {
@@ -186,12 +186,12 @@ namespace DraraRen.Classes
 
                     if (!bRetorno)
                     {
-                        clsPublicas.AtualizarRetorno("777777", "Funcao Desconhecida: %1", Funcao);
+                        clsPublicas.AtualizarRetorno(clsPublicas.cstCdGenErr, "Funcao Desconhecida: %1", Funcao);
                     }
                 }
                 else
                 {
-                    clsPublicas.AtualizarRetorno("-2", "Erro na leitura do arquivo: %1", ArquivoTexto);
+                    clsPublicas.AtualizarRetorno(clsPublicas.cstCdArquivoTexto, "Erro na leitura do arquivo: %1", ArquivoTexto);
                 }
 
                 if (fsr != null)
@@ -205,7 +205,7 @@ namespace DraraRen.Classes
             }
             catch (Exception e)
             {
-                clsPublicas.AtualizarRetorno("999999", "LERARQUIVO: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "LERARQUIVO: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
             }
 
             return bRetorno;
@@ -215,7 +215,7 @@ namespace DraraRen.Classes
         {
             var bSair = false;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPSefaz.LerResposta (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPSefaz.LerResposta (%1)", "INICIO");
 
             try
             {
@@ -231,7 +231,7 @@ namespace DraraRen.Classes
                     PrepararRetorno();
 
                     // The message gets a "[code] " prefix only when a message exists.
-                    clsPublicas.AtualizarRetorno("1", (!string.IsNullOrEmpty(oSEF.oRET.mensagem) ? "[" + oSEF.oRET.EEEEE + "] " : string.Empty) + oSEF.oRET.mensagem, "");
+                    clsPublicas.AtualizarRetorno(clsPublicas.cstCdOk, (!string.IsNullOrEmpty(oSEF.oRET.mensagem) ? "[" + oSEF.oRET.EEEEE + "] " : string.Empty) + oSEF.oRET.mensagem, "");
                 }
                 else if (!string.IsNullOrEmpty(oSEF.oRET.EEEEE))
                 {
@@ -249,7 +249,7 @@ namespace DraraRen.Classes
             }
             catch (Exception e)
             {
-                clsPublicas.AtualizarRetorno("999999", "LERRESPOSTA: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "LERRESPOSTA: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
             }
             
             return bSair;

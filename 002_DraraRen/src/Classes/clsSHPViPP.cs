@@ -34,7 +34,7 @@ namespace DraraRen.Classes
         {
             var bSair = false;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPViPP.Executar (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPViPP.Executar (%1)", "INICIO");
 
             oViPP = new ShopViPP.clsViPP();
 
@@ -62,7 +62,7 @@ namespace DraraRen.Classes
         {
             var bSair = false;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPViPP.Enviar (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPViPP.Enviar (%1)", "INICIO");
 
             try
             {
@@ -80,7 +80,7 @@ namespace DraraRen.Classes
             }
             catch (Exception e)
             {
-                clsPublicas.AtualizarRetorno("999999", "clsSHPViPP.Enviar: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "clsSHPViPP.Enviar: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
             }
 
             return bSair;
@@ -95,7 +95,7 @@ namespace DraraRen.Classes
             var bRetorno = false;    // False
             var bEOF     = false;    // Fim do Arquivo
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPViPP.LerArquivo (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPViPP.LerArquivo (%1)", "INICIO");
 
             try
             {
@@ -196,12 +196,12 @@ namespace DraraRen.Classes
 
                     if (!bRetorno)
                     {
-                        clsPublicas.AtualizarRetorno("777777", "Funcao Desconhecida: %1", Funcao);
+                        clsPublicas.AtualizarRetorno(clsPublicas.cstCdGenErr, "Funcao Desconhecida: %1", Funcao);
                     }
                 }
                 else
                 {
-                    clsPublicas.AtualizarRetorno("-2", "Erro na leitura do arquivo: %1", ArquivoTexto);
+                    clsPublicas.AtualizarRetorno(clsPublicas.cstCdArquivoTexto, "Erro na leitura do arquivo: %1", ArquivoTexto);
                 }
 
                 if (fsr != null)
@@ -215,7 +215,7 @@ namespace DraraRen.Classes
             }
             catch (Exception e)
             {
-                clsPublicas.AtualizarRetorno("999999", "LERARQUIVO: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "LERARQUIVO: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
             }
 
             return bRetorno;
@@ -225,7 +225,7 @@ namespace DraraRen.Classes
         {
             var bSair = false;
 
-            clsPublicas.AtualizarRetorno("-1", "clsSHPViPP.LerResposta (%1)", "INICIO");
+            clsPublicas.AtualizarRetorno(clsPublicas.cstCdInicioFuncao, "clsSHPViPP.LerResposta (%1)", "INICIO");
 
             try
             {
@@ -243,7 +243,7 @@ namespace DraraRen.Classes
             }
             catch (Exception e)
             {
-                clsPublicas.AtualizarRetorno("999999", "LERRESPOSTA: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
+                clsPublicas.AtualizarRetorno(clsPublicas.cstCdException, "LERRESPOSTA: %1", (e.Message.PadRight(200)).Substring(0, 200).Trim());
             }
             
             return bSair;
