@@ -1452,7 +1452,7 @@ Public Class Auxiliar
     End Function
     Public Function SecondsToHMs(ByVal secLong As Int64) As String
         Dim hour As Int64
-        Dim ptr As Int64
+        Dim minute As Int64
         Dim tmpString As String
         Dim pad As New SStrings
 
@@ -1461,11 +1461,11 @@ Public Class Auxiliar
         Try
             hour = secLong \ 3600
             secLong = secLong Mod 3600
-            ptr = secLong \ 60
+            minute = secLong \ 60
             secLong = secLong Mod 60
 
             Try
-                tmpString = hour & ":" & pad.PadL(ptr, 2, "0") & ":" & pad.PadL(secLong, 2, "0")
+                tmpString = hour & ":" & pad.PadL(minute, 2, "0") & ":" & pad.PadL(secLong, 2, "0")
 
                 SecondsToHMs = tmpString
             Catch
@@ -2475,11 +2475,11 @@ Public Class Auxiliar
             Compactar = False
 
             'PEGA OS DADOS DOS ARQUIVOS DE ORIGEM E DE DESTINO
-            sDirDestino = System.IO.Path.GetDirectoryName(sCaminho)
+            sDirOrigem = System.IO.Path.GetDirectoryName(sCaminho)
             sNomeOrigem = System.IO.Path.GetFileName(sCaminho)
 
 
-            sDirOrigem = System.IO.Path.GetDirectoryName(sDestino)
+            sDirDestino = System.IO.Path.GetDirectoryName(sDestino)
             sNomeDestino = System.IO.Path.GetFileName(sDestino)
 
             If sNomeDestino = String.Empty Then

@@ -520,11 +520,11 @@ Public Class Data
         ' Both dates go through SToD, so an unreadable one counts as DateTime.MinValue.
         ' TimeSpan.Days counts whole days toward zero and is negative when the final date is
         ' earlier: "20240301" to "20240305" gives 4.
-        Return Convert.ToInt32(Math.Truncate(CDec((SToD(dataFString) - SToD(dataIString)).Days)))
+        Return (SToD(dataFString) - SToD(dataIString)).Days
     End Function
 
     Public Function DifData(dataIDateTime As DateTime, dataFDateTime As DateTime) As Integer
-        Return Convert.ToInt32(Math.Truncate(CDec((dataFDateTime - dataIDateTime).Days)))
+        Return (dataFDateTime - dataIDateTime).Days
     End Function
 
     '-----------------------------------------------------
@@ -812,7 +812,7 @@ Public Class Data
             CultureChange("A")
             ' ByRef: on success the caller's string is replaced by the date alone in dd/MM/yyyy,
             ' dropping any time. On failure it is left as it was.
-            dataString = Microsoft.VisualBasic.Format(System.Convert.ToDateTime(dataString), "dd/MM/yyyy").ToString()
+            dataString = Microsoft.VisualBasic.Format(System.Convert.ToDateTime(dataString), "dd/MM/yyyy")
             ValidaData = True
         Catch ex As Exception
             ValidaData = False

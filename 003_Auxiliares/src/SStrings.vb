@@ -589,9 +589,8 @@ Public Class SStrings
 
         iPosTx = Texto.Length
 
-        ' The start value equals -mascara.Length, so Math.Abs(Ct) walks the mask from its last
-        ' character to its first.
-        For Ct = mascara.Length - mascara.Length - mascara.Length To -1
+        ' Math.Abs(Ct) walks the mask from its last character to its first.
+        For Ct = -mascara.Length To -1
             If iPosTx <= 0 Then
                 Exit For
             End If

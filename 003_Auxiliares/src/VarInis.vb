@@ -25,14 +25,14 @@ Public Class VarInis
                            ByRef pValor As String,
                            ByVal sFileIni As String,
                            Optional ByVal sFuncao As String = "R") As Boolean
-        Return q(sSecao, sChave, pValor, sFileIni, sFuncao)
+        Return VarIniLerGravar(sSecao, sChave, pValor, sFileIni, sFuncao)
     End Function
 
     ''' <summary>
     ''' sFuncao holds R, W or both, and empty means R. Returns whether the read found the key or the
     ''' write succeeded.
     ''' </summary>
-    Public Function q(ByVal sSecao As String,
+    Public Function VarIniLerGravar(ByVal sSecao As String,
                            ByVal sChave As String,
                            ByRef pValor As String,
                            ByVal sFileIni As String,

@@ -27,7 +27,7 @@ Public Class IniTests
         sValor = "c:\tempsat\Req\"
         Assert.True(oINI.VarIni("SAT", "Envio", sValor, sIni, "RW"))
         sValor = ""
-        Assert.True(oINI.q("SAT", "Envio", sValor, sIni, ""))
+        Assert.True(oINI.VarIniLerGravar("SAT", "Envio", sValor, sIni, ""))
         Assert.Equal("c:\tempsat\Req\", sValor)
 
         Assert.True(oINI.DelChave("SAT", "Path XML", sIni))
