@@ -1785,11 +1785,11 @@ namespace LorbeNix
         /// </summary>
         private string ConverterToUTF8(string dados)
         {
-            System.Text.Encoding ansi = Encoding.Unicode;
+            System.Text.Encoding unicode = Encoding.Unicode;
             System.Text.Encoding uTF8 = Encoding.UTF8;
             // Encoding.Unicode is UTF-16 here, so the conversion goes from UTF-16 to UTF-8 bytes.
             byte[] dadosEmBytes = Encoding.Unicode.GetBytes(dados);
-            var dadosConvertidos = Encoding.Convert(ansi, uTF8, dadosEmBytes);
+            var dadosConvertidos = Encoding.Convert(unicode, uTF8, dadosEmBytes);
 
             // Encoding.Default is the machine's ANSI code page on .NET Framework, so the result
             // varies between machines.
@@ -2107,8 +2107,7 @@ namespace LorbeNix
             // Turns the local clock into seconds since midnight, so 14:30:05 becomes 14*3600 +
             // 30*60 + 5 = 52205. The result is always between 0 and 86399. Two calls in the same
             // second give the same session number.
-            strSegundos = ((Int32.Parse(strSegundos.Substring(0, 2)) * 3600) + (Int32.Parse(strSegundos.Substring(3, 2)) * 60) + Int32.Parse(strSegundos.Substring(6, 2))).ToString();
-            return Int32.Parse(strSegundos);
+            return (Int32.Parse(strSegundos.Substring(0, 2)) * 3600) + (Int32.Parse(strSegundos.Substring(3, 2)) * 60) + Int32.Parse(strSegundos.Substring(6, 2));
         }
 
         /// <summary>
