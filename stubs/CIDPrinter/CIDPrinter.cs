@@ -136,11 +136,11 @@ namespace CIDPrinter
             Registrar("[QR " + eModelo + " correcao " + eCorrecao + " modulo " + iTamanho + "] " + sCodigo);
         }
 
-        public void AlinharEsquerda() { Saida(); m_cAlinhamento = 'E'; }
+        public void AlinharEsquerda() { ExigirIniciada(); m_cAlinhamento = 'E'; }
 
-        public void AlinharDireita() { Saida(); m_cAlinhamento = 'D'; }
+        public void AlinharDireita() { ExigirIniciada(); m_cAlinhamento = 'D'; }
 
-        public void AlinharCentral() { Saida(); m_cAlinhamento = 'C'; }
+        public void AlinharCentral() { ExigirIniciada(); m_cAlinhamento = 'C'; }
 
         public void ImprimirFormatado(string sTexto, bool bItalico, bool bSublinhado, bool bExpandido, bool bNegrito, bool bCondensado)
         {
@@ -158,7 +158,7 @@ namespace CIDPrinter
 
         public StatusGaveta LerStatusGaveta()
         {
-            Saida();
+            ExigirIniciada();
             return File.Exists(ArquivoGaveta) && File.ReadAllText(ArquivoGaveta).Trim() == "aberta" ? StatusGaveta.Aberta : StatusGaveta.BaixoAntesDeAbrir;
         }
 
@@ -166,11 +166,10 @@ namespace CIDPrinter
 
         #region "Private methods"
 
-        private StreamWriter Saida()
+        private void ExigirIniciada()
         {
             if (m_oSaida == null)
                 throw new InvalidOperationException("CIDPrintiD: impressora nao iniciada (Iniciar)");
-            return m_oSaida;
         }
 
         /// <summary>
@@ -180,7 +179,7 @@ namespace CIDPrinter
         /// </summary>
         private void Escrever(string sTexto)
         {
-            Saida();
+            ExigirIniciada();
             foreach (char c in sTexto ?? string.Empty)
             {
                 if (c == '\n')
@@ -205,7 +204,7 @@ namespace CIDPrinter
 
         private void Registrar(string sLinha)
         {
-            Saida();
+            ExigirIniciada();
             Quebrar();
             m_oSaida.WriteLine(sLinha);
         }

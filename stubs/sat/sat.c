@@ -263,7 +263,7 @@ static void Chave(char *sChave, const char *sCNPJ, int nCFe, int cNF)
     for (i = 42; i >= 0; i--) { s += (sChave[i] - '0') * p; p = p == 9 ? 2 : p + 1; }
     s = 11 - s % 11; sChave[43] = (char)('0' + (s >= 10 ? 0 : s)); sChave[44] = 0;
 }
-/* ide of a new document with its numbers; returns the key. */
+/* ide of a new document with its numbers; writes the key into sChave. */
 static void Numerar(no_t *ide, char *sChave, const char *sCNPJEmit, int nCFe)
 {
     int cNF = (int)((unsigned)(atoll(sAgora + 6) * 7919 + nCFe * 104729) % 1000000); char s[16];
