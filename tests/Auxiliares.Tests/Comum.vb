@@ -1,11 +1,11 @@
 Imports System.IO
 Imports Xunit
 
-' The library changes the thread's culture (Data.CultureChange) and the tests share a work folder.
+' The library changes the thread's culture (Data.CultureChange) and some tests set the process's current folder.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' A fresh folder under the system temp folder for each test class.
+''' A fresh folder under the system temp folder for each test.
 ''' </summary>
 Public MustInherit Class PastaTeste
     Implements IDisposable

@@ -1,4 +1,3 @@
-Imports System.Collections.ArrayList
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -29,7 +28,7 @@ Public Class Servidores
         File.WriteAllText(Path.Combine(sPasta, "ftp", "Versao", "ClienteOnLine", "Ver30", "Versao30.txt"), "13/01/2022")
         iHttp = PortaLivre() : iSmtp = PortaLivre() : iCep = PortaLivre() : iFtp = 21
         Iniciar("-m http.server " & iHttp & " --bind 127.0.0.1 --directory " & Path.Combine(sPasta, "www"), iHttp)
-        Iniciar("-m pyftpdlib -i 127.0.0.1 -p 21 -w -u <FTP_USER> -P <FTP_PASSWORD> -d " & Path.Combine(sPasta, "ftp"), iFtp)
+        Iniciar("-m pyftpdlib -i 127.0.0.1 -p " & iFtp & " -w -u <FTP_USER> -P <FTP_PASSWORD> -d " & Path.Combine(sPasta, "ftp"), iFtp)
         Iniciar("-m aiosmtpd -n -l 127.0.0.1:" & iSmtp & " -c aiosmtpd.handlers.Mailbox " & Path.Combine(sPasta, "mail"), iSmtp)
         oCep.Prefixes.Add("http://127.0.0.1:" & iCep & "/AtendeCliente/")
         oCep.Start()

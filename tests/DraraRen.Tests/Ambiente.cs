@@ -27,7 +27,7 @@ namespace DraraRen.Tests
             Pasta = Path.Combine(Path.GetTempPath(), "drararen-" + Guid.NewGuid().ToString("N").Substring(0, 8));
             Directory.CreateDirectory(Pasta);
             foreach (var sIni in Directory.GetFiles(Path.Combine(Raiz, "002_DraraRen", "run"), "*.*"))
-                if (sIni.EndsWith(".ini", StringComparison.OrdinalIgnoreCase) || sIni.EndsWith(".INI"))
+                if (sIni.EndsWith(".ini", StringComparison.OrdinalIgnoreCase))
                     File.Copy(sIni, Path.Combine(Pasta, Path.GetFileName(sIni)));
             File.Copy(Path.Combine(Raiz, "stubs", "out", "dllsat.dll"), Path.Combine(Pasta, "dllsat.dll"));
             Directory.SetCurrentDirectory(Pasta);

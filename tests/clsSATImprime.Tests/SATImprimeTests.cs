@@ -14,8 +14,7 @@ namespace clsSATImprime.Tests
 {
     /// <summary>
     /// The printing jobs through SATImprime, set up as 002's clsSATSHP.AcionarImpressora does, on the
-    /// CIDPrinter stand-in (PrintiD) and on a serial port that is a socat pty (PRIRIRO); then the
-    /// rules they rest on.
+    /// CIDPrinter stand-in (PrintiD) and on a serial port that is a socat pty (PRIRIRO).
     /// </summary>
     public class SATImprimeTests : IDisposable
     {
