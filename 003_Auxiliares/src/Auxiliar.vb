@@ -319,6 +319,8 @@ Public Class Auxiliar
 
         Catch ex As Exception
             DownLoadSetup = False
+        Finally
+            webClient.Dispose()
         End Try
     End Function
     Public Shared Async Function DownLoadArquivoAsync(ByVal oDown As WebClient, ByVal sSite As String, ByVal sSalva As String) As System.Threading.Tasks.Task(Of Boolean)
@@ -827,8 +829,12 @@ Public Class Auxiliar
             oDown.Method = System.Net.WebRequestMethods.Ftp.DownloadFile
             oDown.Credentials = New System.Net.NetworkCredential("<FTP_USER>", "<FTP_PASSWORD>")
 
-            ftpStream = DirectCast(oDown.GetResponse, System.Net.FtpWebResponse).GetResponseStream
-            sConteudo = New StreamReader(ftpStream, System.Text.Encoding.Default).ReadToEnd()
+            Using oResp As System.Net.FtpWebResponse = DirectCast(oDown.GetResponse, System.Net.FtpWebResponse)
+                ftpStream = oResp.GetResponseStream
+                Using oReader As New StreamReader(ftpStream, System.Text.Encoding.Default)
+                    sConteudo = oReader.ReadToEnd()
+                End Using
+            End Using
 
             If oData.CToD(sConteudo) > oData.CToD(sVersao) Then
                 VerificaVersao = True
@@ -1402,8 +1408,8 @@ Public Class Auxiliar
     Public Function ForceExt(ByVal arquivoString As String, _
                              ByVal newExtString As String) As String
 
-        If arquivoString.IndexOf(".") > -1 Then
-            arquivoString = arquivoString.Remove(arquivoString.IndexOf("."))
+        If arquivoString.LastIndexOf(".") > arquivoString.LastIndexOfAny(New Char() {"\"c, "/"c}) Then
+            arquivoString = arquivoString.Remove(arquivoString.LastIndexOf("."))
         End If
 
         arquivoString &= "."
@@ -1550,6 +1556,7 @@ Public Class Auxiliar
 
         Finally
             oEnvia.Dispose()
+            oMail.Dispose()
 
         End Try
     End Function
@@ -1572,12 +1579,13 @@ Public Class Auxiliar
 
     End Function
     Public Function GetFileSize(ByVal nameFileString As String) As Int64
-        Dim lSize As New System.IO.FileStream(nameFileString, _
+        Using lSize As New System.IO.FileStream(nameFileString, _
                                               System.IO.FileMode.Open, _
                                               System.IO.FileAccess.Read, _
                                               System.IO.FileShare.None)
 
-        GetFileSize = lSize.Length
+            GetFileSize = lSize.Length
+        End Using
 
     End Function
 
@@ -1709,6 +1717,7 @@ Public Class Auxiliar
         Dim numeral As String = ""
 
         If Numero(0) <> "0" Then numeral = uni3(Asc(Numero(0)) - Asc("0") - 1)
+        If Numero = "100" Then numeral = "cem"
 
         If Microsoft.VisualBasic.Mid(Numero, 2, 2) > 0 Then
             If numeral <> String.Empty Then
@@ -1860,11 +1869,15 @@ Public Class Auxiliar
                                 dtDados.Columns(iCont2).DataType = GetType(System.Int32) OrElse _
                                 dtDados.Columns(iCont2).DataType = GetType(System.Int64) Then
 
-                                sbJson.Append(drAtual(iCont2).ToString.Replace(",", "."))
+                                If drAtual(iCont2).ToString = String.Empty Then
+                                    sbJson.Append("null")
+                                Else
+                                    sbJson.Append(drAtual(iCont2).ToString.Replace(",", "."))
+                                End If
                             ElseIf dtDados.Columns(iCont2).DataType = GetType(Boolean) Then
                                 sbJson.Append(drAtual(iCont2).ToString.ToLower)
                             Else
-                                sbJson.Append(Chr(34) & drAtual(iCont2).ToString & Chr(34))
+                                sbJson.Append(Chr(34) & drAtual(iCont2).ToString.Replace("\", "\\").Replace(Chr(34), "\" & Chr(34)) & Chr(34))
                             End If
 
                             If iCont2 < dtDados.Columns.Count - 1 Then
@@ -1876,6 +1889,8 @@ Public Class Auxiliar
                     Next iCont2
 
                     drAtual = Nothing
+
+                    If sbJson(sbJson.Length - 1) = ","c Then sbJson.Length -= 1
 
                     sbJson.Append("}")
 
@@ -1939,11 +1954,15 @@ Public Class Auxiliar
                             drDados.Table.Columns(iCont1).DataType = GetType(System.Int32) OrElse _
                             drDados.Table.Columns(iCont1).DataType = GetType(System.Int64) Then
 
-                            sbJson &= drAtual(iCont1).ToString.Replace(",", ".")
+                            If drAtual(iCont1).ToString = String.Empty Then
+                                sbJson &= "null"
+                            Else
+                                sbJson &= drAtual(iCont1).ToString.Replace(",", ".")
+                            End If
                         ElseIf drDados.Table.Columns(iCont1).DataType = GetType(Boolean) Then
                             sbJson &= drAtual(iCont1).ToString.ToLower
                         Else
-                            sbJson &= ("""" & drAtual(iCont1).ToString & """")
+                            sbJson &= ("""" & drAtual(iCont1).ToString.Replace("\", "\\").Replace(Chr(34), "\" & Chr(34)) & """")
                         End If
 
                     End If
@@ -2512,14 +2531,16 @@ Public Class Auxiliar
 
                 oFileSt = New FileStream(sDestino, oMode)
                 oZip = New ZipArchive(oFileSt, oZipMode)
+                If oZipMode = ZipArchiveMode.Update Then
+                    oZipEntry = oZip.GetEntry(sNomeOrigem)
+                    If oZipEntry IsNot Nothing Then oZipEntry.Delete()
+                End If
                 oZipEntry = oZip.CreateEntry(sNomeOrigem)
 
                 osW = New StreamWriter(oZipEntry.Open)
                 osR = New StreamReader(sCaminho)
 
-                While osR.EndOfStream = False
-                    osW.WriteLine(osR.ReadLine)
-                End While
+                osR.BaseStream.CopyTo(osW.BaseStream)
 
                 osW.Close()
                 oZip.Dispose()
