@@ -7,9 +7,9 @@ Module DialogExt
     Async Function ShowDialogAsync(this As Form) As Task(Of DialogResult)
         Await Task _
             .Yield()                     ' prevents blocking
-        ' The form may be disposed before this deferred continuation runs; report OK instead.
+        ' The form may be disposed before this deferred continuation runs; report Cancel instead.
         If (this.IsDisposed) Then
-            Return System.Windows.Forms.DialogResult.OK
+            Return System.Windows.Forms.DialogResult.Cancel
         End If
         Return this.ShowDialog()
     End Function
