@@ -181,10 +181,11 @@ Public Class FormatVal
                 End If
             End If
             If Not e Is Nothing AndAlso e.KeyChar = "-" Then
-                ' Minus flips the sign through Convert.ToDecimal, which parses with the current
-                ' culture. An empty or zero value stays "0".
-                If Not ValorTextBox.Text.Trim = String.Empty AndAlso System.Convert.ToDecimal(ValorTextBox.Text) <> 0 Then
-                    ValorTextBox.Text = System.Convert.ToDecimal(ValorTextBox.Text) * -1
+                ' Minus flips the sign through Convert.ToDecimal, which parses with "," as the
+                ' decimal separator. An empty or zero value stays "0".
+                Dim oFormato As New System.Globalization.NumberFormatInfo() With {.NumberDecimalSeparator = ",", .NumberGroupSeparator = "."}
+                If Not ValorTextBox.Text.Trim = String.Empty AndAlso System.Convert.ToDecimal(ValorTextBox.Text, oFormato) <> 0 Then
+                    ValorTextBox.Text = (System.Convert.ToDecimal(ValorTextBox.Text, oFormato) * -1).ToString(oFormato)
                 Else
                     ValorTextBox.Text = "0"
                 End If
@@ -254,7 +255,9 @@ Public Class FormatVal
                         End If
                     Else
                         'vaor entre casas inteiras
-                        sparte1 = sparte1.Substring(0, pos - 1) & e.KeyChar & sparte1.Substring(pos, sparte1.Length - pos)
+                        sparte1 = sparte1.Substring(0, pos) & e.KeyChar & sparte1.Substring(pos, sparte1.Length - pos)
+                        ' Offset so the caret ends just after the inserted digit.
+                        pos = pos - sparte1.Length - 1
                     End If
 
                     ValorTextBox.Text = sparte1 & "," & sparte2
