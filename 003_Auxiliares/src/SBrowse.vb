@@ -195,7 +195,7 @@ Public Class SBrowse
                                 'Nome
                                 .Columns("dsc_produto").Visible = True
                                 .Columns("dsc_produto").HeaderText = "Nome do Produto"
-                                .Columns("dsc_produto").Width = 5066
+                                .Columns("dsc_produto").Width = 506
                             End With
                         ' An unknown type leaves the grid filled but returns False, so fncBrowse
                         ' reports -2.
@@ -212,6 +212,7 @@ Public Class SBrowse
         Catch ex As Exception
             'Tratamento de Erro
             fncIniciar = False
+            sMSGEx = ex.Message
         End Try
     End Function
 End Class
