@@ -112,7 +112,7 @@ Public Class SStrings
 
         Try
 
-            For Ct As Integer = 1 To Occurs(sString, sDelimiter)
+            For Ct As Integer = 1 To Occurs(sString, sDelimiter) + 1
                 ItemList = RetString(sString, sDelimiter, Ct).Trim
                 If sSubString = ItemList Then
                     bReturn = True
