@@ -569,7 +569,7 @@ Partial Public Class Script
 "					GETDATE())" & vbCrLf & _
 " END" & vbCrLf
 
-        sSql = " IF NOT EXISTS(SELECT COD_TIPO_FIDELIDADE FROM TB_TIPO_FIDELIDADE WHERE COD_TIPO_FIDELIDADE = 'E')" & vbCrLf & _
+        sSql += " IF NOT EXISTS(SELECT COD_TIPO_FIDELIDADE FROM TB_TIPO_FIDELIDADE WHERE COD_TIPO_FIDELIDADE = 'E')" & vbCrLf & _
 " BEGIN" & vbCrLf & _
 "		INSERT INTO TB_TIPO_FIDELIDADE(" & vbCrLf & _
 "					COD_TIPO_FIDELIDADE," & vbCrLf & _
@@ -581,7 +581,6 @@ Partial Public Class Script
 "					GETDATE())" & vbCrLf & _
 " END" & vbCrLf
 
-        ' The caller receives whatever sSql holds at this point.
         Return sSql
     End Function
     ''' <summary>
