@@ -242,7 +242,7 @@ Partial Public Class Script
             Script += "     WHERE " & vbNewLine
             Script += "     COD_TIPO_OCORRENCIA = 'I' " & vbNewLine
             Script += " END " & vbNewLine
-            Script += " IF ((SELECT COUNT(*) FROM TB_TIPO_OCORRENCIA WHERE COD_TIPO_OCORRENCIA = 'j')=0) " & vbNewLine
+            Script += " IF ((SELECT COUNT(*) FROM TB_TIPO_OCORRENCIA WHERE COD_TIPO_OCORRENCIA = 'J')=0) " & vbNewLine
             Script += " BEGIN " & vbNewLine
             Script += "		INSERT INTO TB_TIPO_OCORRENCIA( " & vbNewLine
             Script += "		COD_TIPO_OCORRENCIA,  " & vbNewLine
