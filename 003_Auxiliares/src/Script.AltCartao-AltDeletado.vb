@@ -10,9 +10,10 @@ Partial Public Class Script
 
         '*----------------------------------------------------------------------------I
         Dim _retorno As String =
-            " IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE PARENT_OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CARTOES')) " & vbCrLf &
+            " IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE TYPE = 'F' AND PARENT_OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CARTOES')) " & vbCrLf &
+            "    AND EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_BANCO' AND OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CARTOES')) " & vbCrLf &
             " BEGIN " & vbCrLf &
-            "	select @ESTRANGEIRO = 'ALTER TABLE TB_CARTOES DROP CONSTRAINT ' +  (SELECT TOP 1 NAME FROM SYS.OBJECTS WHERE PARENT_OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CARTOES')) " & vbCrLf &
+            "	select @ESTRANGEIRO = 'ALTER TABLE TB_CARTOES DROP CONSTRAINT ' +  (SELECT TOP 1 NAME FROM SYS.OBJECTS WHERE TYPE = 'F' AND PARENT_OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CARTOES')) " & vbCrLf &
             "	exec (@ESTRANGEIRO) " & vbCrLf &
             " END " & vbCrLf
         '*----------------------------------------------------------------------------F
