@@ -48,12 +48,12 @@ Partial Public Class Script
                   "                     DROP COLUMN COD_FABRICANTE " & vbCrLf & _
                   "        END " & vbCrLf & _
                   " END " & vbCrLf
-        ' The <= 20 test also matches a column that is already 20 wide, so this ALTER runs again
-        ' on every execution. No NULL or NOT NULL is given, so the column's nullability follows
+        ' The < 20 test skips a column that is already 20 wide, so reruns leave it alone.
+        ' No NULL or NOT NULL is given, so the column's nullability follows
         ' the session default.
         strSql += " IF EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_NOTA') AND " & vbCrLf & _
                   "    (SELECT MAX_LENGTH FROM SYS.COLUMNS WHERE NAME = 'DSC_INSCRICAO_TRANS' AND  " & vbCrLf & _
-                  " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NOTA') ) <= 20  " & vbCrLf & _
+                  " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NOTA') ) < 20  " & vbCrLf & _
                   " BEGIN " & vbCrLf & _
                   " 		ALTER TABLE TB_NOTA " & vbCrLf & _
                   " 			ALTER COLUMN DSC_INSCRICAO_TRANS VARCHAR(20) " & vbCrLf & _
