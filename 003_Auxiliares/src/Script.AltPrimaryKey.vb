@@ -279,7 +279,10 @@ Partial Public Class Script
                          "    EXISTS(SELECT * FROM INFORMATION_SCHEMA.CONSTRAINT_COLUMN_USAGE  " & vbNewLine & _
                          " 				   WHERE  " & vbNewLine & _
                          " 				   TABLE_NAME = 'TB_CODIGO_ALTERNATIVO' AND " & vbNewLine & _
-                         " 				   COLUMN_NAME = 'COD_ALTERNATIVO') " & vbNewLine & _
+                         " 				   COLUMN_NAME = 'COD_ALTERNATIVO') AND " & vbNewLine & _
+                         "    (SELECT COUNT(*) FROM INFORMATION_SCHEMA.CONSTRAINT_COLUMN_USAGE " & vbNewLine & _
+                         " 				   WHERE TABLE_NAME = 'TB_CODIGO_ALTERNATIVO' AND " & vbNewLine & _
+                         " 				   CONSTRAINT_NAME = 'TB_CODIGO_ALTERNATIVO_PK') <= 3 " & vbNewLine & _
                           " BEGIN	 " & vbNewLine & _
                           " 		ALTER TABLE TB_CODIGO_ALTERNATIVO " & vbNewLine & _
                           " 			DROP CONSTRAINT TB_CODIGO_ALTERNATIVO_PK " & vbNewLine & _
