@@ -224,8 +224,8 @@ Partial Public Class Script
  " 													 WHERE  " & vbCrLf & _
  " 													 NAME = 'TB_PRODUTO_BASICO')) " & vbCrLf & _
  " BEGIN " & vbCrLf & _
- " 	      UPDATE TB_PRODUTO_ESTOQUE SET " & vbCrLf & _
- " 	      FLAG_KIT = (SELECT FLAG_KIT FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO) " & vbCrLf & _
+ " 	      EXEC('UPDATE TB_PRODUTO_ESTOQUE SET " & vbCrLf & _
+ " 	      FLAG_KIT = (SELECT FLAG_KIT FROM TB_PRODUTO_BASICO WHERE COD_PRODUTO = TB_PRODUTO_ESTOQUE.COD_PRODUTO)') " & vbCrLf & _
  "  " & vbCrLf & _
  " 	  ALTER TABLE TB_PRODUTO_BASICO " & vbCrLf & _
  " 		DROP COLUMN FLAG_KIT " & vbCrLf & _
@@ -498,8 +498,8 @@ Partial Public Class Script
         AltUnidadeMedida &= " ELSE " & vbCrLf & _
                            " BEGIN " & vbCrLf
 
-        ' This branch drops the product foreign key and the primary key, then retypes the column,
-        ' but it does not re-add either key. The ALTER to INT NOT NULL fails if any row holds
+        ' This branch drops the product foreign key and the primary key, then retypes the column
+        ' and re-adds both keys. The ALTER to INT NOT NULL fails if any row holds
         ' NULL.
         AltUnidadeMedida &= " IF (SELECT SYSTEM_TYPE_ID FROM SYS.COLUMNS  " & vbCrLf & _
                             " 						  WHERE  " & vbCrLf & _
@@ -510,6 +510,8 @@ Partial Public Class Script
                             " 		BEGIN " & vbCrLf & _
                             " 				ALTER TABLE TB_PRODUTO_BASICO " & vbCrLf & _
                             " 					DROP CONSTRAINT TB_PRODUTO_BASICO_TB_UNIDADE_MEDIDA_FK " & vbCrLf & _
+                            "           ALTER TABLE TB_PRODUTO_BASICO " & vbCrLf & _
+                            "              ALTER COLUMN COD_UNIDADE_MEDIDA INT " & vbCrLf & _
                             " 		END " & vbCrLf & _
                             "  " & vbCrLf & _
                             " 		IF EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_UNIDADE_MEDIDA_PK') " & vbCrLf & _
@@ -520,6 +522,13 @@ Partial Public Class Script
                             "  " & vbCrLf & _
                             " 		ALTER TABLE TB_UNIDADE_MEDIDA " & vbCrLf & _
                             " 			ALTER COLUMN COD_UNIDADE_MEDIDA INT NOT NULL " & vbCrLf & _
+                            "  " & vbCrLf & _
+                            " 		ALTER TABLE TB_UNIDADE_MEDIDA " & vbCrLf & _
+                            " 			ADD CONSTRAINT TB_UNIDADE_MEDIDA_PK PRIMARY KEY(COD_UNIDADE_MEDIDA) " & vbCrLf & _
+                            "  " & vbCrLf & _
+                            " 		ALTER TABLE TB_PRODUTO_BASICO " & vbCrLf & _
+                            " 			ADD CONSTRAINT TB_PRODUTO_BASICO_TB_UNIDADE_MEDIDA_FK FOREIGN KEY (COD_UNIDADE_MEDIDA) " & vbCrLf & _
+                            " 			REFERENCES TB_UNIDADE_MEDIDA (COD_UNIDADE_MEDIDA) " & vbCrLf & _
                             " END " & vbCrLf
 
         AltUnidadeMedida &= " END " & vbCrLf
