@@ -52,7 +52,7 @@ Partial Public Class Script
                     vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ARQUIVO_MAGNETICO'))" & vbCrLf &
                     vbTab & vbTab & "BEGIN" & vbCrLf &
                     vbTab & vbTab & vbTab & "   ALTER TABLE TB_ARQUIVO_MAGNETICO" & vbCrLf &
-                    vbTab & vbTab & vbTab & vbTab & "  ADD STATUS_ARQUIVO_MAGNETICO VARCHAR(1) NOT NULL" & vbCrLf &
+                    vbTab & vbTab & vbTab & vbTab & "  ADD STATUS_ARQUIVO_MAGNETICO VARCHAR(1) NOT NULL DEFAULT ''" & vbCrLf &
                     vbTab & vbTab & "END" & vbCrLf &
                     vbTab & vbTab & "IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbCrLf &
                     vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " WHERE NAME = 'COD_LOJA' AND " & vbCrLf &
@@ -114,7 +114,7 @@ Partial Public Class Script
                      vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_ATRIBUTO_1') " & vbCrLf &
                      "        BEGIN " & vbCrLf &
                      vbTab & vbTab & vbTab & "ALTER TABLE TB_ATRIBUTO_1 " & vbCrLf &
-                     vbTab & vbTab & vbTab & vbTab & "ADD  COD_ATRIBUTO_1 VARCHAR(5) NOT NULL " & vbCrLf &
+                     vbTab & vbTab & vbTab & vbTab & "ADD  COD_ATRIBUTO_1 VARCHAR(5) NOT NULL DEFAULT '' " & vbCrLf &
                      " " & vbCrLf &
                      "        End " & vbCrLf &
                      vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -188,7 +188,7 @@ Partial Public Class Script
                      vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_ATRIBUTO_2') " & vbCrLf &
                      "        BEGIN " & vbCrLf &
                      vbTab & vbTab & vbTab & "ALTER TABLE TB_ATRIBUTO_2 " & vbCrLf &
-                     vbTab & vbTab & vbTab & vbTab & "ADD  COD_ATRIBUTO_2 VARCHAR(5) NOT NULL " & vbCrLf &
+                     vbTab & vbTab & vbTab & vbTab & "ADD  COD_ATRIBUTO_2 VARCHAR(5) NOT NULL DEFAULT '' " & vbCrLf &
                      " " & vbCrLf &
                      "        End " & vbCrLf &
                      vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
@@ -259,14 +259,14 @@ Partial Public Class Script
                 " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_BALANCA')) " & vbCrLf &
                 " " & vbTab & vbTab & "BEGIN " & vbCrLf &
                 " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_BALANCA " & vbCrLf &
-                " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_BALANCA VARCHAR(2) NOT NULL " & vbCrLf &
+                " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_BALANCA VARCHAR(2) NOT NULL DEFAULT '' " & vbCrLf &
                 " " & vbTab & vbTab & vbTab & vbTab & vbTab & "  " & vbCrLf &
                 " " & vbTab & vbTab & "END " & vbCrLf &
                 " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbCrLf &
                 " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_BALANCA')) " & vbCrLf &
                 " " & vbTab & vbTab & "BEGIN " & vbCrLf &
                 " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_BALANCA " & vbCrLf &
-                " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbCrLf &
                 " " & vbTab & vbTab & vbTab & vbTab & vbTab & "  " & vbCrLf &
                 " " & vbTab & vbTab & "END " & vbCrLf &
                 " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_BALANCA' AND  " & vbCrLf &
