@@ -10,22 +10,21 @@ Partial Public Class Script
     Public Shared Function BiRenvotra(ByVal sBanco As String, ByVal sUsuario As String, ByVal sSenha As String) As String
         Dim sbSql As New StringBuilder
 
-        sbSql.AppendLine(" DROP Consulta_de_Vendedores ")
-        sbSql.AppendLine(" DROP Consulta_de_Produtos")
-        sbSql.AppendLine(" DROP Consulta_Grupo_Produtos")
-        sbSql.AppendLine(" DROP Consulta_de_Clientes")
-        sbSql.AppendLine(" DROP Consulta_de_Fornecedores")
-        sbSql.AppendLine(" DROP Consulta_de_Tipo")
-        sbSql.AppendLine(" DROP Consulta_de_Fabricante")
-        sbSql.AppendLine(" DROP Consulta_de_Vendas")
-        sbSql.AppendLine(" DROP Consulta_de_Identificadores")
-        sbSql.AppendLine(" DROP Consulta_de_Informacoes")
-        sbSql.AppendLine(" DROP Consulta_de_Estoque")
-        sbSql.AppendLine(" DROP Consulta_de_Compras")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Vendedores', 'V') IS NOT NULL DROP VIEW Consulta_de_Vendedores ")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Produtos', 'V') IS NOT NULL DROP VIEW Consulta_de_Produtos")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_Grupo_Produtos', 'V') IS NOT NULL DROP VIEW Consulta_Grupo_Produtos")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Clientes', 'V') IS NOT NULL DROP VIEW Consulta_de_Clientes")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Fornecedores', 'V') IS NOT NULL DROP VIEW Consulta_de_Fornecedores")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Tipo', 'V') IS NOT NULL DROP VIEW Consulta_de_Tipo")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Fabricante', 'V') IS NOT NULL DROP VIEW Consulta_de_Fabricante")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Vendas', 'V') IS NOT NULL DROP VIEW Consulta_de_Vendas")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Identificadores', 'V') IS NOT NULL DROP VIEW Consulta_de_Identificadores")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Informacoes', 'V') IS NOT NULL DROP VIEW Consulta_de_Informacoes")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Estoque', 'V') IS NOT NULL DROP VIEW Consulta_de_Estoque")
+        sbSql.AppendLine(" IF OBJECT_ID('Consulta_de_Compras', 'V') IS NOT NULL DROP VIEW Consulta_de_Compras")
 
-        ' Each view is created only when no view of that name exists yet, so an existing view is
-        ' left untouched. Editing a definition below has no effect on databases that already have
-        ' the view.
+        ' Each existing view is dropped above, and each view is then created only when no view of
+        ' that name exists, so the definitions below replace any view already present.
         sbSql.AppendLine("--Consulta de Vendedores")
         sbSql.AppendLine("IF NOT EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Vendedores')")
         sbSql.AppendLine("BEGIN")
@@ -287,7 +286,7 @@ Partial Public Class Script
                                  vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + "CONVERT(DATE,CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,102)) AS DATA," + vbCrLf + _
                                  vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + "I.COD_VENDEDOR AS VENDEDORID," + vbCrLf + _
                                  vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + "COUNT(*) AS QTDEITEM," + vbCrLf + _
-                                 vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + "(SELECT COUNT(*) FROM TB_VENDAS V " + vbCrLf + _
+                                 vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + "(SELECT COUNT(DISTINCT V.NRO_VENDA) FROM TB_VENDAS V " + vbCrLf + _
                                  vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + " LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO IM (NOLOCK) ON " + vbCrLf + _
                                  vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + " IM.NRO_MOVIMENTACAO = V.NRO_VENDA AND" + vbCrLf + _
                                  vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + " IM.DTA_MOVIMENTACAO = V.DTA_HRA_VENDA AND" + vbCrLf + _
@@ -328,9 +327,9 @@ Partial Public Class Script
                                  vbTab + vbTab + vbTab + vbTab + vbTab + vbTab + "PE.COD_PRODUTO = PB.COD_PRODUTO'" + vbCrLf)
         sbSql.AppendLine("END")
 
-        ' The name is compared as a string literal, so it goes through SqlTexto. Only enabled SQL
-        ' logins are checked here.
-        sbSql.AppendLine("IF NOT EXISTS(SELECT NAME FROM SYS.sql_logins WHERE IS_DISABLED = 0 AND NAME = '" + SqlTexto(sUsuario) + "')")
+        ' The name is compared as a string literal, so it goes through SqlTexto. SQL logins are
+        ' checked here whether enabled or disabled.
+        sbSql.AppendLine("IF NOT EXISTS(SELECT NAME FROM SYS.sql_logins WHERE NAME = '" + SqlTexto(sUsuario) + "')")
         sbSql.AppendLine("BEGIN")
         ' The login name and default database are identifiers, so they go through SqlNome. The
         ' password is a literal, so it goes through SqlTexto. CHECK_POLICY = OFF means the
