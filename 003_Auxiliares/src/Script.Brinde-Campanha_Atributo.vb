@@ -39,7 +39,7 @@ Partial Public Class Script
                       " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_BRINDE')) " & vbCrLf &
                       " 		BEGIN " & vbCrLf &
                       " 				ALTER TABLE TB_BRINDE " & vbCrLf &
-                      " 					ADD COD_CLIENTE VARCHAR(7) NOT NULL " & vbCrLf &
+                      " 					ADD COD_CLIENTE VARCHAR(7) NOT NULL DEFAULT ('') " & vbCrLf &
                       " 		END " & vbCrLf
 
             Brinde += " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CONSUMIDOR' AND  " & vbCrLf &
@@ -102,21 +102,21 @@ Partial Public Class Script
                              " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_BRINDE_PREMIO')) " & vbCrLf &
                              " 		BEGIN " & vbCrLf &
                              " 				ALTER TABLE TB_BRINDE_PREMIO " & vbCrLf &
-                             " 					ADD IDE_BRINDE INT NOT NULL " & vbCrLf &
+                             " 					ADD IDE_BRINDE INT NOT NULL DEFAULT (0) " & vbCrLf &
                              " 		END " & vbCrLf
 
             Brinde_Premio += " 		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_BRINDE_PREMIO' AND " & vbCrLf &
                              " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_BRINDE_PREMIO')) " & vbCrLf &
                              " 		BEGIN " & vbCrLf &
                              " 				ALTER TABLE TB_BRINDE_PREMIO " & vbCrLf &
-                             " 					ADD DTA_BRINDE_PREMIO DATETIME NOT NULL " & vbCrLf &
+                             " 					ADD DTA_BRINDE_PREMIO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbCrLf &
                              " 		END " & vbCrLf
 
             Brinde_Premio += " 		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_BRINDE_PREMIO' AND " & vbCrLf &
                              " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_BRINDE_PREMIO')) " & vbCrLf &
                              " 		BEGIN " & vbCrLf &
                              " 				ALTER TABLE TB_BRINDE_PREMIO " & vbCrLf &
-                             " 					ADD COD_BRINDE_PREMIO VARCHAR(3) NOT NULL" & vbCrLf &
+                             " 					ADD COD_BRINDE_PREMIO VARCHAR(3) NOT NULL DEFAULT ('')" & vbCrLf &
                              " 		END " & vbCrLf
 
             Brinde_Premio += " 		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_OBSERVACAO' AND " & vbCrLf &
@@ -185,7 +185,7 @@ Partial Public Class Script
             "						  NAME = 'COD_LOJA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD  COD_LOJA VARCHAR(4) NOT NULL " & vbCrLf &
+            "				ADD  COD_LOJA VARCHAR(4) NOT NULL DEFAULT ('') " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -193,7 +193,7 @@ Partial Public Class Script
             "						  NAME = 'DTA_HRA_VENDA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD DTA_HRA_VENDA DATETIME NOT NULL  " & vbCrLf &
+            "				ADD DTA_HRA_VENDA DATETIME NOT NULL DEFAULT (GETDATE())  " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -201,7 +201,7 @@ Partial Public Class Script
             "						  NAME = 'DTA_HRA_MOVCAIXA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD  DTA_HRA_MOVCAIXA DATETIME NOT NULL " & vbCrLf &
+            "				ADD  DTA_HRA_MOVCAIXA DATETIME NOT NULL DEFAULT (GETDATE()) " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -217,7 +217,7 @@ Partial Public Class Script
             "						  NAME = 'COD_CAIXA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD COD_CAIXA VARCHAR(5) NOT NULL  " & vbCrLf &
+            "				ADD COD_CAIXA VARCHAR(5) NOT NULL DEFAULT ('')  " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -233,7 +233,7 @@ Partial Public Class Script
             "						  NAME = 'DSC_MOVCAIXA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD DSC_MOVCAIXA VARCHAR(20) NOT NULL  " & vbCrLf &
+            "				ADD DSC_MOVCAIXA VARCHAR(20) NOT NULL DEFAULT ('')  " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -241,7 +241,7 @@ Partial Public Class Script
             "						  NAME = 'TIPO_MOVCAIXA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD TIPO_MOVCAIXA CHAR(1) NOT NULL  " & vbCrLf &
+            "				ADD TIPO_MOVCAIXA CHAR(1) NOT NULL DEFAULT ('')  " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -249,7 +249,7 @@ Partial Public Class Script
             "						  NAME = 'VLR_MOVCAIXA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD VLR_MOVCAIXA DECIMAL(12, 3) NOT NULL  " & vbCrLf &
+            "				ADD VLR_MOVCAIXA DECIMAL(12, 3) NOT NULL DEFAULT (0)  " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -257,7 +257,7 @@ Partial Public Class Script
             "						  NAME = 'COD_MEIO_PAGAMENTO') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD  COD_MEIO_PAGAMENTO DECIMAL(2, 0) NOT NULL " & vbCrLf &
+            "				ADD  COD_MEIO_PAGAMENTO DECIMAL(2, 0) NOT NULL DEFAULT (0) " & vbCrLf &
             "        END " & vbCrLf &
             " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
             "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -289,7 +289,7 @@ Partial Public Class Script
             "						  NAME = 'FLG_SANGRIA') " & vbCrLf &
             "         BEGIN " & vbCrLf &
             "			ALTER TABLE TB_CAIXA " & vbCrLf &
-            "				ADD FLG_SANGRIA VARCHAR(2)  " & vbCrLf &
+            "				ADD FLG_SANGRIA VARCHAR(1)  " & vbCrLf &
             "        END " & vbCrLf &
             " END " & vbCrLf
 
@@ -335,7 +335,7 @@ Partial Public Class Script
                        "								   OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CAMPANHA')) " & vbCrLf &
                        "		BEGIN " & vbCrLf &
                        "				ALTER TABLE TB_CAMPANHA " & vbCrLf &
-                       "					ADD COD_CAMPANHA VARCHAR(3) NOT NULL " & vbCrLf &
+                       "					ADD COD_CAMPANHA VARCHAR(3) NOT NULL DEFAULT ('') " & vbCrLf &
                        "		END " & vbCrLf &
                        "		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                        "								   WHERE  " & vbCrLf &
@@ -343,7 +343,7 @@ Partial Public Class Script
                        "								   OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CAMPANHA')) " & vbCrLf &
                        "		BEGIN " & vbCrLf &
                        "				ALTER TABLE TB_CAMPANHA " & vbCrLf &
-                       "					ADD DSC_CAMPANHA VARCHAR(50) NOT NULL " & vbCrLf &
+                       "					ADD DSC_CAMPANHA VARCHAR(50) NOT NULL DEFAULT ('') " & vbCrLf &
                        "		END " & vbCrLf &
                        "		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                        "								   WHERE  " & vbCrLf &
@@ -411,7 +411,7 @@ Partial Public Class Script
                                 "								   OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CAMPANHA_ATRIBUTO')) " & vbCrLf &
                                 "		BEGIN " & vbCrLf &
                                 "				ALTER TABLE TB_CAMPANHA_ATRIBUTO " & vbCrLf &
-                                "					ADD COD_CAMPANHA VARCHAR(3) NOT NULL " & vbCrLf &
+                                "					ADD COD_CAMPANHA VARCHAR(3) NOT NULL DEFAULT ('') " & vbCrLf &
                                 "		END " & vbCrLf &
                                 "		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 "								   WHERE  " & vbCrLf &
@@ -419,7 +419,7 @@ Partial Public Class Script
                                 "								   OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CAMPANHA_ATRIBUTO')) " & vbCrLf &
                                 "		BEGIN " & vbCrLf &
                                 "				ALTER TABLE TB_CAMPANHA_ATRIBUTO " & vbCrLf &
-                                "					ADD COD_ATRIBUTO VARCHAR(5) NOT NULL " & vbCrLf &
+                                "					ADD COD_ATRIBUTO VARCHAR(5) NOT NULL DEFAULT ('') " & vbCrLf &
                                 "		END " & vbCrLf &
                                 "		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
                                 "								   WHERE  " & vbCrLf &
