@@ -60,7 +60,7 @@ Partial Public Class Script
 						                                                         AND NAME = 'FLAG_CAMPO') 
 	               BEGIN 
 		                                 ALTER TABLE TB_CAMPOS 
-			                                          ADD FLAG_CAMPO CHAR(1) NOT NULL DEFAULT('A') 
+			                                          ADD FLAG_CAMPO CHAR(3) NOT NULL DEFAULT('A') 
 	               END 
 	               IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS 
 						                                                         WHERE 
@@ -160,7 +160,7 @@ Partial Public Class Script
 
         ' The DEFAULT clauses seen in TB_CAMPOS are what let a NOT NULL column be added to a table
         ' that already has rows, since each existing row takes the default value. The NOT NULL
-        ' columns added here have none.
+        ' column added here has one.
         Cartao =
         " IF NOT EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_CARTAO_ORCAMENTO') 
  BEGIN 
@@ -177,7 +177,7 @@ Partial Public Class Script
  							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CARTAO_ORCAMENTO')) 
  		BEGIN 
  			ALTER TABLE TB_CARTAO_ORCAMENTO 
- 				ADD NRO_CARTAO VARCHAR(10) NOT NULL 
+ 				ADD NRO_CARTAO VARCHAR(10) NOT NULL DEFAULT('') 
  		END 
  		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_ORCAMENTO' AND 
  							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CARTAO_ORCAMENTO')) 
@@ -240,14 +240,14 @@ Partial Public Class Script
 								                        AND NAME = 'COD_CARTAO') 
                 BEGIN 
 	                              ALTER TABLE TB_CARTOES 
-		                                    ADD COD_CARTAO VARCHAR(4)  NOT NULL 
+		                                    ADD COD_CARTAO VARCHAR(10)  NOT NULL DEFAULT('') 
                 END 
 	               IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID =  
 						                     		(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_CARTOES') 
 								                                                                                       AND NAME = 'DSC_CARTAO') 
                 BEGIN 
 	                              ALTER TABLE TB_CARTOES 
-		                                    ADD DSC_CARTAO VARCHAR(50)  NOT NULL 
+		                                    ADD DSC_CARTAO VARCHAR(50)  NOT NULL DEFAULT('') 
                 END 
  END  
 "
@@ -298,14 +298,14 @@ BEGIN
 								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CENTRO_CUSTO'))
 		BEGIN
 		ALTER TABLE TB_CENTRO_CUSTO
-				  ADD COD_CENTRO_CUSTO VARCHAR(3) NOT NULL 
+				  ADD COD_CENTRO_CUSTO VARCHAR(3) NOT NULL DEFAULT('') 
 		END
 		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS 
 								 WHERE NAME = 'DSC_CENTRO_CUSTO' AND 
 								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CENTRO_CUSTO'))
 		BEGIN
 			   ALTER TABLE TB_CENTRO_CUSTO
-				  ADD DSC_CENTRO_CUSTO VARCHAR(50) NOT NULL 
+				  ADD DSC_CENTRO_CUSTO VARCHAR(50) NOT NULL DEFAULT('') 
 		END
 		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS 
 								 WHERE NAME = 'DTA_ULT_ALTERACAO' AND 
@@ -378,13 +378,13 @@ END
  					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CEP')) 
  		BEGIN 
  			 ALTER TABLE TB_CEP 
- 				ADD NRO_CEP VARCHAR(10) NOT NULL 
+ 				ADD NRO_CEP VARCHAR(10) NOT NULL DEFAULT('') 
  		END 
  		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_ENDERECO' AND  
  					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CEP')) 
  		BEGIN 
  			 ALTER TABLE TB_CEP 
- 				ADD DSC_ENDERECO VARCHAR(100) NOT NULL 
+ 				ADD DSC_ENDERECO VARCHAR(100) NOT NULL DEFAULT('') 
  		END 
  		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_MUNICIPIO' AND  
  					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CEP')) 
