@@ -6,7 +6,7 @@ Partial Public Class Script
 
 	''' <summary>
 	''' Returns script text only, and nothing here runs it. The primary key block comes after the
-	''' table and column blocks, so DSC_CLASSIFICACAO exists before the key on the description is
+	''' table and column blocks, so COD_CLASSIFICACAO exists before the key on the code is
 	''' added.
 	''' </summary>
 	Private Shared Function Classificacao() As String
@@ -32,7 +32,7 @@ Partial Public Class Script
 	 "						  NAME = 'COD_CLASSIFICACAO')" & vbNewLine & _
 	 "        BEGIN" & vbNewLine & _
 	 "			ALTER TABLE TB_CLASSIFICACAO" & vbNewLine & _
-	 "				ADD COD_CLASSIFICACAO VARCHAR(2) NOT NULL" & vbNewLine & vbNewLine & _
+	 "				ADD COD_CLASSIFICACAO VARCHAR(2) NOT NULL DEFAULT ('')" & vbNewLine & vbNewLine & _
 	 "        End" & vbNewLine & _
 	 "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine & _
 	 "						WHERE OBJECT_ID = " & vbNewLine & _
@@ -40,7 +40,7 @@ Partial Public Class Script
 	 "							  NAME = 'DSC_CLASSIFICACAO')" & vbNewLine & _
 	 "        BEGIN" & vbNewLine & _
 	 "			ALTER TABLE TB_CLASSIFICACAO" & vbNewLine & _
-	 "				ADD DSC_CLASSIFICACAO VARCHAR(20) NOT NULL" & vbNewLine & _
+	 "				ADD DSC_CLASSIFICACAO VARCHAR(20) NOT NULL DEFAULT ('')" & vbNewLine & _
 	 "        End" & vbNewLine & _
 	 "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS" & vbNewLine & _
 	 "						WHERE OBJECT_ID = " & vbNewLine & _
@@ -56,7 +56,7 @@ Partial Public Class Script
 			Script &= " IF NOT EXISTS (SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_CLASSIFICACAO_PK') " & vbNewLine & _
 	 " BEGIN " & vbNewLine & _
 	 "	ALTER TABLE TB_CLASSIFICACAO" & vbNewLine & _
-	 "				ADD CONSTRAINT TB_CLASSIFICACAO_PK PRIMARY KEY (DSC_CLASSIFICACAO)" & vbNewLine & _
+	 "				ADD CONSTRAINT TB_CLASSIFICACAO_PK PRIMARY KEY (COD_CLASSIFICACAO)" & vbNewLine & _
 	 " END " & vbNewLine
 
 		Catch ex As Exception
