@@ -88,7 +88,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_CLIENTE') " & vbNewLine &
                        "        BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD  COD_CLIENTE varchar(7) not null " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD  COD_CLIENTE varchar(7) not null DEFAULT ('') " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine &
                        vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -106,7 +106,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'RAZAO_SOCIAL') " & vbNewLine &
                        "        BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD RAZAO_SOCIAL varchar(50) not null  " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD RAZAO_SOCIAL varchar(50) not null DEFAULT ('')  " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine &
                        vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -124,7 +124,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'NOME_FANTASIA') " & vbNewLine &
                        "        BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD  NOME_FANTASIA varchar(50) not null " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD  NOME_FANTASIA varchar(50) not null DEFAULT ('') " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine
 
@@ -208,7 +208,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'DTA_INCLUSAO') " & vbNewLine &
                        "        BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD  DTA_INCLUSAO datetime not null " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD  DTA_INCLUSAO datetime not null DEFAULT (GETDATE()) " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine &
                        vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -264,7 +264,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_TIPO_CLIENTE') " & vbNewLine &
                        "        BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD  COD_TIPO_CLIENTE decimal(3,0) not null " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD  COD_TIPO_CLIENTE decimal(3,0) not null DEFAULT (0) " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine
 
@@ -275,7 +275,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'STATUS_CLIENTE') " & vbNewLine &
                        "        BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD STATUS_CLIENTE char(1) not null  " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD STATUS_CLIENTE char(1) not null DEFAULT ('')  " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine &
                        vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -461,7 +461,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'SENHA') " & vbNewLine &
                        "        BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD  SENHA varchar(32) not null " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD  SENHA varchar(32) not null DEFAULT ('') " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine &
                        vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -565,7 +565,7 @@ Partial Public Class Script
                        vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'FLAG_GERA_COD_DEPENDENTE') " & vbNewLine &
                        "         BEGIN " & vbNewLine &
                        vbTab & vbTab & vbTab & "ALTER TABLE TB_CLIENTE " & vbNewLine &
-                       vbTab & vbTab & vbTab & vbTab & "ADD FLAG_GERA_COD_DEPENDENTE char(1) not null " & vbNewLine &
+                       vbTab & vbTab & vbTab & vbTab & "ADD FLAG_GERA_COD_DEPENDENTE char(1) not null DEFAULT ('') " & vbNewLine &
                        " " & vbNewLine &
                        "        END " & vbNewLine &
                        vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
