@@ -46,7 +46,7 @@ Partial Public Class Script
                                  "								 AND NAME = 'COD_TIPO_CONCILIACAO') " & vbNewLine &
                                  "   BEGIN " & vbNewLine &
                                  "			ALTER TABLE TB_CONCILIACAO_CARTOES " & vbNewLine &
-                                 "				ADD COD_TIPO_CONCILIACAO INT NOT NULL " & vbNewLine &
+                                 "				ADD COD_TIPO_CONCILIACAO INT NOT NULL DEFAULT 0 " & vbNewLine &
                                  "   END " & vbNewLine &
                                  " " & vbNewLine &
                                  "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
@@ -54,21 +54,21 @@ Partial Public Class Script
                                  "								 AND NAME = 'DATA_ARQUIVO') " & vbNewLine &
                                  "   BEGIN " & vbNewLine &
                                  "			ALTER TABLE TB_CONCILIACAO_CARTOES " & vbNewLine &
-                                 "				ADD DATA_ARQUIVO DATETIME NOT NULL " & vbNewLine &
+                                 "				ADD DATA_ARQUIVO DATETIME NOT NULL DEFAULT GETDATE() " & vbNewLine &
                                  "   END " & vbNewLine &
                                  "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                  "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_CONCILIACAO_CARTOES') " & vbNewLine &
                                  "								 AND NAME = 'TIPO_REGISTRO') " & vbNewLine &
                                  "   BEGIN " & vbNewLine &
                                  "			ALTER TABLE TB_CONCILIACAO_CARTOES " & vbNewLine &
-                                 "				ADD TIPO_REGISTRO INT NOT NULL " & vbNewLine &
+                                 "				ADD TIPO_REGISTRO INT NOT NULL DEFAULT 0 " & vbNewLine &
                                  "   END " & vbNewLine &
                                  "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                  "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_CONCILIACAO_CARTOES') " & vbNewLine &
                                  "								 AND NAME = 'DSC_LINHA_CONCILIACAO') " & vbNewLine &
                                  "   BEGIN " & vbNewLine &
                                  "			ALTER TABLE TB_CONCILIACAO_CARTOES " & vbNewLine &
-                                 "				ADD DSC_LINHA_CONCILIACAO VARCHAR(500) NOT NULL " & vbNewLine &
+                                 "				ADD DSC_LINHA_CONCILIACAO VARCHAR(500) NOT NULL DEFAULT '' " & vbNewLine &
                                  "   END " & vbNewLine &
                                  "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                  "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_CONCILIACAO_CARTOES') " & vbNewLine &
@@ -212,25 +212,25 @@ Partial Public Class Script
                        " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONFIGURACAO'))  " & vbNewLine &
                        " 	BEGIN " & vbNewLine &
                        " 			ALTER TABLE TB_CONFIGURACAO  " & vbNewLine &
-                       " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                       " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbNewLine &
                        " 	END " & vbNewLine &
                        " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_SECAO' AND  " & vbNewLine &
                        " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONFIGURACAO'))  " & vbNewLine &
                        " 	BEGIN " & vbNewLine &
                        " 			ALTER TABLE TB_CONFIGURACAO  " & vbNewLine &
-                       " 				ADD DSC_SECAO VARCHAR(200) NOT NULL " & vbNewLine &
+                       " 				ADD DSC_SECAO VARCHAR(200) NOT NULL DEFAULT '' " & vbNewLine &
                        " 	END " & vbNewLine &
                        " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_CHAVE' AND  " & vbNewLine &
                        " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONFIGURACAO'))  " & vbNewLine &
                        " 	BEGIN " & vbNewLine &
                        " 			ALTER TABLE TB_CONFIGURACAO  " & vbNewLine &
-                       " 				ADD DSC_CHAVE VARCHAR(200) NOT NULL " & vbNewLine &
+                       " 				ADD DSC_CHAVE VARCHAR(200) NOT NULL DEFAULT '' " & vbNewLine &
                        " 	END " & vbNewLine &
                        " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_TIPO' AND  " & vbNewLine &
                        " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONFIGURACAO'))  " & vbNewLine &
                        " 	BEGIN " & vbNewLine &
                        " 			ALTER TABLE TB_CONFIGURACAO  " & vbNewLine &
-                       " 				ADD FLG_TIPO VARCHAR(2) NOT NULL " & vbNewLine &
+                       " 				ADD FLG_TIPO VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                        " 	END " & vbNewLine &
                        " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_VALOR' AND  " & vbNewLine &
                        " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONFIGURACAO'))  " & vbNewLine &
@@ -254,7 +254,7 @@ Partial Public Class Script
                        " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONFIGURACAO'))  " & vbNewLine &
                        " 	BEGIN " & vbNewLine &
                        " 			ALTER TABLE TB_CONFIGURACAO  " & vbNewLine &
-                       " 				ADD COD_TERMINAL VARCHAR(3) NOT NULL " & vbNewLine &
+                       " 				ADD COD_TERMINAL VARCHAR(3) NOT NULL DEFAULT '' " & vbNewLine &
                        " 	END " & vbNewLine &
                        " END " & vbNewLine
 
@@ -384,7 +384,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_CLIENTE') " & vbNewLine &
                       "        BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_CONTATO " & vbNewLine &
-                      "				ADD  COD_CLIENTE varchar(7) not null " & vbNewLine &
+                      "				ADD  COD_CLIENTE varchar(7) not null DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "        END " & vbNewLine &
                       "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -402,7 +402,7 @@ Partial Public Class Script
                       "						  NAME = 'NOME_CONTATO') " & vbNewLine &
                       "        BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_CONTATO " & vbNewLine &
-                      "				ADD  NOME_CONTATO varchar(50) not null " & vbNewLine &
+                      "				ADD  NOME_CONTATO varchar(50) not null DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "        END " & vbNewLine &
                       "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -411,7 +411,7 @@ Partial Public Class Script
                       "						  NAME = 'DSC_CONTATO') " & vbNewLine &
                       "        BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_CONTATO " & vbNewLine &
-                      "				ADD  DSC_CONTATO varchar(40) not null " & vbNewLine &
+                      "				ADD  DSC_CONTATO varchar(40) not null DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "        END " & vbNewLine &
                       "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -420,7 +420,7 @@ Partial Public Class Script
                       "						  NAME = 'NS_CONTATO') " & vbNewLine &
                       "        BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_CONTATO " & vbNewLine &
-                      "				ADD  NS_CONTATO decimal(2,0) not null " & vbNewLine &
+                      "				ADD  NS_CONTATO decimal(2,0) not null DEFAULT 0 " & vbNewLine &
                       " " & vbNewLine &
                       "        END " & vbNewLine &
                       "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
