@@ -91,13 +91,13 @@ Partial Public Class Script
               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_CAIXA')) " & vbNewLine & _
               " 		BEGIN " & vbNewLine & _
               " 			ALTER TABLE TB_DADOS_CAIXA " & vbNewLine & _
-              " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine & _
+              " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbNewLine & _
               " 		END " & vbNewLine & _
               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_USUARIO_SISTEMA' AND " & vbNewLine & _
               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_CAIXA')) " & vbNewLine & _
               " 		BEGIN " & vbNewLine & _
               " 			ALTER TABLE TB_DADOS_CAIXA " & vbNewLine & _
-              " 				ADD COD_USUARIO_SISTEMA VARCHAR(5) NOT NULL " & vbNewLine & _
+              " 				ADD COD_USUARIO_SISTEMA VARCHAR(5) NOT NULL DEFAULT '' " & vbNewLine & _
               " 		END " & vbNewLine & _
               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_TERMINAL' AND " & vbNewLine & _
               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_CAIXA')) " & vbNewLine & _
@@ -109,7 +109,7 @@ Partial Public Class Script
               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_CAIXA')) " & vbNewLine & _
               " 		BEGIN " & vbNewLine & _
               " 			ALTER TABLE TB_DADOS_CAIXA " & vbNewLine & _
-              " 				ADD DTA_ABERTURA DATETIME NOT NULL" & vbNewLine & _
+              " 				ADD DTA_ABERTURA DATETIME NOT NULL DEFAULT GETDATE()" & vbNewLine & _
               " 		END " & vbNewLine & _
               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_FECHAMENTO' AND " & vbNewLine & _
               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_CAIXA')) " & vbNewLine & _
