@@ -68,14 +68,14 @@ Partial Public Class Script
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
             " 		BEGIN  " & vbNewLine &
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
-            " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+            " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_PRODUTO' AND  " & vbNewLine &
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
             " 		BEGIN  " & vbNewLine &
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
-            " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine &
+            " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_MS' AND  " & vbNewLine &
@@ -89,35 +89,35 @@ Partial Public Class Script
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
             " 		BEGIN  " & vbNewLine &
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
-            " 				ADD NRO_MOVIMENTACAO VARCHAR(15) NOT NULL " & vbNewLine &
+            " 				ADD NRO_MOVIMENTACAO VARCHAR(15) NOT NULL DEFAULT ('') " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_MOVIMENTACAO' AND  " & vbNewLine &
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
             " 		BEGIN  " & vbNewLine &
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
-            " 				ADD FLG_MOVIMENTACAO VARCHAR(2) NOT NULL " & vbNewLine &
+            " 				ADD FLG_MOVIMENTACAO VARCHAR(2) NOT NULL DEFAULT ('') " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_MOVIMENTACAO' AND  " & vbNewLine &
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
             " 		BEGIN  " & vbNewLine &
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
-            " 				ADD DTA_MOVIMENTACAO DATETIME NOT NULL " & vbNewLine &
+            " 				ADD DTA_MOVIMENTACAO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'IDE_SEQFIS' AND  " & vbNewLine &
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
             " 		BEGIN  " & vbNewLine &
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
-            " 				ADD IDE_SEQFIS INT NOT NULL " & vbNewLine &
+            " 				ADD IDE_SEQFIS INT NOT NULL DEFAULT (0) " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_RECEITA' AND  " & vbNewLine &
             "  							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
             " 		BEGIN  " & vbNewLine &
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
-            " 				ADD DTA_RECEITA DATETIME NOT NULL " & vbNewLine &
+            " 				ADD DTA_RECEITA DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CID' AND  " & vbNewLine &
@@ -161,6 +161,13 @@ Partial Public Class Script
             " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
             " 				ADD DSC_PACIENTE VARCHAR(100) " & vbNewLine &
             " 		   END" & vbNewLine &
+            " 		END " & vbNewLine &
+            "  " & vbNewLine &
+            " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_NOTIFICACAO' AND  " & vbNewLine &
+            " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_CONTROLADO')) " & vbNewLine &
+            " 		BEGIN  " & vbNewLine &
+            " 			ALTER TABLE TB_ITENS_CONTROLADO " & vbNewLine &
+            " 				ADD DSC_NOTIFICACAO VARCHAR(50) " & vbNewLine &
             " 		END " & vbNewLine &
             "  " & vbNewLine &
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_DOCUMENTO' AND  " & vbNewLine &
