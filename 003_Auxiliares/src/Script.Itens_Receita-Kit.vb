@@ -59,31 +59,31 @@ Partial Public Class Script
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        " 				   ADD COD_LOJA VARCHAR(10) NOT NULL" & vbCrLf &
+        " 				   ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbCrLf &
         "     END" & vbCrLf &
         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_PRODUTO' AND OBJECT_ID =  " & vbCrLf &
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        "              ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+        "              ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbCrLf &
         "     END" & vbCrLf &
         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_ORCAMENTO' AND OBJECT_ID =  " & vbCrLf &
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        "              ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL   " & vbCrLf &
+        "              ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL DEFAULT ('')   " & vbCrLf &
         "     END" & vbCrLf &
         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ORCAMENTO' AND OBJECT_ID =  " & vbCrLf &
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        "              ADD DTA_ORCAMENTO DATETIME NOT NULL " & vbCrLf &
+        "              ADD DTA_ORCAMENTO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbCrLf &
         "     END" & vbCrLf &
         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'IDE_SEQFIS' AND OBJECT_ID =  " & vbCrLf &
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        "              ADD IDE_SEQFIS INT NOT NULL " & vbCrLf &
+        "              ADD IDE_SEQFIS INT NOT NULL DEFAULT (0) " & vbCrLf &
         "     END" & vbCrLf &
         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_CRM' AND OBJECT_ID =  " & vbCrLf &
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
@@ -101,13 +101,13 @@ Partial Public Class Script
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        "              ADD DTA_RECEITA DATETIME NOT NULL" & vbCrLf &
+        "              ADD DTA_RECEITA DATETIME NOT NULL DEFAULT (GETDATE())" & vbCrLf &
         "     END" & vbCrLf &
         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_COMPRADOR' AND OBJECT_ID =  " & vbCrLf &
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        "              ADD DSC_COMPRADOR VARCHAR(20) " & vbCrLf &
+        "              ADD DSC_COMPRADOR VARCHAR(100) " & vbCrLf &
         "     END" & vbCrLf &
         " 	  IF EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_ENDERECO_COMPRADOR' AND OBJECT_ID =  " & vbCrLf &
         " 						   (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
@@ -136,7 +136,7 @@ Partial Public Class Script
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
         "     BEGIN" & vbCrLf &
         "           ALTER TABLE TB_ITENS_RECEITA " & vbCrLf &
-        "              ADD DSC_PACIENTE VARCHAR(30) " & vbCrLf &
+        "              ADD DSC_PACIENTE VARCHAR(100) " & vbCrLf &
         "     END" & vbCrLf &
         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CID' AND OBJECT_ID =  " & vbCrLf &
         "                    (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_RECEITA')) " & vbCrLf &
@@ -399,7 +399,7 @@ Partial Public Class Script
                    "						  NAME = 'COD_KIT')" & vbCrLf &
                    "        BEGIN" & vbCrLf &
                    "			ALTER TABLE TB_KIT" & vbCrLf &
-                   "				ADD  COD_KIT VARCHAR(14) NOT NULL" & vbCrLf & vbCrLf &
+                   "				ADD  COD_KIT VARCHAR(14) NOT NULL DEFAULT ('')" & vbCrLf & vbCrLf &
                    "        End" & vbCrLf &
                    "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                    "					WHERE OBJECT_ID = " & vbCrLf &
@@ -407,7 +407,7 @@ Partial Public Class Script
                    "						  NAME = 'COD_PRODUTO')" & vbCrLf &
                    "        BEGIN" & vbCrLf &
                    "			ALTER TABLE TB_KIT" & vbCrLf &
-                   "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL" & vbCrLf & vbCrLf &
+                   "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('')" & vbCrLf & vbCrLf &
                    "        End" & vbCrLf &
                    "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                    "					WHERE OBJECT_ID = " & vbCrLf &
@@ -423,7 +423,7 @@ Partial Public Class Script
                    "						  NAME = 'COD_LOJA')" & vbCrLf &
                    "        BEGIN" & vbCrLf &
                    "			ALTER TABLE TB_KIT" & vbCrLf &
-                   "				ADD  COD_LOJA VARCHAR(4) NOT NULL" & vbCrLf & vbCrLf &
+                   "				ADD  COD_LOJA VARCHAR(4) NOT NULL DEFAULT ('')" & vbCrLf & vbCrLf &
                    "        End" & vbCrLf &
                    "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                    "					WHERE OBJECT_ID = " & vbCrLf &
