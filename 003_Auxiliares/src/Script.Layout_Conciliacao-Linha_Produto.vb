@@ -34,63 +34,63 @@ Partial Public Class Script
                                    "								 AND NAME = 'COD_TIPO_CONCILIACAO') " & vbNewLine &
                                    "     BEGIN " & vbNewLine &
                                    "  			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "  				ADD COD_TIPO_CONCILIACAO INT NOT NULL " & vbNewLine &
+                                   "  				ADD COD_TIPO_CONCILIACAO INT NOT NULL DEFAULT (0) " & vbNewLine &
                                    "     END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'EDI') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD EDI VARCHAR(100) NOT NULL " & vbNewLine &
+                                   "				ADD EDI VARCHAR(100) NOT NULL DEFAULT ('') " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'TIPO_REGISTRO') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD TIPO_REGISTRO INT NOT NULL " & vbNewLine &
+                                   "				ADD TIPO_REGISTRO INT NOT NULL DEFAULT (0) " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'ORDEM') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD ORDEM INT NOT NULL " & vbNewLine &
+                                   "				ADD ORDEM INT NOT NULL DEFAULT (0) " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'CAMPO') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD CAMPO VARCHAR(100) NOT NULL " & vbNewLine &
+                                   "				ADD CAMPO VARCHAR(100) NOT NULL DEFAULT ('') " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'TIPO') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD TIPO VARCHAR(10) NOT NULL " & vbNewLine &
+                                   "				ADD TIPO VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'POSICAO') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD POSICAO INT NOT NULL " & vbNewLine &
+                                   "				ADD POSICAO INT NOT NULL DEFAULT (0) " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'TAMANHO') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD TAMANHO INT NOT NULL " & vbNewLine &
+                                   "				ADD TAMANHO INT NOT NULL DEFAULT (0) " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
                                    "								 AND NAME = 'DECIMAIS') " & vbNewLine &
                                    "   BEGIN " & vbNewLine &
                                    "			ALTER TABLE TB_LAYOUT_CONCILIACAO " & vbNewLine &
-                                   "				ADD DECIMAIS INT NOT NULL " & vbNewLine &
+                                   "				ADD DECIMAIS INT NOT NULL DEFAULT (0) " & vbNewLine &
                                    "   END " & vbNewLine &
                                    "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                    "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_LAYOUT_CONCILIACAO') " & vbNewLine &
@@ -141,21 +141,21 @@ Partial Public Class Script
                       " 								   OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_LINHA_BLOQUEADA')) " & vbNewLine &
                       " 		BEGIN " & vbNewLine &
                       " 				ALTER TABLE TB_LINHA_BLOQUEADA " & vbNewLine &
-                      " 					ADD COD_CLIENTE VARCHAR(7) NOT NULL " & vbNewLine &
+                      " 					ADD COD_CLIENTE VARCHAR(7) NOT NULL DEFAULT ('') " & vbNewLine &
                       " 		END " & vbNewLine
 
             strSql &= " 		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LINHA_PRODUTO' AND  " & vbNewLine &
                       " 								   OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_LINHA_BLOQUEADA')) " & vbNewLine &
                       " 		BEGIN " & vbNewLine &
                       " 				ALTER TABLE TB_LINHA_BLOQUEADA " & vbNewLine &
-                      " 					ADD COD_LINHA_PRODUTO VARCHAR(2) NOT NULL " & vbNewLine &
+                      " 					ADD COD_LINHA_PRODUTO VARCHAR(2) NOT NULL DEFAULT ('') " & vbNewLine &
                       " 		END " & vbNewLine
 
             strSql &= " 		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbNewLine &
                       " 								   OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_LINHA_BLOQUEADA')) " & vbNewLine &
                       " 		BEGIN " & vbNewLine &
                       " 				ALTER TABLE TB_LINHA_BLOQUEADA " & vbNewLine &
-                      " 					ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                      " 					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                       " 		END " & vbNewLine
 
             strSql &= " 		IF NOT EXISTS (SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'STS_LINHA_BLOQUEADA' AND  " & vbNewLine &
@@ -236,7 +236,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_SELECAO')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PADRAO" & vbNewLine &
-                      "				ADD  COD_SELECAO  VARCHAR(5) NOT NULL" & vbNewLine & vbNewLine &
+                      "				ADD  COD_SELECAO  VARCHAR(5) NOT NULL DEFAULT ('')" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "					WHERE OBJECT_ID = " & vbNewLine &
@@ -244,7 +244,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_LINHA_PRODUTO')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PADRAO" & vbNewLine &
-                      "				ADD  COD_LINHA_PRODUTO VARCHAR(2) NOT NULL" & vbNewLine & vbNewLine &
+                      "				ADD  COD_LINHA_PRODUTO VARCHAR(2) NOT NULL DEFAULT ('')" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "					WHERE OBJECT_ID = " & vbNewLine &
@@ -252,7 +252,7 @@ Partial Public Class Script
                       "						  NAME = 'NRO_DIAS')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PADRAO" & vbNewLine &
-                      "				ADD  NRO_DIAS DECIMAL(18,3)" & vbNewLine & vbNewLine &
+                      "				ADD  NRO_DIAS DECIMAL(18,3) NOT NULL DEFAULT (0)" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "					WHERE OBJECT_ID = " & vbNewLine &
@@ -260,7 +260,7 @@ Partial Public Class Script
                       "						  NAME = 'CURVA_ABCQ')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PADRAO" & vbNewLine &
-                      "				ADD  CURVA_ABCQ CHAR(1)NOT NULL" & vbNewLine & vbNewLine &
+                      "				ADD  CURVA_ABCQ CHAR(1)NOT NULL DEFAULT ('')" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine
 
             ' Continues the ELSE block opened in the previous fragment. Nothing between the two
@@ -271,7 +271,7 @@ Partial Public Class Script
                       "						  NAME = 'QTA_ESTOQUE_DE')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PADRAO" & vbNewLine &
-                      "				ADD  QTA_ESTOQUE_DE DECIMAL(18,3)" & vbNewLine & vbNewLine &
+                      "				ADD  QTA_ESTOQUE_DE DECIMAL(18,3) NOT NULL DEFAULT (0)" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "					WHERE OBJECT_ID = " & vbNewLine &
@@ -279,7 +279,7 @@ Partial Public Class Script
                       "						  NAME = 'QTA_ESTOQUE_ATE')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PADRAO" & vbNewLine &
-                      "				ADD  QTA_ESTOQUE_ATE DECIMAL(18,3)" & vbNewLine & vbNewLine &
+                      "				ADD  QTA_ESTOQUE_ATE DECIMAL(18,3) NOT NULL DEFAULT (0)" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS" & vbNewLine &
                       "					WHERE OBJECT_ID = " & vbNewLine &
@@ -287,7 +287,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_LOJA')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PADRAO" & vbNewLine &
-                      "				ADD  COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine & vbNewLine &
+                      "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS" & vbNewLine &
                       "					WHERE OBJECT_ID = " & vbNewLine &
@@ -344,7 +344,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_CLIENTE') " & vbNewLine &
                       "        BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PROD_BLOQ " & vbNewLine &
-                      "				ADD  COD_CLIENTE varchar(7) not null " & vbNewLine &
+                      "				ADD  COD_CLIENTE varchar(7) not null DEFAULT ('') " & vbNewLine &
                       " " & vbNewLine &
                       "        END " & vbNewLine &
                       "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -353,7 +353,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_LINHA_PRODUTO') " & vbNewLine &
                       "        BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PROD_BLOQ " & vbNewLine &
-                      "				ADD  COD_LINHA_PRODUTO varchar(2) not null " & vbNewLine &
+                      "				ADD  COD_LINHA_PRODUTO varchar(2) not null DEFAULT ('') " & vbNewLine &
                       " " & vbNewLine &
                       "        END " & vbNewLine &
                       "END " & vbNewLine
@@ -405,7 +405,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_LINHA_PRODUTO')" & vbNewLine &
                       "        BEGIN" & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PRODUTO" & vbNewLine &
-                      "				ADD  COD_LINHA_PRODUTO VARCHAR(2) NOT NULL" & vbNewLine & vbNewLine &
+                      "				ADD  COD_LINHA_PRODUTO VARCHAR(2) NOT NULL DEFAULT ('')" & vbNewLine & vbNewLine &
                       "        End" & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "					WHERE OBJECT_ID =  " & vbNewLine &
@@ -413,7 +413,7 @@ Partial Public Class Script
                       "						  NAME = 'DSC_LINHA_PRODUTO') " & vbNewLine &
                       "        BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_LINHA_PRODUTO " & vbNewLine &
-                      "				ADD  DSC_LINHA_PRODUTO VARCHAR(40) NOT NULL " & vbNewLine &
+                      "				ADD  DSC_LINHA_PRODUTO VARCHAR(40) NOT NULL DEFAULT ('') " & vbNewLine &
                       " " & vbNewLine &
                       "        End " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
