@@ -49,7 +49,7 @@ Partial Public Class Script
                                                 "						  NAME = 'NRO_LOTE') " & vbNewLine &
                                             "         BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_LOTE " & vbNewLine &
-                                                "				ADD  NRO_LOTE VARCHAR(20) NOT NULL " & vbNewLine &
+                                                "				ADD  NRO_LOTE VARCHAR(20) NOT NULL DEFAULT '' " & vbNewLine &
                                             "   End " & vbNewLine
             _cmd &= "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                                                 "					WHERE OBJECT_ID =  " & vbNewLine &
@@ -57,7 +57,7 @@ Partial Public Class Script
                                                 "						  NAME = 'COD_PRODUTO') " & vbNewLine &
                                             "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_LOTE " & vbNewLine &
-                                                "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine &
+                                                "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT '' " & vbNewLine &
                                             " " & vbNewLine &
                                             "        End " & vbNewLine
             _cmd &= "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -66,7 +66,7 @@ Partial Public Class Script
                                                 "						  NAME = 'STATUS_LOTE') " & vbNewLine &
                                             "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_LOTE " & vbNewLine &
-                                                "				ADD  STATUS_LOTE CHAR(1) NOT NULL " & vbNewLine &
+                                                "				ADD  STATUS_LOTE CHAR(1) NOT NULL DEFAULT '' " & vbNewLine &
                                             " " & vbNewLine &
                                             "        End " & vbNewLine
             _cmd &= "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -75,7 +75,7 @@ Partial Public Class Script
                                                 "						  NAME = 'QTA_LOTE') " & vbNewLine &
                                             "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_LOTE " & vbNewLine &
-                                                "				ADD  QTA_LOTE DECIMAL(13,3) NOT NULL " & vbNewLine &
+                                                "				ADD  QTA_LOTE DECIMAL(13,3) NOT NULL DEFAULT 0 " & vbNewLine &
                                             " " & vbNewLine &
                                             "        End " & vbNewLine
             _cmd &= "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -84,7 +84,7 @@ Partial Public Class Script
                                                 "						  NAME = 'COD_LOJA') " & vbNewLine &
                                             "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_LOTE " & vbNewLine &
-                                                "				ADD  COD_LOJA VARCHAR(10)NOT NULL " & vbNewLine &
+                                                "				ADD  COD_LOJA VARCHAR(10)NOT NULL DEFAULT '' " & vbNewLine &
                                             " " & vbNewLine &
                                             "        End " & vbNewLine
             _cmd &= "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -93,7 +93,7 @@ Partial Public Class Script
                                                 "						  NAME = 'DTA_VENCIMENTO') " & vbNewLine &
                                             "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_LOTE " & vbNewLine &
-                                                "				ADD  DTA_VENCIMENTO DATETIME NOT NULL " & vbNewLine &
+                                                "				ADD  DTA_VENCIMENTO DATETIME NOT NULL DEFAULT GETDATE() " & vbNewLine &
                                             " " & vbNewLine &
                                             "        End " & vbNewLine
             _cmd &= "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -125,7 +125,7 @@ Partial Public Class Script
                                                 "						  NAME = 'NRO_MOVIMENTACAO') " & vbNewLine &
                                             "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_LOTE " & vbNewLine &
-                                                "				ADD  NRO_MOVIMENTACAO VARCHAR(15) NOT NULL " & vbNewLine &
+                                                "				ADD  NRO_MOVIMENTACAO VARCHAR(15) NOT NULL DEFAULT '' " & vbNewLine &
                                             " " & vbNewLine &
                                             "        End " & vbNewLine &
                                             " " & vbNewLine
@@ -200,7 +200,7 @@ Partial Public Class Script
                                                 "						  NAME = 'COD_MEIO_PAGTO') " & vbNewLine &
                                              "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_MEIOS_PAGTO " & vbNewLine &
-                                                "				ADD  COD_MEIO_PAGTO decimal(2,0) not null " & vbNewLine &
+                                                "				ADD  COD_MEIO_PAGTO decimal(2,0) not null DEFAULT 0 " & vbNewLine &
                                              " " & vbNewLine &
                                              "        END " & vbNewLine &
                                              "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -209,7 +209,7 @@ Partial Public Class Script
                                                 "						  NAME = 'DSC_MEIO_PAGTO') " & vbNewLine &
                                              "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_MEIOS_PAGTO " & vbNewLine &
-                                                "				ADD  DSC_MEIO_PAGTO varchar(20) not null " & vbNewLine &
+                                                "				ADD  DSC_MEIO_PAGTO varchar(20) not null DEFAULT '' " & vbNewLine &
                                              " " & vbNewLine &
                                              "        END " & vbNewLine &
                                              "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -218,7 +218,7 @@ Partial Public Class Script
                                                 "						  NAME = 'FLAG_FATURAVEL') " & vbNewLine &
                                              "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_MEIOS_PAGTO " & vbNewLine &
-                                                "				ADD  FLAG_FATURAVEL char(1) not null " & vbNewLine &
+                                                "				ADD  FLAG_FATURAVEL char(1) not null DEFAULT '' " & vbNewLine &
                                              " " & vbNewLine &
                                              "        END " & vbNewLine &
                                              "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -286,31 +286,31 @@ Partial Public Class Script
                               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_METAS')) " & vbNewLine &
                               " 		BEGIN " & vbNewLine &
                               " 				ALTER TABLE TB_METAS " & vbNewLine &
-                              " 					ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                              " 					ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbNewLine &
                               " 		END " & vbNewLine &
                               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_USUARIO_SISTEMA' AND " & vbNewLine &
                               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_METAS')) " & vbNewLine &
                               " 		BEGIN " & vbNewLine &
                               " 				ALTER TABLE TB_METAS " & vbNewLine &
-                              " 					ADD  COD_USUARIO_SISTEMA VARCHAR(5) NOT NULL " & vbNewLine &
+                              " 					ADD  COD_USUARIO_SISTEMA VARCHAR(5) NOT NULL DEFAULT '' " & vbNewLine &
                               " 		END " & vbNewLine &
                               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_RELACIONADO' AND " & vbNewLine &
                               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_METAS')) " & vbNewLine &
                               " 		BEGIN " & vbNewLine &
                               " 				ALTER TABLE TB_METAS " & vbNewLine &
-                              " 					ADD COD_RELACIONADO VARCHAR(15) NOT NULL " & vbNewLine &
+                              " 					ADD COD_RELACIONADO VARCHAR(15) NOT NULL DEFAULT '' " & vbNewLine &
                               " 		END " & vbNewLine &
                               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_TIPO_RELACIONADO' AND " & vbNewLine &
                               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_METAS')) " & vbNewLine &
                               " 		BEGIN " & vbNewLine &
                               " 				ALTER TABLE TB_METAS " & vbNewLine &
-                              " 					ADD FLG_TIPO_RELACIONADO VARCHAR(2) " & vbNewLine &
+                              " 					ADD FLG_TIPO_RELACIONADO VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                               " 		END " & vbNewLine &
                               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_MES' AND " & vbNewLine &
                               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_METAS')) " & vbNewLine &
                               " 		BEGIN " & vbNewLine &
                               " 				ALTER TABLE TB_METAS " & vbNewLine &
-                              " 					ADD  DTA_MES DATE NOT NULL " & vbNewLine &
+                              " 					ADD  DTA_MES DATE NOT NULL DEFAULT GETDATE() " & vbNewLine &
                               " 		END " & vbNewLine &
                               " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'VLR_META' AND " & vbNewLine &
                               " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_METAS')) " & vbNewLine &
@@ -437,7 +437,7 @@ Partial Public Class Script
                                                 "						  NAME = 'ID_MODULO') " & vbNewLine &
                                      "        BEGIN " & vbNewLine &
                                                 "			ALTER TABLE TB_MODULOS " & vbNewLine &
-                                                "				ADD ID_MODULO INT NOT NULL  " & vbNewLine &
+                                                "				ADD ID_MODULO INT NOT NULL DEFAULT 0  " & vbNewLine &
                                      "        END " & vbNewLine &
                       "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
                                                 "					WHERE OBJECT_ID =  " & vbNewLine &
@@ -489,7 +489,7 @@ Partial Public Class Script
                                     "						  NAME = 'ID_MODULO')  " & vbNewLine &
                                     "    BEGIN " & vbNewLine &
                                     "          ALTER TABLE TB_MODULOS_SHP " & vbNewLine &
-                                    "             ADD  ID_MODULO int NOT NULL" & vbNewLine &
+                                    "             ADD  ID_MODULO int NOT NULL DEFAULT 0" & vbNewLine &
                                     "    END " & vbNewLine &
                                     "	   IF NOT EXISTS (SELECT * FROM SYS.COLUMNS   " & vbNewLine &
                                     "					WHERE OBJECT_ID =   " & vbNewLine &
