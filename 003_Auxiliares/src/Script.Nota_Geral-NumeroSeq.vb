@@ -408,25 +408,25 @@ Partial Public Class Script
                         " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NUMERO_SEQ')) " & vbCrLf &
                         " " & vbTab & "    BEGIN " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_NUMERO_SEQ " & vbCrLf &
-                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD NRO_SEQUENCIAL VARCHAR(5) NOT NULL " & vbCrLf &
+                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD NRO_SEQUENCIAL VARCHAR(5) NOT NULL DEFAULT ('') " & vbCrLf &
                         " " & vbTab & "    END " & vbCrLf &
                         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_TIPO_SEQUENCIAL' AND OBJECT_ID =  " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NUMERO_SEQ')) " & vbCrLf &
                         " " & vbTab & "    BEGIN " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_NUMERO_SEQ " & vbCrLf &
-                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_TIPO_SEQUENCIAL VARCHAR(1) NOT NULL " & vbCrLf &
+                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_TIPO_SEQUENCIAL VARCHAR(1) NOT NULL DEFAULT ('') " & vbCrLf &
                         " " & vbTab & "    END " & vbCrLf &
                         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID =  " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NUMERO_SEQ')) " & vbCrLf &
                         " " & vbTab & "    BEGIN " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_NUMERO_SEQ " & vbCrLf &
-                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                         " " & vbTab & "    END " & vbCrLf &
                         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_TERMINAL' AND OBJECT_ID =  " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NUMERO_SEQ')) " & vbCrLf &
                         " " & vbTab & "    BEGIN " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_NUMERO_SEQ " & vbCrLf &
-                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_TERMINAL VARCHAR(2) NOT NULL " & vbCrLf &
+                        " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_TERMINAL VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                         " " & vbTab & "    END " & vbCrLf &
                         "     IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_SEQUENCIAL_BACKUP' AND OBJECT_ID =  " & vbCrLf &
                         " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NUMERO_SEQ')) " & vbCrLf &
@@ -471,7 +471,7 @@ Partial Public Class Script
                         " UPDATE TB_NUMERO_SEQ SET" & vbCrLf & _
                         "    COD_TIPO_SEQUENCIAL = 'V'" & vbCrLf & _
                         " WHERE" & vbCrLf & _
-                        "    CONVERT(INT,COD_TERMINAL) > 0 AND" & vbCrLf & _
+                        "    CASE WHEN COD_TERMINAL NOT LIKE '%[^0-9]%' THEN CONVERT(INT,COD_TERMINAL) ELSE 0 END > 0 AND" & vbCrLf & _
                         "    COD_TIPO_SEQUENCIAL = 'O' AND" & vbCrLf & _
                         "    ISNUMERIC(COD_TERMINAL) = 1" & vbCrLf & _
                         "END" & vbCrLf
