@@ -54,13 +54,13 @@ Partial Public Class Script
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAF')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_PAF " & vbCrLf &
-                                " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                                " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_TERMINAL' AND " & vbCrLf &
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAF')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_PAF " & vbCrLf &
-                                " 				ADD COD_TERMINAL VARCHAR(2) NOT NULL " & vbCrLf &
+                                " 				ADD COD_TERMINAL VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_SERIE' AND " & vbCrLf &
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAF')) " & vbCrLf &
@@ -258,31 +258,31 @@ Partial Public Class Script
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
                                     "	  BEGIN" & vbCrLf &
                                     "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
-                                    "				ADD NRO_PAGAMENTO VARCHAR(10) NOT NULL" & vbCrLf &
+                                    "				ADD NRO_PAGAMENTO VARCHAR(10) NOT NULL DEFAULT ('')" & vbCrLf &
                                     "	  END" & vbCrLf &
                                     "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbCrLf &
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
                                     "	  BEGIN" & vbCrLf &
                                     "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
-                                    "				ADD COD_LOJA VARCHAR(10) NOT NULL" & vbCrLf &
+                                    "				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbCrLf &
                                     "	  END" & vbCrLf &
                                     "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_HRA_MOVIMENTACAO' AND OBJECT_ID = " & vbCrLf &
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
                                     "	  BEGIN" & vbCrLf &
                                     "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
-                                    "				ADD DTA_HRA_MOVIMENTACAO DATETIME NOT NULL" & vbCrLf &
+                                    "				ADD DTA_HRA_MOVIMENTACAO DATETIME NOT NULL DEFAULT (GETDATE())" & vbCrLf &
                                     "	  END" & vbCrLf &
                                     "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'IDE_SEQFIS' AND OBJECT_ID = " & vbCrLf &
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
                                     "	  BEGIN" & vbCrLf &
                                     "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
-                                    "				ADD IDE_SEQFIS INT NOT NULL" & vbCrLf &
+                                    "				ADD IDE_SEQFIS INT NOT NULL DEFAULT (0)" & vbCrLf &
                                     "	  END" & vbCrLf &
                                     "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_MEIO_PAGAMENTO' AND OBJECT_ID = " & vbCrLf &
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
                                     "	  BEGIN" & vbCrLf &
                                     "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
-                                    "				ADD COD_MEIO_PAGAMENTO DECIMAL(2, 0) NOT NULL" & vbCrLf &
+                                    "				ADD COD_MEIO_PAGAMENTO DECIMAL(2, 0) NOT NULL DEFAULT (0)" & vbCrLf &
                                     "	  END" & vbCrLf &
                                     "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CLIENTE' AND OBJECT_ID = " & vbCrLf &
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
@@ -300,13 +300,19 @@ Partial Public Class Script
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
                                     "	  BEGIN" & vbCrLf &
                                     "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
-                                    "				ADD VLR_PAGAMENTO DECIMAL(13, 3) NOT NULL" & vbCrLf &
+                                    "				ADD VLR_PAGAMENTO DECIMAL(13, 3) NOT NULL DEFAULT (0)" & vbCrLf &
                                     "	  END" & vbCrLf &
                                     "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'QTD_PARCELAS' AND OBJECT_ID = " & vbCrLf &
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
                                     "	  BEGIN" & vbCrLf &
                                     "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
                                     "				ADD QTD_PARCELAS INT" & vbCrLf &
+                                    "	  END" & vbCrLf &
+                                    "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_USUARIO_SISTEMA' AND OBJECT_ID = " & vbCrLf &
+                                    "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
+                                    "	  BEGIN" & vbCrLf &
+                                    "			ALTER TABLE TB_PAGAMENTOS" & vbCrLf &
+                                    "				ADD COD_USUARIO_SISTEMA VARCHAR(5)" & vbCrLf &
                                     "	  END" & vbCrLf &
                                     "	  IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'STS_PAGAMENTO' AND OBJECT_ID = " & vbCrLf &
                                     "							(SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PAGAMENTOS'))" & vbCrLf &
