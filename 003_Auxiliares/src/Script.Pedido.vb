@@ -76,7 +76,7 @@ Partial Public Class Script
                     "						  NAME = 'COD_LOJA') " + vbCrLf + _
                     "		BEGIN   " + vbCrLf + _
                     "			ALTER TABLE  TB_PEDIDO " + vbCrLf + _
-                    "				ADD  COD_LOJA VARCHAR(10) NOT NULL " + vbCrLf + _
+                    "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT('')" + vbCrLf + _
                     " " + vbCrLf + _
                     "		END   " + vbCrLf + _
                     "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " + vbCrLf + _
