@@ -53,7 +53,7 @@ Partial Public Class Script
                        "						  NAME = 'COD_PRODUTO') " & vbCrLf &
                        "		BEGIN   " & vbCrLf &
                        "			ALTER TABLE  TB_PEDIDO_PRODUTO " & vbCrLf &
-                       "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+                       "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbCrLf &
                        " " & vbCrLf &
                        "		END   " & vbCrLf &
                        "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -80,7 +80,7 @@ Partial Public Class Script
                        "						  NAME = 'IDE_PEDIDO') " & vbCrLf &
                        "		BEGIN   " & vbCrLf &
                        "			ALTER TABLE  TB_PEDIDO_PRODUTO" & vbCrLf &
-                       "				ADD  IDE_PEDIDO NUMERIC(7,0) NOT NULL " & vbCrLf &
+                       "				ADD  IDE_PEDIDO NUMERIC(7,0) NOT NULL DEFAULT (0) " & vbCrLf &
                        " " & vbCrLf &
                        "		END   " & vbCrLf &
                        "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -170,7 +170,7 @@ Partial Public Class Script
                        "						  NAME = 'NRO_PEDIDO') " & vbCrLf &
                        "		BEGIN   " & vbCrLf &
                        "			ALTER TABLE  TB_PEDIDO_PRODUTO" & vbCrLf &
-                       "				ADD  NRO_PEDIDO VARCHAR(15) NOT NULL " & vbCrLf &
+                       "				ADD  NRO_PEDIDO VARCHAR(15) NOT NULL DEFAULT ('') " & vbCrLf &
                        " " & vbCrLf &
                        "		END   " & vbCrLf &
                        "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -179,7 +179,7 @@ Partial Public Class Script
                        "						  NAME = 'COD_LOJA') " & vbCrLf &
                        "		BEGIN   " & vbCrLf &
                        "			ALTER TABLE  TB_PEDIDO_PRODUTO" & vbCrLf &
-                       "				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                       "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                        " " & vbCrLf &
                        "		END   " & vbCrLf &
                        " " & vbCrLf &
@@ -252,7 +252,7 @@ Partial Public Class Script
                   "						  NAME = 'COD_PIS')" & vbCrLf &
                   "        BEGIN" & vbCrLf &
                   "			ALTER TABLE TB_PIS" & vbCrLf &
-                  "				ADD  COD_PIS VARCHAR(2) NOT NULL" & vbCrLf &
+                  "				ADD  COD_PIS VARCHAR(2) NOT NULL DEFAULT ('')" & vbCrLf &
                   vbCrLf &
                   "        End" & vbCrLf &
                   "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
@@ -467,7 +467,7 @@ Partial Public Class Script
                               " 														WHERE NAME = 'TB_PLANO_PAGAMENTO')) " & vbCrLf &
                               " 		 BEGIN " & vbCrLf &
                               " 				ALTER TABLE TB_PLANO_PAGAMENTO " & vbCrLf &
-                              " 					ADD COD_PLANO_PAGAMENTO VARCHAR(3) NOT NULL " & vbCrLf &
+                              " 					ADD COD_PLANO_PAGAMENTO VARCHAR(3) NOT NULL DEFAULT ('') " & vbCrLf &
                               " 		 END " & vbCrLf &
                               " 		 IF NOT EXISTS( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_MEIO_PAGAMENTO' AND  " & vbCrLf &
                               " 									OBJECT_ID = (SELECT OBJECT_ID  " & vbCrLf &
@@ -475,7 +475,7 @@ Partial Public Class Script
                               " 														WHERE NAME = 'TB_PLANO_PAGAMENTO')) " & vbCrLf &
                               " 		 BEGIN " & vbCrLf &
                               " 				ALTER TABLE TB_PLANO_PAGAMENTO " & vbCrLf &
-                              " 					ADD COD_MEIO_PAGAMENTO DECIMAL(2,0) NOT NULL " & vbCrLf &
+                              " 					ADD COD_MEIO_PAGAMENTO DECIMAL(2,0) NOT NULL DEFAULT (0) " & vbCrLf &
                               " 		 END " & vbCrLf &
                               " 		 IF NOT EXISTS( SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND  " & vbCrLf &
                               " 									OBJECT_ID = (SELECT OBJECT_ID  " & vbCrLf &
