@@ -64,7 +64,7 @@ Partial Public Class Script
                   "						  NAME = 'COD_LOJA') " & vbCrLf &
                   "		BEGIN   " & vbCrLf &
                   "			ALTER TABLE  TB_PRODUTO_FISCAL_REMOTO " & vbCrLf &
-                  "				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                  "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                   "  	END   " & vbCrLf &
                   " " & vbCrLf &
                   "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -73,7 +73,7 @@ Partial Public Class Script
                   "						  NAME = 'COD_PRODUTO') " & vbCrLf &
                   "		BEGIN   " & vbCrLf &
                   "			ALTER TABLE  TB_PRODUTO_FISCAL_REMOTO " & vbCrLf &
-                  "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+                  "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbCrLf &
                   "		END   " & vbCrLf &
                   " " & vbCrLf &
                   "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -82,7 +82,7 @@ Partial Public Class Script
                   "						  NAME = 'FLG_FISCAL') " & vbCrLf &
                   "		BEGIN   " & vbCrLf &
                   "			ALTER TABLE  TB_PRODUTO_FISCAL_REMOTO " & vbCrLf &
-                  "				ADD  FLG_FISCAL VARCHAR(2) NOT NULL " & vbCrLf &
+                  "				ADD  FLG_FISCAL VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                   " " & vbCrLf &
                   "		END   " & vbCrLf &
                   "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -91,7 +91,7 @@ Partial Public Class Script
                   "						  NAME = 'FLG_OPERACAO') " & vbCrLf &
                   "		BEGIN   " & vbCrLf &
                   "			ALTER TABLE  TB_PRODUTO_FISCAL_REMOTO " & vbCrLf &
-                  "				ADD  FLG_OPERACAO VARCHAR(2) NOT NULL " & vbCrLf &
+                  "				ADD  FLG_OPERACAO VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                   " " & vbCrLf &
                   "		END   " & vbCrLf &
                   "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -100,7 +100,7 @@ Partial Public Class Script
                   "						  NAME = 'FLG_STATUS_REMOTO') " & vbCrLf &
                   "		BEGIN   " & vbCrLf &
                   "			ALTER TABLE  TB_PRODUTO_FISCAL_REMOTO " & vbCrLf &
-                  "				ADD  FLG_STATUS_REMOTO  VARCHAR(2) NOT NULL  " & vbCrLf &
+                  "				ADD  FLG_STATUS_REMOTO  VARCHAR(2) NOT NULL DEFAULT ('')  " & vbCrLf &
                   " " & vbCrLf &
                   "		END   " & vbCrLf &
                   " " & vbCrLf &
@@ -184,7 +184,7 @@ Partial Public Class Script
                   "						  NAME = 'VLR_PER_IPI') " & vbCrLf &
                   "		BEGIN   " & vbCrLf &
                   "			ALTER TABLE  TB_PRODUTO_FISCAL_REMOTO " & vbCrLf &
-                  "				ADD  VLR_IPI  DECIMAL(11,2) " & vbCrLf &
+                  "				ADD  VLR_PER_IPI  DECIMAL(11,3) " & vbCrLf &
                   " " & vbCrLf &
                   "		END   " & vbCrLf &
                   "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -308,7 +308,7 @@ Partial Public Class Script
                           "						  NAME = 'COD_PRODUTO') " & vbCrLf &
                           "		BEGIN   " & vbCrLf &
                           "			ALTER TABLE  TB_PRODUTO_FORNECEDOR " & vbCrLf &
-                          "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+                          "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbCrLf &
                           " " & vbCrLf &
                           "		END   " & vbCrLf &
                           "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -317,7 +317,7 @@ Partial Public Class Script
                           "						  NAME = 'COD_FABRICANTE') " & vbCrLf &
                           "		BEGIN   " & vbCrLf &
                           "			ALTER TABLE  TB_PRODUTO_FORNECEDOR " & vbCrLf &
-                          "				ADD  COD_FABRICANTE VARCHAR(7) NOT NULL " & vbCrLf &
+                          "				ADD  COD_FABRICANTE VARCHAR(7) NOT NULL DEFAULT ('') " & vbCrLf &
                           " " & vbCrLf &
                           "		END   " & vbCrLf &
                           "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -326,7 +326,7 @@ Partial Public Class Script
                           "						  NAME = 'COD_LOJA') " & vbCrLf &
                           "		BEGIN   " & vbCrLf &
                           "			ALTER TABLE  TB_PRODUTO_FORNECEDOR " & vbCrLf &
-                          "				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                          "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                           " " & vbCrLf &
                           "		END   " & vbCrLf &
                           "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -335,7 +335,7 @@ Partial Public Class Script
                           "						  NAME = 'STATUS_PROFAB') " & vbCrLf &
                           "		BEGIN   " & vbCrLf &
                           "			ALTER TABLE  TB_PRODUTO_FORNECEDOR " & vbCrLf &
-                          "				ADD  STATUS_PROFAB CHAR(1) NOT NULL " & vbCrLf &
+                          "				ADD  STATUS_PROFAB CHAR(1) NOT NULL DEFAULT ('') " & vbCrLf &
                           " " & vbCrLf &
                           "		END   " & vbCrLf &
                           "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -407,7 +407,7 @@ Partial Public Class Script
                           "						  NAME = 'COD_PRODUTO') " & vbCrLf &
                           "		BEGIN   " & vbCrLf &
                           "			ALTER TABLE  TB_PRODUTO_RELACIONA" & vbCrLf &
-                          "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+                          "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbCrLf &
                           "" & vbCrLf &
                           "		END   " & vbCrLf &
                           "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
