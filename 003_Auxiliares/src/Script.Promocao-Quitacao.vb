@@ -44,7 +44,7 @@ Partial Public Class Script
                        "						  NAME = 'COD_PROMOCAO') " & vbNewLine &
                        "		BEGIN   " & vbNewLine &
                        "			ALTER TABLE  TB_PROMOCAO" & vbNewLine &
-                       "				ADD COD_PROMOCAO VARCHAR(7) NOT NULL " & vbNewLine &
+                       "				ADD COD_PROMOCAO VARCHAR(7) NOT NULL DEFAULT '' " & vbNewLine &
                        " " & vbNewLine &
                        "		END   " & vbNewLine &
                        "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -53,7 +53,7 @@ Partial Public Class Script
                        "						  NAME = 'DSC_PROMOCAO') " & vbNewLine &
                        "		BEGIN   " & vbNewLine &
                        "			ALTER TABLE  TB_PROMOCAO" & vbNewLine &
-                       "				ADD DSC_PROMOCAO VARCHAR(40) NOT NULL " & vbNewLine &
+                       "				ADD DSC_PROMOCAO VARCHAR(40) NOT NULL DEFAULT '' " & vbNewLine &
                        " " & vbNewLine &
                        "		END   " & vbNewLine &
                        "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -216,7 +216,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_LINHA_PRODUTO') " & vbNewLine &
                       "		BEGIN   " & vbNewLine &
                       "			ALTER TABLE  TB_PROMO_LINHA" & vbNewLine &
-                      "				ADD  COD_LINHA_PRODUTO VARCHAR(2) NOT NULL " & vbNewLine &
+                      "				ADD  COD_LINHA_PRODUTO VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "		END   " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -225,7 +225,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_PROMOCAO') " & vbNewLine &
                       "		BEGIN   " & vbNewLine &
                       "			ALTER TABLE  TB_PROMO_LINHA" & vbNewLine &
-                      "				ADD  COD_PROMOCAO VARCHAR(7) NOT NULL " & vbNewLine &
+                      "				ADD  COD_PROMOCAO VARCHAR(7) NOT NULL DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "		END   " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -300,7 +300,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_LOJA') " & vbNewLine &
                       "		BEGIN   " & vbNewLine &
                       "			ALTER TABLE  TB_PROMO_LOJA " & vbNewLine &
-                      "				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                      "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "		END   " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -309,7 +309,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_PROMOCAO') " & vbNewLine &
                       "		BEGIN   " & vbNewLine &
                       "			ALTER TABLE  TB_PROMO_LOJA " & vbNewLine &
-                      "				ADD  COD_PROMOCAO VARCHAR(7) NOT NULL " & vbNewLine &
+                      "				ADD  COD_PROMOCAO VARCHAR(7) NOT NULL DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "		END   " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -372,7 +372,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_PRODUTO') " & vbNewLine &
                       "		BEGIN   " & vbNewLine &
                       "			ALTER TABLE  TB_PROMO_PRODUTO" & vbNewLine &
-                      "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine &
+                      "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "		END   " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -381,7 +381,7 @@ Partial Public Class Script
                       "						  NAME = 'COD_PROMOCAO') " & vbNewLine &
                       "		BEGIN   " & vbNewLine &
                       "			ALTER TABLE  TB_PROMO_PRODUTO" & vbNewLine &
-                      "				ADD  COD_PROMOCAO VARCHAR(7) NOT NULL " & vbNewLine &
+                      "				ADD  COD_PROMOCAO VARCHAR(7) NOT NULL DEFAULT '' " & vbNewLine &
                       " " & vbNewLine &
                       "		END   " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -425,14 +425,14 @@ Partial Public Class Script
                       "			  OBJECT_ID = (SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_PROMO_PRODUTO')) " & vbNewLine &
                       "     BEGIN " & vbNewLine &
                       "	      ALTER TABLE TB_PROMO_PRODUTO " & vbNewLine &
-                      "		      ADD QTD_PAGUE INT NOT NULL" & vbNewLine &
+                      "		      ADD QTD_PAGUE INT NOT NULL DEFAULT 0" & vbNewLine &
                       "     END " & vbNewLine &
                       " " & vbNewLine &
                       " IF NOT EXISTS(SELECT NAME FROM sys.columns WHERE name = 'QTD_COMPRE' AND " & vbNewLine &
                       "			  OBJECT_ID = (SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_PROMO_PRODUTO')) " & vbNewLine &
                       "      BEGIN " & vbNewLine &
                       "	      ALTER TABLE TB_PROMO_PRODUTO " & vbNewLine &
-                      "		      ADD QTD_COMPRE INT NOT NULL " & vbNewLine &
+                      "		      ADD QTD_COMPRE INT NOT NULL DEFAULT 0 " & vbNewLine &
                       "     END " & vbNewLine &
                       " END " & vbNewLine
 
@@ -479,7 +479,7 @@ Partial Public Class Script
                       "									 NAME = 'COD_CLIENTE') " & vbNewLine &
                       "         BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_QUITACAO " & vbNewLine &
-                      "				ADD  COD_CLIENTE VARCHAR(7) NOT NULL " & vbNewLine &
+                      "				ADD  COD_CLIENTE VARCHAR(7) NOT NULL DEFAULT '' " & vbNewLine &
                       "         End " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "				   WHERE OBJECT_ID = " & vbNewLine &
@@ -488,7 +488,7 @@ Partial Public Class Script
                       "									 NAME = 'NRO_VENDA') " & vbNewLine &
                       "         BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_QUITACAO " & vbNewLine &
-                      "				ADD  NRO_VENDA VARCHAR(7) NOT NULL " & vbNewLine &
+                      "				ADD  NRO_VENDA VARCHAR(7) NOT NULL DEFAULT '' " & vbNewLine &
                       "         End " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "				   WHERE OBJECT_ID = " & vbNewLine &
@@ -497,7 +497,7 @@ Partial Public Class Script
                       "									 NAME = 'COD_LOJA') " & vbNewLine &
                       "         BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_QUITACAO " & vbNewLine &
-                      "				ADD  COD_LOJA VARCHAR(4) NOT NULL " & vbNewLine &
+                      "				ADD  COD_LOJA VARCHAR(4) NOT NULL DEFAULT '' " & vbNewLine &
                       "         End " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "				   WHERE OBJECT_ID = " & vbNewLine &
@@ -506,7 +506,7 @@ Partial Public Class Script
                       "									 NAME = 'DTA_HRA_VENDA') " & vbNewLine &
                       "         BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_QUITACAO " & vbNewLine &
-                      "				ADD  DTA_HRA_VENDA DATETIME NOT NULL " & vbNewLine &
+                      "				ADD  DTA_HRA_VENDA DATETIME NOT NULL DEFAULT GETDATE() " & vbNewLine &
                       "         End " & vbNewLine &
                       "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                       "				   WHERE OBJECT_ID = " & vbNewLine &
@@ -515,7 +515,7 @@ Partial Public Class Script
                       "									 NAME = 'NRO_TITULO') " & vbNewLine &
                       "         BEGIN " & vbNewLine &
                       "			ALTER TABLE TB_QUITACAO " & vbNewLine &
-                      "				ADD  NRO_TITULO DECIMAL(10,0) NOT NULL " & vbNewLine &
+                      "				ADD  NRO_TITULO DECIMAL(10,0) NOT NULL DEFAULT 0 " & vbNewLine &
                       "         End " & vbNewLine &
                       "End " & vbNewLine
 
