@@ -386,19 +386,19 @@ Partial Public Class Script
             " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TERMINAL')) " & vbCrLf &
             " " & vbTab & vbTab & "BEGIN " & vbCrLf &
             " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_TERMINAL " & vbCrLf &
-            " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_TERMINAL VARCHAR(2) NOT NULL " & vbCrLf &
+            " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_TERMINAL VARCHAR(2) NOT NULL DEFAULT '' " & vbCrLf &
             " " & vbTab & vbTab & "END " & vbCrLf &
             " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbCrLf &
             " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TERMINAL')) " & vbCrLf &
             " " & vbTab & vbTab & "BEGIN " & vbCrLf &
             " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_TERMINAL " & vbCrLf &
-            " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+            " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbCrLf &
             " " & vbTab & vbTab & "END " & vbCrLf &
             " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_TERMINAL' AND  " & vbCrLf &
             " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TERMINAL')) " & vbCrLf &
             " " & vbTab & vbTab & "BEGIN " & vbCrLf &
             " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_TERMINAL " & vbCrLf &
-            " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD DSC_TERMINAL VARCHAR(50) NOT NULL " & vbCrLf &
+            " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD DSC_TERMINAL VARCHAR(50) NOT NULL DEFAULT '' " & vbCrLf &
             " " & vbTab & vbTab & "END " & vbCrLf &
             " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_TIPO_TERMINAL' AND  " & vbCrLf &
             " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TERMINAL')) " & vbCrLf &
@@ -523,6 +523,12 @@ Partial Public Class Script
             " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_TERMINAL " & vbCrLf &
             " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD NRO_MODELO VARCHAR(5) " & vbCrLf &
             " " & vbTab & vbTab & "END " & vbCrLf &
+            " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_TIPO' AND  " & vbCrLf &
+            " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TERMINAL')) " & vbCrLf &
+            " " & vbTab & vbTab & "BEGIN " & vbCrLf &
+            " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_TERMINAL " & vbCrLf &
+            " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD FLG_TIPO VARCHAR(2) " & vbCrLf &
+            " " & vbTab & vbTab & "END " & vbCrLf &
             " END " & vbCrLf
         ' The key is composite, so a terminal code is unique only within one store. Store 'A' and
         ' store 'B' can each have terminal '01', but one store cannot have two rows for '01'. As
@@ -563,7 +569,7 @@ Partial Public Class Script
                 vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_TIPO_CLIENTE') " & vbCrLf &
                 "        BEGIN " & vbCrLf &
                 vbTab & vbTab & vbTab & "ALTER TABLE TB_TIPO_CLIENTE " & vbCrLf &
-                vbTab & vbTab & vbTab & vbTab & "ADD  COD_TIPO_CLIENTE decimal(3,0) not null " & vbCrLf &
+                vbTab & vbTab & vbTab & vbTab & "ADD  COD_TIPO_CLIENTE decimal(3,0) not null DEFAULT 0 " & vbCrLf &
                 " " & vbCrLf &
                 "        END " & vbCrLf &
                 vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -572,7 +578,7 @@ Partial Public Class Script
                 vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'DSC_TIPO_CLIENTE') " & vbCrLf &
                 "        BEGIN " & vbCrLf &
                 vbTab & vbTab & vbTab & "ALTER TABLE TB_TIPO_CLIENTE " & vbCrLf &
-                vbTab & vbTab & vbTab & vbTab & "ADD  DSC_TIPO_CLIENTE varchar(40) not null " & vbCrLf &
+                vbTab & vbTab & vbTab & vbTab & "ADD  DSC_TIPO_CLIENTE varchar(40) not null DEFAULT '' " & vbCrLf &
                 " " & vbCrLf &
                 "        END " & vbCrLf &
                 vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
