@@ -65,19 +65,19 @@ Partial Public Class Script
                    "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                    "	    BEGIN" & vbNewLine &
                    "				ALTER TABLE TB_VENDAS" & vbNewLine &
-                   "					ADD NRO_VENDA VARCHAR(7) NOT NULL" & vbNewLine &
+                   "					ADD NRO_VENDA VARCHAR(7) NOT NULL DEFAULT ''" & vbNewLine &
                    "	    END" & vbNewLine &
                    "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_HRA_VENDA' AND OBJECT_ID = " & vbNewLine &
                    "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                    "	    BEGIN" & vbNewLine &
                    "				ALTER TABLE TB_VENDAS" & vbNewLine &
-                   "					ADD DTA_HRA_VENDA DATETIME NOT NULL" & vbNewLine &
+                   "					ADD DTA_HRA_VENDA DATETIME NOT NULL DEFAULT(GETDATE())" & vbNewLine &
                    "	    END" & vbNewLine &
                    "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbNewLine &
                    "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                    "	    BEGIN" & vbNewLine &
                    "				ALTER TABLE TB_VENDAS" & vbNewLine &
-                   "					ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine &
+                   "					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ''" & vbNewLine &
                    "	    END" & vbNewLine &
                    "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CAIXA' AND OBJECT_ID = " & vbNewLine &
                    "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
@@ -89,7 +89,7 @@ Partial Public Class Script
                    "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
                    "	    BEGIN" & vbNewLine &
                    "				ALTER TABLE TB_VENDAS" & vbNewLine &
-                   "					ADD STS_VENDA VARCHAR(1) NOT NULL" & vbNewLine &
+                   "					ADD STS_VENDA VARCHAR(1) NOT NULL DEFAULT ''" & vbNewLine &
                    "	    END" & vbNewLine &
                    "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_COMISSAO' AND OBJECT_ID = " & vbNewLine &
                    "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_VENDAS'))" & vbNewLine &
