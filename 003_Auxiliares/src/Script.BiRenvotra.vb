@@ -13,21 +13,22 @@ Partial Public Class Script
         ' these views gone and build them from the current definitions. Inside every N'...'
         ' literal that follows, a doubled quote is one quote in the view: ''0'' becomes '0' and
         ' '''' becomes the empty string ''.
-        Retorno = " DROP VIEW Consulta_de_Vendedores " & vbCrLf &
-                  " DROP VIEW Consulta_de_Produtos " & vbCrLf &
-                  " DROP VIEW Consulta_Grupo_Produtos " & vbCrLf &
-                  " DROP VIEW Consulta_de_Clientes " & vbCrLf &
-                  " DROP VIEW Consulta_de_Fornecedores " & vbCrLf &
-                  " DROP VIEW Consulta_de_Tipo " & vbCrLf &
-                  " DROP VIEW Consulta_de_Vendas " & vbCrLf &
-                  " DROP VIEW Consulta_de_Informacoes " & vbCrLf &
-                  " DROP VIEW Consulta_de_Identificadores " & vbCrLf &
-                  " DROP VIEW Consulta_de_Estoque " & vbCrLf &
-                  " DROP VIEW Consulta_de_Compras " & vbCrLf
+        Retorno = " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Vendedores') DROP VIEW Consulta_de_Vendedores " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Produtos') DROP VIEW Consulta_de_Produtos " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_Grupo_Produtos') DROP VIEW Consulta_Grupo_Produtos " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Clientes') DROP VIEW Consulta_de_Clientes " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Fornecedores') DROP VIEW Consulta_de_Fornecedores " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Tipo') DROP VIEW Consulta_de_Tipo " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Fabricante') DROP VIEW Consulta_de_Fabricante " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Vendas') DROP VIEW Consulta_de_Vendas " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Informacoes') DROP VIEW Consulta_de_Informacoes " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Identificadores') DROP VIEW Consulta_de_Identificadores " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Estoque') DROP VIEW Consulta_de_Estoque " & vbCrLf &
+                  " IF EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Compras') DROP VIEW Consulta_de_Compras " & vbCrLf
 
         ' CEP is a constant '0' for every seller. ATIVO is '1' only when ST_REG is 'A', and a NULL
         ' ST_REG counts as inactive.
-        Retorno = Retorno & " - -Consulta de Vendedores" & vbCrLf &
+        Retorno = Retorno & " --Consulta de Vendedores" & vbCrLf &
                      "IF Not EXISTS (SELECT NAME FROM SYS.VIEWS WHERE NAME = 'Consulta_de_Vendedores')" & vbCrLf &
                      "BEGIN" & vbCrLf & vbCrLf &
                      vbTab & "EXEC sp_executesql N'CREATE VIEW Consulta_de_Vendedores AS" & vbCrLf &
@@ -300,7 +301,7 @@ Partial Public Class Script
                                              "						CONVERT(DATE,CONVERT(VARCHAR,I.DTA_MOVIMENTACAO,102)) AS DATA," & vbCrLf &
                                              "						I.COD_VENDEDOR AS VENDEDORID," & vbCrLf &
                                              "						COUNT(*) AS QTDEITEM," & vbCrLf &
-                                             "						(SELECT COUNT(*) FROM TB_VENDAS V " & vbCrLf &
+                                             "						(SELECT COUNT(DISTINCT V.NRO_VENDA) FROM TB_VENDAS V " & vbCrLf &
                                              "										 LEFT OUTER JOIN TB_ITENS_MOVIMENTACAO IM (NOLOCK) ON " & vbCrLf &
                                              "										 IM.NRO_MOVIMENTACAO = V.NRO_VENDA AND" & vbCrLf &
                                              "										 IM.DTA_MOVIMENTACAO = V.DTA_HRA_VENDA AND" & vbCrLf &
