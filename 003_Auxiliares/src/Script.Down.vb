@@ -74,7 +74,7 @@ Partial Public Class Script
             & " 											 WHERE NAME = 'TB_DOWN')) " & vbNewLine _
             & " 		BEGIN " & vbNewLine _
             & " 				ALTER TABLE TB_DOWN " & vbNewLine _
-            & " 					ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine _
+            & " 					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT('') " & vbNewLine _
             & " 		END " & vbNewLine _
             & " 		 " & vbNewLine _
             & " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine _
