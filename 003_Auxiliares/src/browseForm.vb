@@ -93,7 +93,9 @@ Public Class browseForm
             Me.dtAux = objData
 
             Me.Text = titleString
+            Dim oFonteAnterior As Font = Me.DataGrid.Font
             Me.DataGrid.Font = gridFont
+            If oFonteAnterior IsNot Me.Font Then oFonteAnterior.Dispose()
             ' Clears columns left from a previous call so they are rebuilt from the new data
             ' source.
             Me.DataGrid.Columns.Clear()
@@ -104,6 +106,8 @@ Public Class browseForm
             ' The key search after the dialog closes still reads the original values.
             Me.DataGrid.DataSource = objData.Copy
             Me.tpChar = tipoChar
+            Me.iCurrenRow = -1
+            Me.CodBrown = String.Empty
 
             ' Only these types get status codes "A", "B" and "E" shown as words. Any other code is
             ' left unchanged.
