@@ -37,6 +37,7 @@ Public Class clsMensagem
     ''' Returns before the dialog's modal loop starts.
     ''' </summary>
     Public Sub Mensagem(ByVal sTexto As String, Optional ByVal iTimerPiscante As Integer = 500, Optional ByVal wTela As Form = Nothing)
+        ReleaseWindow()
         oMensagem = Nothing
         oMensagemTask = Nothing
         oLabel = Nothing
@@ -131,6 +132,7 @@ Public Class clsMensagem
     End Sub
     Public Async Sub ReleaseWindow()
         If oMensagem IsNot Nothing Then
+            Dim oForm As Form = oMensagem
             ' Must be set before Close, or onFormClosing cancels the close.
             bClose = True
             oTimerPisca.Enabled = False
@@ -138,7 +140,7 @@ Public Class clsMensagem
             ' Waits for ShowDialog to return before dropping the form reference. As an Async Sub,
             ' callers cannot await this.
             Await oMensagemTask
-            oMensagem = Nothing
+            If oMensagem Is oForm Then oMensagem = Nothing
         End If
     End Sub
 End Class
