@@ -34,7 +34,7 @@ Partial Public Class Script
                "						  NAME = 'COD_APRESENTACAO') " & vbNewLine & _
                "        BEGIN " & vbNewLine & _
                "			ALTER TABLE TB_APRESENTACAO " & vbNewLine & _
-               "				ADD  COD_APRESENTACAO VARCHAR(3) NOT NULL " & vbNewLine & _
+               "				ADD  COD_APRESENTACAO VARCHAR(3) NOT NULL DEFAULT ('') " & vbNewLine & _
                " " & vbNewLine & _
                "        END " & vbNewLine & _
                "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine & _
@@ -52,7 +52,7 @@ Partial Public Class Script
                "						  NAME = 'COD_GRUPO_PRODUTO') " & vbNewLine & _
                "        BEGIN " & vbNewLine & _
                "			ALTER TABLE TB_APRESENTACAO " & vbNewLine & _
-               "				ADD  COD_GRUPO_PRODUTO NVARCHAR(2) NOT NULL " & vbNewLine & _
+               "				ADD  COD_GRUPO_PRODUTO NVARCHAR(2) NOT NULL DEFAULT ('') " & vbNewLine & _
                " " & vbNewLine & _
                "        END " & vbNewLine & _
                "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine & _
@@ -118,7 +118,7 @@ Partial Public Class Script
                "						  AND NAME = 'COD_FABRICANTE') " & vbNewLine & _
                "	BEGIN " & vbNewLine & _
                "		 ALTER TABLE TB_ARQUIVO_EMAIL " & vbNewLine & _
-               "			ADD COD_FABRICANTE VARCHAR(7) NOT NULL " & vbNewLine & _
+               "			ADD COD_FABRICANTE VARCHAR(7) NOT NULL DEFAULT ('') " & vbNewLine & _
                "	END " & vbNewLine & _
                "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine & _
                "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES " & vbNewLine & _
@@ -220,7 +220,7 @@ Partial Public Class Script
                "						  AND NAME = 'COD_FABRICANTE') " & vbNewLine & _
                "	BEGIN " & vbNewLine & _
                "		 ALTER TABLE TB_ARQUIVO_FTP " & vbNewLine & _
-               "			ADD COD_FABRICANTE VARCHAR(7) NOT NULL " & vbNewLine & _
+               "			ADD COD_FABRICANTE VARCHAR(7) NOT NULL DEFAULT ('') " & vbNewLine & _
                "	END " & vbNewLine & _
                "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine & _
@@ -356,7 +356,7 @@ Partial Public Class Script
                "						  AND NAME = 'COD_ARQUIVO_FTP') " & vbNewLine & _
                "	BEGIN " & vbNewLine & _
                "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine & _
-               "			ADD COD_ARQUIVO_FTP NUMERIC(11,0) NOT NULL " & vbNewLine & _
+               "			ADD COD_ARQUIVO_FTP NUMERIC(11,0) NOT NULL DEFAULT (0) " & vbNewLine & _
                "	END " & vbNewLine & _
                "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine & _
@@ -380,7 +380,7 @@ Partial Public Class Script
                "						  AND NAME = 'NUM_INICIO') " & vbNewLine & _
                "	BEGIN " & vbNewLine & _
                "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine & _
-               "			ADD NUM_INICIO VARCHAR(20) NOT NULL " & vbNewLine & _
+               "			ADD NUM_INICIO VARCHAR(20) NOT NULL DEFAULT ('') " & vbNewLine & _
                "	END " & vbNewLine & _
                "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine & _
@@ -388,7 +388,7 @@ Partial Public Class Script
                "						  AND NAME = 'NUM_FINAL') " & vbNewLine & _
                "	BEGIN " & vbNewLine & _
                "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine & _
-               "			ADD NUM_FINAL VARCHAR(20) NOT NULL " & vbNewLine & _
+               "			ADD NUM_FINAL VARCHAR(20) NOT NULL DEFAULT ('') " & vbNewLine & _
                "	END " & vbNewLine & _
                "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine & _
@@ -396,7 +396,7 @@ Partial Public Class Script
                "						  AND NAME = 'NUM_TAMANHO') " & vbNewLine & _
                "	BEGIN " & vbNewLine & _
                "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine & _
-               "			ADD NUM_TAMANHO VARCHAR(20) NOT NULL " & vbNewLine & _
+               "			ADD NUM_TAMANHO VARCHAR(20) NOT NULL DEFAULT ('') " & vbNewLine & _
                "	END " & vbNewLine & _
                "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine & _
@@ -452,7 +452,7 @@ Partial Public Class Script
                "						  AND NAME = 'QTA_REGISTRO') " & vbNewLine & _
                "	BEGIN " & vbNewLine & _
                "		 ALTER TABLE TB_ARQUIVO_LAYOUT " & vbNewLine & _
-               "			ADD QTA_REGISTRO NUMERIC(5,0) NOT NULL " & vbNewLine & _
+               "			ADD QTA_REGISTRO NUMERIC(5,0) NOT NULL DEFAULT (0) " & vbNewLine & _
                "	END " & vbNewLine & _
                "	IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                "						  WHERE OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES  " & vbNewLine & _

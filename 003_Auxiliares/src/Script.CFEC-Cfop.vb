@@ -37,19 +37,19 @@ Partial Public Class Script
                                 " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CFEC')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_CFEC  " & vbCrLf &
-                                " 				ADD COD_LOJA VARCHAR(4) NOT NULL " & vbCrLf &
+                                " 				ADD COD_LOJA VARCHAR(4) NOT NULL DEFAULT ('') " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_HRA_VENDA' AND  " & vbCrLf &
                                 " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CFEC')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_CFEC  " & vbCrLf &
-                                " 				ADD DTA_HRA_VENDA DATETIME NOT NULL " & vbCrLf &
+                                " 				ADD DTA_HRA_VENDA DATETIME NOT NULL DEFAULT (GETDATE()) " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_VENDA' AND  " & vbCrLf &
                                 " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CFEC')) " & vbCrLf &
                                 "  		BEGIN " & vbCrLf &
                                 " 			ALTER TABLE TB_CFEC  " & vbCrLf &
-                                " 				ADD NRO_VENDA VARCHAR(7) NOT NULL " & vbCrLf &
+                                " 				ADD NRO_VENDA VARCHAR(7) NOT NULL DEFAULT ('') " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_SERIE' AND  " & vbCrLf &
                                 "  						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CFEC')) " & vbCrLf &

@@ -56,13 +56,13 @@ Partial Public Class Script
                    " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONTROLADO')) " & vbCrLf &
                    " " & vbTab & vbTab & "BEGIN " & vbCrLf &
                    " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_CONTROLADO " & vbCrLf &
-                   " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+                   " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT('') " & vbCrLf &
                    " " & vbTab & vbTab & "END " & vbCrLf &
                    " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_MS' AND " & vbCrLf &
                    " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONTROLADO')) " & vbCrLf &
                    " " & vbTab & vbTab & "BEGIN " & vbCrLf &
                    " " & vbTab & vbTab & vbTab & vbTab & "ALTER TABLE TB_CONTROLADO " & vbCrLf &
-                   " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_MS VARCHAR(13) NOT NULL " & vbCrLf &
+                   " " & vbTab & vbTab & vbTab & vbTab & vbTab & "ADD COD_MS VARCHAR(13) NOT NULL DEFAULT('') " & vbCrLf &
                    " " & vbTab & vbTab & "END " & vbCrLf &
                    " " & vbTab & vbTab & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_DCB' AND " & vbCrLf &
                    " " & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_CONTROLADO')) " & vbCrLf &
@@ -391,7 +391,7 @@ Partial Public Class Script
             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_CLIENTE') " & vbCrLf &
             "        BEGIN " & vbCrLf &
             vbTab & vbTab & vbTab & "ALTER TABLE TB_CONSUMIDOR_PRINC " & vbCrLf &
-            vbTab & vbTab & vbTab & vbTab & "ADD  COD_CLIENTE varchar(7) not null " & vbCrLf &
+            vbTab & vbTab & vbTab & vbTab & "ADD  COD_CLIENTE varchar(7) not null DEFAULT('') " & vbCrLf &
             " " & vbCrLf &
             "        END " & vbCrLf &
             vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -400,7 +400,7 @@ Partial Public Class Script
             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_CONSUMIDOR') " & vbCrLf &
             "        BEGIN " & vbCrLf &
             vbTab & vbTab & vbTab & "ALTER TABLE TB_CONSUMIDOR_PRINC " & vbCrLf &
-            vbTab & vbTab & vbTab & vbTab & "ADD  COD_CONSUMIDOR varchar(15) not null " & vbCrLf &
+            vbTab & vbTab & vbTab & vbTab & "ADD  COD_CONSUMIDOR varchar(15) not null DEFAULT('') " & vbCrLf &
             " " & vbCrLf &
             "        END " & vbCrLf &
             " END " & vbCrLf

@@ -26,19 +26,19 @@ Partial Public Class Script
                              " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbNewLine & _
                              " 	BEGIN " & vbNewLine & _
                              " 		 ALTER TABLE TB_DADOS_ECF " & vbNewLine & _
-                             " 			ADD DTA_ECF DATETIME NOT NULL " & vbNewLine & _
+                             " 			ADD DTA_ECF DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine & _
                              " 	END " & vbNewLine & _
                              " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_TERMINAL' AND  " & vbNewLine & _
                              " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbNewLine & _
                              " 	BEGIN " & vbNewLine & _
                              " 		 ALTER TABLE TB_DADOS_ECF " & vbNewLine & _
-                             " 			ADD NRO_TERMINAL VARCHAR(3) NOT NULL " & vbNewLine & _
+                             " 			ADD NRO_TERMINAL VARCHAR(3) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 	END " & vbNewLine & _
                              " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbNewLine & _
                              " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbNewLine & _
                              " 	BEGIN " & vbNewLine & _
                              " 		 ALTER TABLE TB_DADOS_ECF " & vbNewLine & _
-                             " 			ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine & _
+                             " 			ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 	END " & vbNewLine & _
                              " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_SERIE' AND  " & vbNewLine & _
                              " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbNewLine & _
@@ -50,13 +50,13 @@ Partial Public Class Script
                              " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbNewLine & _
                              " 	BEGIN " & vbNewLine & _
                              " 		 ALTER TABLE TB_DADOS_ECF " & vbNewLine & _
-                             " 			ADD COD_TRIBUTADO VARCHAR(4) NOT NULL " & vbNewLine & _
+                             " 			ADD COD_TRIBUTADO VARCHAR(4) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 	END " & vbNewLine & _
                              " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'PER_TRIBUTACAO' AND  " & vbNewLine & _
                              " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbNewLine & _
                              " 	BEGIN " & vbNewLine & _
                              " 		 ALTER TABLE TB_DADOS_ECF " & vbNewLine & _
-                             " 			ADD PER_TRIBUTACAO DECIMAL(5,2) NOT NULL " & vbNewLine & _
+                             " 			ADD PER_TRIBUTACAO DECIMAL(5,2) NOT NULL DEFAULT (0) " & vbNewLine & _
                              " 	END " & vbNewLine & _
                              " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'VLR_VENDA' AND  " & vbNewLine & _
                              " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_ECF')) " & vbNewLine & _
@@ -116,70 +116,70 @@ Partial Public Class Script
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD COD_CLASSIFICACAO VARCHAR(2) NOT NULL " & vbNewLine & _
+                             " 				ADD COD_CLASSIFICACAO VARCHAR(2) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'COD_TRIBUTACAO' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD COD_TRIBUTACAO CHAR(1) NOT NULL " & vbNewLine & _
+                             " 				ADD COD_TRIBUTACAO CHAR(1) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'COD_SITUACAO' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD COD_SITUACAO VARCHAR(10) NOT NULL " & vbNewLine & _
+                             " 				ADD COD_SITUACAO VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'FLG_TIPO_OPERACAO' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD FLG_TIPO_OPERACAO VARCHAR(2) NOT NULL " & vbNewLine & _
+                             " 				ADD FLG_TIPO_OPERACAO VARCHAR(2) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'FLG_OPERACAO' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD FLG_OPERACAO VARCHAR(1) NOT NULL " & vbNewLine & _
+                             " 				ADD FLG_OPERACAO VARCHAR(1) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'PER_TRIBUTACAO' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD PER_TRIBUTACAO DECIMAL (6,2) NOT NULL " & vbNewLine & _
+                             " 				ADD PER_TRIBUTACAO DECIMAL (6,2) NOT NULL DEFAULT (0) " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'FLG_CGCPF' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD FLG_CGCPF VARCHAR(1) NOT NULL " & vbNewLine & _
+                             " 				ADD FLG_CGCPF VARCHAR(1) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'FLG_ESTADO' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD FLG_ESTADO VARCHAR(1) NOT NULL " & vbNewLine & _
+                             " 				ADD FLG_ESTADO VARCHAR(1) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'COD_LOJA' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine & _
+                             " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'COD_PRODUTO' AND " & vbNewLine & _
                              " 								  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_OPERACAO')) " & vbNewLine & _
                              " 		BEGIN " & vbNewLine & _
                              " 			ALTER TABLE TB_DADOS_OPERACAO " & vbNewLine & _
-                             " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine & _
+                             " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbNewLine & _
                              " 		END " & vbNewLine & _
                              " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbNewLine & _
                              " 								  WHERE NAME = 'IDE_CFOP' AND " & vbNewLine & _
@@ -234,7 +234,7 @@ Partial Public Class Script
                              "         					  NAME = 'COD_PLANO_CONTAS') " & vbNewLine & _
                              "         BEGIN  " & vbNewLine & _
                              "         		ALTER TABLE TB_DADOS_SANGRIA " & vbNewLine & _
-                             "         				ADD COD_PLANO_CONTAS VARCHAR(3) NOT NULL " & vbNewLine & _
+                             "         				ADD COD_PLANO_CONTAS VARCHAR(3) NOT NULL DEFAULT ('') " & vbNewLine & _
                              "         END  " & vbNewLine & _
                              " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine & _
                              "         					WHERE OBJECT_ID =  " & vbNewLine & _
@@ -242,7 +242,7 @@ Partial Public Class Script
                              "         					  NAME = 'COD_RELACIONADO') " & vbNewLine & _
                              "         BEGIN  " & vbNewLine & _
                              "         		ALTER TABLE TB_DADOS_SANGRIA " & vbNewLine & _
-                             "         				ADD  COD_RELACIONADO VARCHAR(7) NOT NULL " & vbNewLine & _
+                             "         				ADD  COD_RELACIONADO VARCHAR(7) NOT NULL DEFAULT ('') " & vbNewLine & _
                              "         END  " & vbNewLine & _
                              " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine & _
                              "         					WHERE OBJECT_ID =  " & vbNewLine & _
@@ -250,7 +250,7 @@ Partial Public Class Script
                              "         					  NAME = 'FLG_RELACIONADO') " & vbNewLine & _
                              "         BEGIN  " & vbNewLine & _
                              "         		ALTER TABLE TB_DADOS_SANGRIA " & vbNewLine & _
-                             "         				ADD FLG_RELACIONADO VARCHAR(2) NOT NULL " & vbNewLine & _
+                             "         				ADD FLG_RELACIONADO VARCHAR(2) NOT NULL DEFAULT ('') " & vbNewLine & _
                              "         END  " & vbNewLine & _
                              " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine & _
                              "         					WHERE OBJECT_ID =  " & vbNewLine & _
@@ -258,7 +258,7 @@ Partial Public Class Script
                              "         					  NAME = 'COD_LOJA') " & vbNewLine & _
                              "         BEGIN  " & vbNewLine & _
                              "         		ALTER TABLE TB_DADOS_SANGRIA " & vbNewLine & _
-                             "         				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine & _
+                             "         				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine & _
                              "         END  " & vbNewLine & _
                              " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine & _
                              "         					WHERE OBJECT_ID =  " & vbNewLine & _
@@ -317,31 +317,31 @@ Partial Public Class Script
                                  "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbNewLine & _
                                  "	    BEGIN" & vbNewLine & _
                                  "				ALTER TABLE TB_DADOS_VENDAS" & vbNewLine & _
-                                 "					ADD  NRO_VENDA VARCHAR(7) NOT NULL" & vbNewLine & _
+                                 "					ADD  NRO_VENDA VARCHAR(7) NOT NULL DEFAULT ('')" & vbNewLine & _
                                  "	    END" & vbNewLine & _
                                  "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_HRA_VENDA' AND OBJECT_ID = " & vbNewLine & _
                                  "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbNewLine & _
                                  "	    BEGIN" & vbNewLine & _
                                  "				ALTER TABLE TB_DADOS_VENDAS" & vbNewLine & _
-                                 "					ADD DTA_HRA_VENDA DATETIME NOT NULL" & vbNewLine & _
+                                 "					ADD DTA_HRA_VENDA DATETIME NOT NULL DEFAULT (GETDATE())" & vbNewLine & _
                                  "	    END" & vbNewLine & _
                                  "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbNewLine & _
                                  "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbNewLine & _
                                  "	    BEGIN" & vbNewLine & _
                                  "				ALTER TABLE TB_DADOS_VENDAS" & vbNewLine & _
-                                 "					ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine & _
+                                 "					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbNewLine & _
                                  "	    END" & vbNewLine & _
                                  "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'STS_VENDA' AND OBJECT_ID = " & vbNewLine & _
                                  "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbNewLine & _
                                  "	    BEGIN" & vbNewLine & _
                                  "				ALTER TABLE TB_DADOS_VENDAS" & vbNewLine & _
-                                 "					ADD STS_VENDA VARCHAR(1) NOT NULL" & vbNewLine & _
+                                 "					ADD STS_VENDA VARCHAR(1) NOT NULL DEFAULT ('')" & vbNewLine & _
                                  "	    END" & vbNewLine & _
                                  "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_DADOS_VENDAS' AND OBJECT_ID = " & vbNewLine & _
                                  "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbNewLine & _
                                  "	    BEGIN" & vbNewLine & _
                                  "				ALTER TABLE TB_DADOS_VENDAS" & vbNewLine & _
-                                 "					ADD FLG_DADOS_VENDAS VARCHAR(2) NOT NULL" & vbNewLine & _
+                                 "					ADD FLG_DADOS_VENDAS VARCHAR(2) NOT NULL DEFAULT ('')" & vbNewLine & _
                                  "	    END" & vbNewLine & _
                                  "	    IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_CLIENTE' AND OBJECT_ID = " & vbNewLine & _
                                  "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DADOS_VENDAS'))" & vbNewLine & _

@@ -31,25 +31,25 @@ Partial Public Class Script
                                 "							(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_DELETADO'))" & vbCrLf &
                                 "		BEGIN" & vbCrLf &
                                 "				ALTER TABLE TB_DELETADO" & vbCrLf &
-                                "					ADD COD_DELETADO VARCHAR(20) NOT NULL" & vbCrLf &
+                                "					ADD COD_DELETADO VARCHAR(20) NOT NULL DEFAULT('')" & vbCrLf &
                                 "		END" & vbCrLf &
                                 "		IF NOT EXISTS( SELECT NAME FROM sys.columns WHERE NAME = 'FLG_DELETADO' AND OBJECT_ID = " & vbCrLf &
                                 "							(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_DELETADO'))" & vbCrLf &
                                 "		BEGIN" & vbCrLf &
                                 "				ALTER TABLE TB_DELETADO" & vbCrLf &
-                                "					ADD FLG_DELETADO VARCHAR(1) NOT NULL" & vbCrLf &
+                                "					ADD FLG_DELETADO VARCHAR(1) NOT NULL DEFAULT('')" & vbCrLf &
                                 "		END" & vbCrLf &
                                 "		IF NOT EXISTS( SELECT NAME FROM sys.columns WHERE NAME = 'IDE_SEQFIS' AND OBJECT_ID = " & vbCrLf &
                                 "							(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_DELETADO'))" & vbCrLf &
                                 "		BEGIN" & vbCrLf &
                                 "				ALTER TABLE TB_DELETADO" & vbCrLf &
-                                "					ADD IDE_SEQFIS INT NOT NULL" & vbCrLf &
+                                "					ADD IDE_SEQFIS INT NOT NULL DEFAULT(0)" & vbCrLf &
                                 "		END" & vbCrLf &
                                 "		IF NOT EXISTS( SELECT NAME FROM sys.columns WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbCrLf &
                                 "							(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_DELETADO'))" & vbCrLf &
                                 "		BEGIN" & vbCrLf &
                                 "				ALTER TABLE TB_DELETADO" & vbCrLf &
-                                "					ADD COD_LOJA VARCHAR(10) NOT NULL" & vbCrLf &
+                                "					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT('')" & vbCrLf &
                                 "		END" & vbCrLf &
                                 "		IF NOT EXISTS( SELECT NAME FROM sys.columns WHERE NAME = 'DSC_DELETADO' AND OBJECT_ID = " & vbCrLf &
                                 "							(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_DELETADO'))" & vbCrLf &
@@ -259,7 +259,7 @@ Partial Public Class Script
                                 "						  NAME = 'IDE_DEV')" & vbCrLf &
                                 "        BEGIN" & vbCrLf &
                                 "			ALTER TABLE TB_DEV_PROD" & vbCrLf &
-                                "				ADD  IDE_DEV NUMERIC(11,0) NOT NULL" & vbCrLf & vbCrLf &
+                                "				ADD  IDE_DEV NUMERIC(11,0) NOT NULL DEFAULT(0)" & vbCrLf & vbCrLf &
                                 "        End" & vbCrLf &
                                 "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                                 "					WHERE OBJECT_ID = " & vbCrLf &
@@ -267,7 +267,7 @@ Partial Public Class Script
                                 "						  NAME = 'COD_PRODUTO')" & vbCrLf &
                                 "        BEGIN" & vbCrLf &
                                 "			ALTER TABLE TB_DEV_PROD" & vbCrLf &
-                                "				ADD  COD_PRODUTO VARCHAR(14)NOT NULL" & vbCrLf & vbCrLf &
+                                "				ADD  COD_PRODUTO VARCHAR(14)NOT NULL DEFAULT('')" & vbCrLf & vbCrLf &
                                 "        End" & vbCrLf &
                                 "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS" & vbCrLf &
                                 "					WHERE OBJECT_ID = " & vbCrLf &
@@ -336,7 +336,7 @@ Partial Public Class Script
                    "						  NAME = 'COD_FABRICANTE')" & vbCrLf &
                    "        BEGIN" & vbCrLf &
                    "			ALTER TABLE TB_DETALHE_FABRICANTE" & vbCrLf &
-                   "				ADD  COD_FABRICANTE VARCHAR(7) NOT NULL" & vbCrLf & vbCrLf &
+                   "				ADD  COD_FABRICANTE VARCHAR(7) NOT NULL DEFAULT('')" & vbCrLf & vbCrLf &
                    "        End" & vbCrLf &
                    "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
                    "					WHERE OBJECT_ID = " & vbCrLf &
@@ -446,13 +446,13 @@ Partial Public Class Script
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DIGITADO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			  ALTER TABLE TB_DIGITADO " & vbCrLf &
-                                " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                                " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT('') " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_MOVIMENTACAO' AND  " & vbCrLf &
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DIGITADO')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 			  ALTER TABLE TB_DIGITADO " & vbCrLf &
-                                " 				ADD DTA_MOVIMENTACAO DATETIME NOT NULL " & vbCrLf &
+                                " 				ADD DTA_MOVIMENTACAO DATETIME NOT NULL DEFAULT(GETDATE()) " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_PROCESSADO' AND  " & vbCrLf &
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_DIGITADO')) " & vbCrLf &

@@ -44,19 +44,19 @@ Partial Public Class Script
                " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ECF')) " & vbCrLf & _
                " 		BEGIN " & vbCrLf & _
                " 			ALTER TABLE TB_ECF " & vbCrLf & _
-               " 				ADD DTA_ECF DATETIME NOT NULL " & vbCrLf & _
+               " 				ADD DTA_ECF DATETIME NOT NULL DEFAULT GETDATE() " & vbCrLf & _
                " 		END " & vbCrLf & _
                " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_TERMINAL' AND  " & vbCrLf & _
                " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ECF')) " & vbCrLf & _
                " 		BEGIN " & vbCrLf & _
                " 			ALTER TABLE TB_ECF " & vbCrLf & _
-               " 				ADD NRO_TERMINAL VARCHAR(3) NOT NULL " & vbCrLf & _
+               " 				ADD NRO_TERMINAL VARCHAR(3) NOT NULL DEFAULT '' " & vbCrLf & _
                " 		END " & vbCrLf & _
                " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbCrLf & _
                " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ECF')) " & vbCrLf & _
                " 		BEGIN " & vbCrLf & _
                " 			ALTER TABLE TB_ECF " & vbCrLf & _
-               " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf & _
+               " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbCrLf & _
                " 		END " & vbCrLf & _
                " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_SERIE' AND  " & vbCrLf & _
                " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ECF')) " & vbCrLf & _
@@ -206,14 +206,14 @@ Partial Public Class Script
         Dim vCamposPK As String = "cod_loja, dta_orcamento, nro_orcamento, nro_ecommerce, cod_ecommerce, sts_ecommerce"
         vSQL = ""
         'inclui os campos no create
-        ListaCreate.Add(New CreateTableDefault("cod_loja", "varchar(04) not null"))
-        ListaCreate.Add(New CreateTableDefault("dta_orcamento", "datetime not null"))
-        ListaCreate.Add(New CreateTableDefault("nro_orcamento", "varchar(07) not null"))
-        ListaCreate.Add(New CreateTableDefault("nro_ecommerce", "varchar(30) not null"))
+        ListaCreate.Add(New CreateTableDefault("cod_loja", "varchar(04) not null default ''"))
+        ListaCreate.Add(New CreateTableDefault("dta_orcamento", "datetime not null default getdate()"))
+        ListaCreate.Add(New CreateTableDefault("nro_orcamento", "varchar(07) not null default ''"))
+        ListaCreate.Add(New CreateTableDefault("nro_ecommerce", "varchar(30) not null default ''"))
         ' The empty-string default means a row inserted without this column still gets a non-null
         ' value, and that value takes part in the key.
         ListaCreate.Add(New CreateTableDefault("cod_ecommerce", "varchar(02) not null default ''"))
-        ListaCreate.Add(New CreateTableDefault("sts_ecommerce", "varchar(02) not null"))
+        ListaCreate.Add(New CreateTableDefault("sts_ecommerce", "varchar(02) not null default ''"))
         ListaCreate.Add(New CreateTableDefault("dta_down", "datetime"))
         ' decimal(12,4) keeps 8 digits before the point, so the largest amount is 99,999,999.9999.
         ' TB_ECF money columns use decimal(16,2) and hold up to 99,999,999,999,999.99.
@@ -253,14 +253,14 @@ Partial Public Class Script
         Dim vCamposPK As String = "cod_loja, dta_orcamento, nro_orcamento, nro_ecommerce, cod_ecommerce, sts_ecommerce, cod_produto"
         vSQL = ""
         'inclui os campos no create
-        ListaCreate.Add(New CreateTableDefault("cod_loja", "varchar(04) not null"))
-        ListaCreate.Add(New CreateTableDefault("dta_orcamento", "datetime not null"))
-        ListaCreate.Add(New CreateTableDefault("nro_orcamento", "varchar(07) not null"))
-        ListaCreate.Add(New CreateTableDefault("nro_ecommerce", "varchar(30) not null"))
+        ListaCreate.Add(New CreateTableDefault("cod_loja", "varchar(04) not null default ''"))
+        ListaCreate.Add(New CreateTableDefault("dta_orcamento", "datetime not null default getdate()"))
+        ListaCreate.Add(New CreateTableDefault("nro_orcamento", "varchar(07) not null default ''"))
+        ListaCreate.Add(New CreateTableDefault("nro_ecommerce", "varchar(30) not null default ''"))
         ListaCreate.Add(New CreateTableDefault("cod_ecommerce", "varchar(02) not null default ''"))
-        ListaCreate.Add(New CreateTableDefault("sts_ecommerce", "varchar(02) not null"))
+        ListaCreate.Add(New CreateTableDefault("sts_ecommerce", "varchar(02) not null default ''"))
         ' This is a key column, so it must stay not null.
-        ListaCreate.Add(New CreateTableDefault("cod_produto", "varchar(14) not null"))
+        ListaCreate.Add(New CreateTableDefault("cod_produto", "varchar(14) not null default ''"))
         ListaCreate.Add(New CreateTableDefault("ide_produto", "varchar(30)"))
         ListaCreate.Add(New CreateTableDefault("qtd_produto", "decimal(12,4)"))
         ListaCreate.Add(New CreateTableDefault("vlr_item", "decimal(12,4)"))
@@ -293,10 +293,10 @@ Partial Public Class Script
         Dim ListaCreate As List(Of CreateTableDefault) = New List(Of CreateTableDefault)
         ' VARCHAR(2) matches cod_ecommerce in tb_ecomc and tb_ecomd, so codes line up across the
         ' three tables.
-        ListaCreate.Add(New CreateTableDefault("COD_ECOMMERCE", "VARCHAR(2) NOT NULL"))
-        ListaCreate.Add(New CreateTableDefault("DSC_ECOMMERCE", "VARCHAR(30) NOT NULL"))
-        ListaCreate.Add(New CreateTableDefault("STATUS_ECOMMERCE", "VARCHAR(1) NOT NULL"))
-        ListaCreate.Add(New CreateTableDefault("COD_LOJA", "VARCHAR(10) NOT NULL"))
+        ListaCreate.Add(New CreateTableDefault("COD_ECOMMERCE", "VARCHAR(2) NOT NULL DEFAULT ''"))
+        ListaCreate.Add(New CreateTableDefault("DSC_ECOMMERCE", "VARCHAR(30) NOT NULL DEFAULT ''"))
+        ListaCreate.Add(New CreateTableDefault("STATUS_ECOMMERCE", "VARCHAR(1) NOT NULL DEFAULT ''"))
+        ListaCreate.Add(New CreateTableDefault("COD_LOJA", "VARCHAR(10) NOT NULL DEFAULT ''"))
         ListaCreate.Add(New CreateTableDefault("DTA_ULT_ALTERACAO", "DATETIME"))
         ' The key is COD_LOJA, STATUS_ECOMMERCE, COD_ECOMMERCE. The same store and platform code
         ' can therefore have one row for each STATUS_ECOMMERCE value. All three columns are

@@ -126,7 +126,7 @@ Partial Public Class Script
                         "						  NAME = 'COD_LOJA')" & vbCrLf & _
                         "        BEGIN" & vbCrLf & _
                         "			ALTER TABLE TB_EMPRESAS" & vbCrLf & _
-                        "				ADD  COD_LOJA VARCHAR(10) NOT NULL" & vbCrLf & vbCrLf & _
+                        "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbCrLf & vbCrLf & _
                         "        End" & vbCrLf
 
             ' This follows the same pattern as every block in the else branch: a lookup by column

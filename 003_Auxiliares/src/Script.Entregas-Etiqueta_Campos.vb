@@ -50,19 +50,19 @@ Partial Public Class Script
                                " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ENTREGAS')) " & vbNewLine &
                                " 		BEGIN " & vbNewLine &
                                " 			ALTER TABLE TB_ENTREGAS " & vbNewLine &
-                               " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                               " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                                " 		END " & vbNewLine &
                                " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ORCAMENTO' AND  " & vbNewLine &
                                " 			OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ENTREGAS')) " & vbNewLine &
                                " 		BEGIN " & vbNewLine &
                                " 			ALTER TABLE TB_ENTREGAS " & vbNewLine &
-                               " 				ADD DTA_ORCAMENTO DATETIME NOT NULL " & vbNewLine &
+                               " 				ADD DTA_ORCAMENTO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine &
                                " 		END " & vbNewLine &
                                " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_ORCAMENTO' AND  " & vbNewLine &
                                " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ENTREGAS')) " & vbNewLine &
                                " 		BEGIN " & vbNewLine &
                                " 			ALTER TABLE TB_ENTREGAS " & vbNewLine &
-                               " 				ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL " & vbNewLine &
+                               " 				ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL DEFAULT ('') " & vbNewLine &
                                " 		END " & vbNewLine &
                                " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_VEICULO' AND  " & vbNewLine &
                                " 			OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ENTREGAS')) " & vbNewLine &
@@ -195,7 +195,7 @@ Partial Public Class Script
                     "						  NAME = 'COD_ESTADO_TITULO') " & vbNewLine &
                     "        BEGIN " & vbNewLine &
                     "			ALTER TABLE TB_ESTADO_TITULO " & vbNewLine &
-                    "				ADD   COD_ESTADO_TITULO char(1) not null " & vbNewLine &
+                    "				ADD   COD_ESTADO_TITULO char(1) not null DEFAULT ('') " & vbNewLine &
                     " " & vbNewLine &
                     "        END " & vbNewLine &
                     "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -204,7 +204,7 @@ Partial Public Class Script
                     "						  NAME = 'DSC_ESTADO_TITULO')  " & vbNewLine &
                     "        BEGIN  " & vbNewLine &
                     "			ALTER TABLE TB_ESTADO_TITULO  " & vbNewLine &
-                    "				ADD  DSC_ESTADO_TITULO varchar(20) not null  " & vbNewLine &
+                    "				ADD  DSC_ESTADO_TITULO varchar(20) not null DEFAULT ('')  " & vbNewLine &
                     "  " & vbNewLine &
                     "        END  " & vbNewLine &
                     "END  " & vbNewLine
@@ -265,7 +265,7 @@ Partial Public Class Script
                                                 " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ETIQUETAS')) " & vbNewLine &
                                                 " 		BEGIN " & vbNewLine &
                                                 " 				ALTER TABLE TB_ETIQUETAS " & vbNewLine &
-                                                " 					ADD NRO_ETIQUETA VARCHAR(10) NOT NULL " & vbNewLine &
+                                                " 					ADD NRO_ETIQUETA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                                                 " 		END " & vbNewLine
 
             strSQL += " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_TAMANHO' AND  " & vbNewLine &
@@ -371,7 +371,7 @@ Partial Public Class Script
                                                 " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ETIQUETA_CAMPOS')) " & vbNewLine &
                                                 " 		BEGIN " & vbNewLine &
                                                 " 				ALTER TABLE TB_ETIQUETA_CAMPOS " & vbNewLine &
-                                                " 					ADD NRO_ETIQUETA VARCHAR(10) NOT NULL " & vbNewLine &
+                                                " 					ADD NRO_ETIQUETA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                                                 " 		END " & vbNewLine
 
             ' IDE_SEQFIS follows the same rule: with no default, adding it works only on an empty
@@ -380,7 +380,7 @@ Partial Public Class Script
                                                 " 								OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ETIQUETA_CAMPOS')) " & vbNewLine &
                                                 " 		BEGIN " & vbNewLine &
                                                 " 				ALTER TABLE TB_ETIQUETA_CAMPOS " & vbNewLine &
-                                                " 					ADD IDE_SEQFIS INT NOT NULL " & vbNewLine &
+                                                " 					ADD IDE_SEQFIS INT NOT NULL DEFAULT (0) " & vbNewLine &
                                                 " 		END " & vbNewLine
 
             strSQL += " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_LINHA' AND  " & vbNewLine &

@@ -81,7 +81,7 @@ Partial Public Class Script
                                   "						  NAME = 'COD_FABRICANTE')" & vbCrLf &
              "        BEGIN" & vbCrLf &
           "			ALTER TABLE TB_FABRICANTE" & vbCrLf &
-          "				ADD  COD_FABRICANTE VARCHAR(7) NOT NULL" & vbCrLf & vbCrLf &
+          "				ADD  COD_FABRICANTE VARCHAR(7) NOT NULL DEFAULT ('')" & vbCrLf & vbCrLf &
               "        End" & vbCrLf &
           "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
           "					WHERE OBJECT_ID = " & vbCrLf &

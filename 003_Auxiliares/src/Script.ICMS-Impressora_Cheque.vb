@@ -25,7 +25,7 @@ Partial Public Class Script
                                " " & StrDup(6, vbTab) & "OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ICMS')) " & vbNewLine &
                                " " & StrDup(2, vbTab) & "BEGIN " & vbNewLine &
                                " " & StrDup(3, vbTab) & "ALTER TABLE TB_ICMS " & vbNewLine &
-                               " " & StrDup(4, vbTab) & "ADD NRO_ANO INT NOT NULL " & vbNewLine &
+                               " " & StrDup(4, vbTab) & "ADD NRO_ANO INT NOT NULL DEFAULT 0 " & vbNewLine &
                                " " & StrDup(2, vbTab) & "END " & vbNewLine &
                                " " & StrDup(2, vbTab) & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'PER_DESTINO' AND  " & vbNewLine &
                                " " & StrDup(6, vbTab) & "OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ICMS')) " & vbNewLine &
@@ -83,19 +83,19 @@ Partial Public Class Script
                      " " & StrDup(5, vbTab) & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ICMS_RELACIONADO')) " & vbNewLine &
                      " " & StrDup(2, vbTab) & "BEGIN " & vbNewLine &
                      " " & StrDup(3, vbTab) & "ALTER TABLE TB_ICMS_RELACIONADO " & vbNewLine &
-                     " " & StrDup(4, vbTab) & "ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                     " " & StrDup(4, vbTab) & "ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbNewLine &
                      " " & StrDup(2, vbTab) & "END " & vbNewLine &
                      " " & StrDup(2, vbTab) & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'UF' AND  " & vbNewLine &
                      " " & StrDup(5, vbTab) & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ICMS_RELACIONADO')) " & vbNewLine &
                      " " & StrDup(2, vbTab) & "BEGIN " & vbNewLine &
                      " " & StrDup(3, vbTab) & "ALTER TABLE TB_ICMS_RELACIONADO " & vbNewLine &
-                     " " & StrDup(4, vbTab) & "ADD UF VARCHAR(2) NOT NULL " & vbNewLine &
+                     " " & StrDup(4, vbTab) & "ADD UF VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                      " " & StrDup(2, vbTab) & "END " & vbNewLine &
                      " " & StrDup(2, vbTab) & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'PER_ORIGEM' AND  " & vbNewLine &
                      " " & StrDup(5, vbTab) & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ICMS_RELACIONADO')) " & vbNewLine &
                      " " & StrDup(2, vbTab) & "BEGIN " & vbNewLine &
                      " " & StrDup(3, vbTab) & "ALTER TABLE TB_ICMS_RELACIONADO " & vbNewLine &
-                     " " & StrDup(4, vbTab) & "ADD  PER_ORIGEM DECIMAL(6,3) NOT NULL " & vbNewLine &
+                     " " & StrDup(4, vbTab) & "ADD  PER_ORIGEM DECIMAL(6,3) NOT NULL DEFAULT 0 " & vbNewLine &
                      " " & StrDup(2, vbTab) & "END " & vbNewLine &
                      " " & StrDup(2, vbTab) & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'PER_DESTINO' AND  " & vbNewLine &
                      " " & StrDup(5, vbTab) & "  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ICMS_RELACIONADO')) " & vbNewLine &
@@ -162,31 +162,31 @@ Partial Public Class Script
                      StrDup(6, vbTab) & "   OBJECT_ID = ( SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INFO_ESTOQUE'))" & vbNewLine &
                      vbTab & "  BEGIN" & vbNewLine &
                      StrDup(3, vbTab) & "ALTER TABLE TB_INFO_ESTOQUE" & vbNewLine &
-                     StrDup(4, vbTab) & "ADD COD_PRODUTO VARCHAR(14) NOT NULL" & vbNewLine &
+                     StrDup(4, vbTab) & "ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ''" & vbNewLine &
                      vbTab & "  END" & vbNewLine &
                      vbTab & "  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND" & vbNewLine &
                      StrDup(6, vbTab) & "   OBJECT_ID = ( SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INFO_ESTOQUE'))" & vbNewLine &
                      vbTab & "  BEGIN" & vbNewLine &
                      StrDup(3, vbTab) & "ALTER TABLE TB_INFO_ESTOQUE" & vbNewLine &
-                     StrDup(4, vbTab) & "ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine &
+                     StrDup(4, vbTab) & "ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ''" & vbNewLine &
                      vbTab & "  END" & vbNewLine &
                      vbTab & "  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_INFO_ESTOQUE' AND" & vbNewLine &
                      StrDup(6, vbTab) & "   OBJECT_ID = ( SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INFO_ESTOQUE'))" & vbNewLine &
                      vbTab & "  BEGIN" & vbNewLine &
                      StrDup(3, vbTab) & "ALTER TABLE TB_INFO_ESTOQUE" & vbNewLine &
-                     StrDup(4, vbTab) & "ADD FLG_INFO_ESTOQUE VARCHAR(2) NOT NULL" & vbNewLine &
+                     StrDup(4, vbTab) & "ADD FLG_INFO_ESTOQUE VARCHAR(2) NOT NULL DEFAULT ''" & vbNewLine &
                      vbTab & "  END" & vbNewLine &
                      vbTab & "  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_MOVIMENTACAO' AND" & vbNewLine &
                      StrDup(6, vbTab) & "   OBJECT_ID = ( SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INFO_ESTOQUE'))" & vbNewLine &
                      vbTab & "  BEGIN" & vbNewLine &
                      StrDup(3, vbTab) & "ALTER TABLE TB_INFO_ESTOQUE" & vbNewLine &
-                     StrDup(4, vbTab) & "ADD FLG_MOVIMENTACAO VARCHAR(1) NOT NULL" & vbNewLine &
+                     StrDup(4, vbTab) & "ADD FLG_MOVIMENTACAO VARCHAR(1) NOT NULL DEFAULT ''" & vbNewLine &
                      vbTab & "  END" & vbNewLine &
                      vbTab & "  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_INFO_ESTOQUE' AND" & vbNewLine &
                      StrDup(6, vbTab) & "   OBJECT_ID = ( SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INFO_ESTOQUE'))" & vbNewLine &
                      vbTab & "  BEGIN" & vbNewLine &
                      StrDup(3, vbTab) & "ALTER TABLE TB_INFO_ESTOQUE" & vbNewLine &
-                     StrDup(4, vbTab) & "ADD DTA_INFO_ESTOQUE DATETIME NOT NULL" & vbNewLine &
+                     StrDup(4, vbTab) & "ADD DTA_INFO_ESTOQUE DATETIME NOT NULL DEFAULT GETDATE()" & vbNewLine &
                      vbTab & "  END" & vbNewLine &
                      vbTab & "  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'QTA_INFO_ESTOQUE' AND" & vbNewLine &
                      StrDup(6, vbTab) & "   OBJECT_ID = ( SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_INFO_ESTOQUE'))" & vbNewLine &
@@ -279,7 +279,7 @@ Partial Public Class Script
                      "  " & StrDup(7, vbTab) & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_IMPOSTO')) " & vbNewLine &
                      "  " & StrDup(2, vbTab) & "BEGIN " & vbNewLine &
                      "  " & StrDup(4, vbTab) & "ALTER TABLE TB_IMPOSTO " & vbNewLine &
-                     "  " & StrDup(5, vbTab) & "ADD DSC_CLASSIFICACAO VARCHAR(20) NOT NULL " & vbNewLine &
+                     "  " & StrDup(5, vbTab) & "ADD DSC_CLASSIFICACAO VARCHAR(20) NOT NULL DEFAULT '' " & vbNewLine &
                      "  " & StrDup(2, vbTab) & "END " & vbNewLine &
                      "  " & StrDup(2, vbTab) & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'IDE_EXCECAO' AND " & vbNewLine &
                      "  " & StrDup(7, vbTab) & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_IMPOSTO')) " & vbNewLine &
@@ -351,7 +351,7 @@ Partial Public Class Script
                      "  " & StrDup(7, vbTab) & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_IMPOSTO')) " & vbNewLine &
                      "  " & StrDup(2, vbTab) & "BEGIN " & vbNewLine &
                      "  " & StrDup(4, vbTab) & "ALTER TABLE TB_IMPOSTO " & vbNewLine &
-                     "  " & StrDup(5, vbTab) & "ADD  UF VARCHAR(2) NOT NULL " & vbNewLine &
+                     "  " & StrDup(5, vbTab) & "ADD  UF VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                      "  " & StrDup(2, vbTab) & "END " & vbNewLine &
                      " " & StrDup(2, vbTab) & "IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND " & vbNewLine &
                      "  " & StrDup(7, vbTab) & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_IMPOSTO')) " & vbNewLine &
@@ -449,7 +449,7 @@ Partial Public Class Script
                      StrDup(8, vbTab) & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_IMPRESSORAS_CHEQUE'))" & vbNewLine &
                      StrDup(2, vbTab) & "BEGIN" & vbNewLine &
                      StrDup(3, vbTab) & "   ALTER TABLE TB_IMPRESSORAS_CHEQUE" & vbNewLine &
-                     StrDup(4, vbTab) & "  ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine &
+                     StrDup(4, vbTab) & "  ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ''" & vbNewLine &
                      StrDup(2, vbTab) & "END" & vbNewLine &
                      StrDup(2, vbTab) & "IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                      StrDup(8, vbTab) & " WHERE NAME = 'DTA_ULT_ALTERACAO' AND " & vbNewLine &

@@ -47,37 +47,37 @@ Partial Public Class Script
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_COMISSAO')) " & vbNewLine & _
             " 		BEGIN " & vbNewLine & _
             " 				ALTER TABLE TB_ITENS_COMISSAO " & vbNewLine & _
-            " 					ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine & _
+            " 					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine & _
             " 		END " & vbNewLine & _
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_MOVIMENTACAO' AND  " & vbNewLine & _
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_COMISSAO')) " & vbNewLine & _
             " 		BEGIN " & vbNewLine & _
             " 				ALTER TABLE TB_ITENS_COMISSAO " & vbNewLine & _
-            " 					ADD NRO_MOVIMENTACAO VARCHAR(15) NOT NULL " & vbNewLine & _
+            " 					ADD NRO_MOVIMENTACAO VARCHAR(15) NOT NULL DEFAULT ('') " & vbNewLine & _
             " 		END " & vbNewLine & _
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_MOVIMENTACAO' AND  " & vbNewLine & _
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_COMISSAO')) " & vbNewLine & _
             " 		BEGIN " & vbNewLine & _
             " 				ALTER TABLE TB_ITENS_COMISSAO " & vbNewLine & _
-            " 					ADD DTA_MOVIMENTACAO DATETIME NOT NULL " & vbNewLine & _
+            " 					ADD DTA_MOVIMENTACAO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine & _
             " 		END " & vbNewLine & _
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_PRODUTO' AND  " & vbNewLine & _
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_COMISSAO')) " & vbNewLine & _
             " 		BEGIN " & vbNewLine & _
             " 				ALTER TABLE TB_ITENS_COMISSAO " & vbNewLine & _
-            " 					ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine & _
+            " 					ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbNewLine & _
             " 		END " & vbNewLine & _
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_MOVIMENTACAO' AND  " & vbNewLine & _
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_COMISSAO')) " & vbNewLine & _
             " 		BEGIN " & vbNewLine & _
             " 				ALTER TABLE TB_ITENS_COMISSAO " & vbNewLine & _
-            " 					ADD FLG_MOVIMENTACAO VARCHAR(2)NOT NULL " & vbNewLine & _
+            " 					ADD FLG_MOVIMENTACAO VARCHAR(2)NOT NULL DEFAULT ('') " & vbNewLine & _
             " 		END " & vbNewLine & _
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'IDE_SEQFIS' AND  " & vbNewLine & _
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_COMISSAO')) " & vbNewLine & _
             " 		BEGIN " & vbNewLine & _
             " 				ALTER TABLE TB_ITENS_COMISSAO " & vbNewLine & _
-            " 					ADD IDE_SEQFIS INT NOT NULL " & vbNewLine & _
+            " 					ADD IDE_SEQFIS INT NOT NULL DEFAULT (0) " & vbNewLine & _
             " 		END " & vbNewLine & _
             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_PRODUTO_QUANTIDADE' AND  " & vbNewLine & _
             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_COMISSAO')) " & vbNewLine & _

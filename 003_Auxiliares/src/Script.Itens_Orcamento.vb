@@ -88,31 +88,31 @@ Partial Public Class Script
         Sql &= " 			ALTER TABLE TB_ITENS_ORCAMENTO " & vbNewLine
         ' Adding a NOT NULL column with no DEFAULT gives existing rows no value to take. Whether
         ' the ALTER succeeds therefore depends on the rows already in the table.
-        Sql &= " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine
+        Sql &= " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine
         Sql &= " 	  END " & vbNewLine
         Sql &= " 	  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_PRODUTO' AND OBJECT_ID =  " & vbNewLine
         Sql &= " 						   (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_ORCAMENTO')) " & vbNewLine
         Sql &= " 	  BEGIN " & vbNewLine
         Sql &= " 			ALTER TABLE TB_ITENS_ORCAMENTO " & vbNewLine
-        Sql &= " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine
+        Sql &= " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbNewLine
         Sql &= " 	  END " & vbNewLine
         Sql &= " 	  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_ORCAMENTO' AND OBJECT_ID =  " & vbNewLine
         Sql &= " 						   (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_ORCAMENTO')) " & vbNewLine
         Sql &= " 	  BEGIN " & vbNewLine
         Sql &= " 			ALTER TABLE TB_ITENS_ORCAMENTO " & vbNewLine
-        Sql &= " 				ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL   " & vbNewLine
+        Sql &= " 				ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL DEFAULT ('')   " & vbNewLine
         Sql &= " 	  END " & vbNewLine
         Sql &= " 	  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ORCAMENTO' AND OBJECT_ID =  " & vbNewLine
         Sql &= " 						   (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_ORCAMENTO')) " & vbNewLine
         Sql &= " 	  BEGIN " & vbNewLine
         Sql &= " 			ALTER TABLE TB_ITENS_ORCAMENTO " & vbNewLine
-        Sql &= " 				ADD DTA_ORCAMENTO DATETIME NOT NULL " & vbNewLine
+        Sql &= " 				ADD DTA_ORCAMENTO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine
         Sql &= " 	  END " & vbNewLine
         Sql &= " 	  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'IDE_SEQFIS' AND OBJECT_ID =  " & vbNewLine
         Sql &= " 						   (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_ORCAMENTO')) " & vbNewLine
         Sql &= " 	  BEGIN " & vbNewLine
         Sql &= " 			ALTER TABLE TB_ITENS_ORCAMENTO " & vbNewLine
-        Sql &= " 				ADD IDE_SEQFIS INT NOT NULL " & vbNewLine
+        Sql &= " 				ADD IDE_SEQFIS INT NOT NULL DEFAULT (0) " & vbNewLine
         Sql &= " 	  END " & vbNewLine
         Sql &= " 	  IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_PRODUTO' AND OBJECT_ID =  " & vbNewLine
         Sql &= " 						   (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ITENS_ORCAMENTO')) " & vbNewLine

@@ -42,7 +42,7 @@ Partial Public Class Script
                         "						  NAME = 'COD_LOJA') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD  COD_LOJA VARCHAR(4) NOT NULL " & vbCrLf &
+                        "				ADD  COD_LOJA VARCHAR(4) NOT NULL DEFAULT ('') " & vbCrLf &
                         "        END " & vbCrLf &
                         " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
                         "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -50,7 +50,7 @@ Partial Public Class Script
                         "						  NAME = 'DTA_HRA_VENDA') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD DTA_HRA_VENDA DATETIME NOT NULL  " & vbCrLf &
+                        "				ADD DTA_HRA_VENDA DATETIME NOT NULL DEFAULT (GETDATE())  " & vbCrLf &
                         "        END " & vbCrLf &
                         " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
                         "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -58,7 +58,7 @@ Partial Public Class Script
                         "						  NAME = 'DTA_HRA_MOVCAIXA') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD  DTA_HRA_MOVCAIXA DATETIME NOT NULL " & vbCrLf &
+                        "				ADD  DTA_HRA_MOVCAIXA DATETIME NOT NULL DEFAULT (GETDATE()) " & vbCrLf &
                         "        END " & vbCrLf &
                         " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
                         "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -74,7 +74,7 @@ Partial Public Class Script
                         "						  NAME = 'ID_SEQFIS') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD  ID_SEQFIS DECIMAL(6, 0) NOT NULL " & vbCrLf &
+                        "				ADD  ID_SEQFIS DECIMAL(6, 0) NOT NULL DEFAULT (0) " & vbCrLf &
                         "        END " & vbCrLf &
                         " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
                         "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -82,7 +82,7 @@ Partial Public Class Script
                         "						  NAME = 'COD_CAIXA') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD COD_CAIXA VARCHAR(5) NOT NULL  " & vbCrLf &
+                        "				ADD COD_CAIXA VARCHAR(5) NOT NULL DEFAULT ('')  " & vbCrLf &
                         "        END " & vbCrLf &
                         " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
                         "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -98,7 +98,7 @@ Partial Public Class Script
                         "						  NAME = 'DSC_MOVCAIXA') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD DSC_MOVCAIXA VARCHAR(20) NOT NULL  " & vbCrLf &
+                        "				ADD DSC_MOVCAIXA VARCHAR(20) NOT NULL DEFAULT ('')  " & vbCrLf &
                         "        END " & vbCrLf &
                         " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
                         "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -106,7 +106,7 @@ Partial Public Class Script
                         "						  NAME = 'TIPO_MOVCAIXA') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD TIPO_MOVCAIXA CHAR(1) NOT NULL  " & vbCrLf &
+                        "				ADD TIPO_MOVCAIXA CHAR(1) NOT NULL DEFAULT ('')  " & vbCrLf &
                         "        END " & vbCrLf &
                         " 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
                         "					WHERE OBJECT_ID =  " & vbCrLf &
@@ -122,7 +122,7 @@ Partial Public Class Script
                         "						  NAME = 'VLR_MOVCAIXA') " & vbCrLf &
                         "         BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_VDA_MOVCAIXA " & vbCrLf &
-                        "				ADD VLR_MOVCAIXA DECIMAL(12, 3) NOT NULL  " & vbCrLf &
+                        "				ADD VLR_MOVCAIXA DECIMAL(12, 3) NOT NULL DEFAULT (0)  " & vbCrLf &
                         "        END " & vbCrLf &
                         " END " & vbCrLf
 
@@ -187,7 +187,7 @@ Partial Public Class Script
                             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_MOVIMENTACAO')) " & vbCrLf &
                             " 		BEGIN " & vbCrLf &
                             " 				ALTER TABLE TB_MOVIMENTACAO " & vbCrLf &
-                            " 					ADD NRO_MOVIMENTACAO VARCHAR(15) NOT NULL " & vbCrLf &
+                            " 					ADD NRO_MOVIMENTACAO VARCHAR(15) NOT NULL DEFAULT ('') " & vbCrLf &
                             " 		END " & vbCrLf
             Movimentacao &= " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_MOVIMENTACAO' AND  " & vbCrLf &
                             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_MOVIMENTACAO')) " & vbCrLf &
@@ -199,7 +199,7 @@ Partial Public Class Script
                             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_MOVIMENTACAO')) " & vbCrLf &
                             " 		BEGIN " & vbCrLf &
                             " 				ALTER TABLE TB_MOVIMENTACAO " & vbCrLf &
-                            " 					ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                            " 					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                             " 		END	 " & vbCrLf
             Movimentacao &= " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_OCORRENCIA_ESTOQUE' AND  " & vbCrLf &
                             " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_MOVIMENTACAO')) " & vbCrLf &
@@ -317,13 +317,13 @@ Partial Public Class Script
                             " 					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_MUNICIPIO')) " & vbCrLf &
                             " 		BEGIN " & vbCrLf &
                             " 			 ALTER TABLE TB_MUNICIPIO " & vbCrLf &
-                            " 				ADD COD_MUNICIPIO VARCHAR(10) NOT NULL " & vbCrLf &
+                            " 				ADD COD_MUNICIPIO VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                             " 		END " & vbCrLf &
                             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'UF' AND  " & vbCrLf &
                             " 					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_MUNICIPIO')) " & vbCrLf &
                             " 		BEGIN " & vbCrLf &
                             " 			 ALTER TABLE TB_MUNICIPIO " & vbCrLf &
-                            " 				ADD UF VARCHAR(2) NOT NULL " & vbCrLf &
+                            " 				ADD UF VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                             " 		END " & vbCrLf &
                             " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_MUNICIPIO' AND  " & vbCrLf &
                             " 					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_MUNICIPIO')) " & vbCrLf &
@@ -379,7 +379,7 @@ Partial Public Class Script
                             "						  NAME = 'COD_MVA') " & vbCrLf &
                             "        BEGIN " & vbCrLf &
                             "			ALTER TABLE TB_MVA " & vbCrLf &
-                            "				ADD  COD_MVA VARCHAR(7) NOT NULL " & vbCrLf &
+                            "				ADD  COD_MVA VARCHAR(7) NOT NULL DEFAULT ('') " & vbCrLf &
                             " " & vbCrLf &
                             "        End " & vbCrLf &
                             "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -388,7 +388,7 @@ Partial Public Class Script
                             "						  NAME = 'DSC_MVA') " & vbCrLf &
                             "        BEGIN " & vbCrLf &
                             "			ALTER TABLE TB_MVA " & vbCrLf &
-                            "				ADD  DSC_MVA VARCHAR(50) NOT NULL " & vbCrLf &
+                            "				ADD  DSC_MVA VARCHAR(50) NOT NULL DEFAULT ('') " & vbCrLf &
                             " " & vbCrLf &
                             "        End " & vbCrLf &
                             "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &

@@ -27,32 +27,32 @@ Partial Public Class Script
                      " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NFE')) " & vbNewLine &
                      " 	BEGIN " & vbNewLine &
                      " 			ALTER TABLE TB_NFE " & vbNewLine &
-                     " 				ADD NRO_NFE VARCHAR(10) NOT NULL " & vbNewLine &
+                     " 				ADD NRO_NFE VARCHAR(10) NOT NULL DEFAULT '' " & vbNewLine &
                      " 	END " & vbNewLine &
                      " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbNewLine &
                      " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NFE')) " & vbNewLine &
                      " 	BEGIN " & vbNewLine &
                      " 			ALTER TABLE TB_NFE " & vbNewLine &
-                     " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                     " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT '' " & vbNewLine &
                      "  " & vbNewLine &
                      " 	END " & vbNewLine &
                      " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_SERIE' AND  " & vbNewLine &
                      " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NFE')) " & vbNewLine &
                      " 	BEGIN " & vbNewLine &
                      " 			ALTER TABLE TB_NFE " & vbNewLine &
-                     " 				ADD NRO_SERIE VARCHAR(3) NOT NULL " & vbNewLine &
+                     " 				ADD NRO_SERIE VARCHAR(3) NOT NULL DEFAULT '' " & vbNewLine &
                      " 	END " & vbNewLine &
                      " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_MODELO' AND  " & vbNewLine &
                      " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NFE')) " & vbNewLine &
                      " 	BEGIN " & vbNewLine &
                      " 			ALTER TABLE TB_NFE " & vbNewLine &
-                     " 				ADD NRO_MODELO VARCHAR(5) NOT NULL " & vbNewLine &
+                     " 				ADD NRO_MODELO VARCHAR(5) NOT NULL DEFAULT '' " & vbNewLine &
                      " 	END " & vbNewLine &
                      " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'STS_NFE' AND  " & vbNewLine &
                      " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NFE')) " & vbNewLine &
                      " 	BEGIN " & vbNewLine &
                      " 			ALTER TABLE TB_NFE " & vbNewLine &
-                     " 				ADD  STS_NFE VARCHAR(2) NOT NULL " & vbNewLine &
+                     " 				ADD  STS_NFE VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                      " 	END " & vbNewLine &
                      " 	IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_USUARIO_SISTEMA' AND  " & vbNewLine &
                      " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NFE')) " & vbNewLine &

@@ -95,7 +95,7 @@ Partial Public Class Script
                         "						  NAME = 'COD_LOJA') " & vbCrLf &
                         "        BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_NOTA " & vbCrLf &
-                        "				ADD  COD_LOJA varchaR(10) NOT NULL " & vbCrLf &
+                        "				ADD  COD_LOJA varchaR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                         " " & vbCrLf &
                         "        END " & vbCrLf &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
@@ -212,7 +212,7 @@ Partial Public Class Script
                         "						  NAME = 'DTA_HRA_NOTA') " & vbCrLf &
                         "        BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_NOTA " & vbCrLf &
-                        "				ADD  DTA_HRA_NOTA datetime NOT NULL " & vbCrLf &
+                        "				ADD  DTA_HRA_NOTA datetime NOT NULL DEFAULT (GETDATE()) " & vbCrLf &
                         " " & vbCrLf &
                         "        END " & vbCrLf &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &
@@ -311,7 +311,7 @@ Partial Public Class Script
                         "						  NAME = 'NRO_CNPJ') " & vbCrLf &
                         "        BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_NOTA " & vbCrLf &
-                        "				ADD  NRO_CNPJ varchar(14) NOT NULL " & vbCrLf &
+                        "				ADD  NRO_CNPJ varchar(14) NOT NULL DEFAULT ('') " & vbCrLf &
                         " " & vbCrLf &
                         "        END " & vbCrLf &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -347,7 +347,7 @@ Partial Public Class Script
                         "						  NAME = 'NRO_NOTA') " & vbCrLf &
                         "        BEGIN " & vbCrLf &
                         "			ALTER TABLE TB_NOTA " & vbCrLf &
-                        "				ADD  NRO_NOTA varchar(15) NOT NULL " & vbCrLf &
+                        "				ADD  NRO_NOTA varchar(15) NOT NULL DEFAULT ('') " & vbCrLf &
                         " " & vbCrLf &
                         "        END " & vbCrLf &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbCrLf &

@@ -58,25 +58,25 @@ Partial Public Class Script
                                                        " 							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTOS')) " & vbNewLine &
                                                        " 	    BEGIN " & vbNewLine &
                                                        " 				ALTER TABLE TB_ORCAMENTOS " & vbNewLine &
-                                                       " 					ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL " & vbNewLine &
+                                                       " 					ADD NRO_ORCAMENTO VARCHAR(15) NOT NULL DEFAULT ('') " & vbNewLine &
                                                        " 	    END " & vbNewLine &
                                                        " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ORCAMENTO' AND OBJECT_ID =  " & vbNewLine &
                                                        " 							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTOS')) " & vbNewLine &
                                                        " 	    BEGIN " & vbNewLine &
                                                        " 				ALTER TABLE TB_ORCAMENTOS " & vbNewLine &
-                                                       " 					ADD DTA_ORCAMENTO DATETIME NOT NULL " & vbNewLine &
+                                                       " 					ADD DTA_ORCAMENTO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine &
                                                        " 	    END " & vbNewLine &
                                                        " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID =  " & vbNewLine &
                                                        " 							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTOS')) " & vbNewLine &
                                                        " 	    BEGIN " & vbNewLine &
                                                        " 				ALTER TABLE TB_ORCAMENTOS " & vbNewLine &
-                                                       " 					ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                                                       " 					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                                                        " 	    END " & vbNewLine &
                                                        " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'STS_ORCAMENTO' AND OBJECT_ID =  " & vbNewLine &
                                                        " 							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTOS')) " & vbNewLine &
                                                        " 	    BEGIN " & vbNewLine &
                                                        " 				ALTER TABLE TB_ORCAMENTOS " & vbNewLine &
-                                                       " 					ADD STS_ORCAMENTO VARCHAR(1) NOT NULL  " & vbNewLine &
+                                                       " 					ADD STS_ORCAMENTO VARCHAR(1) NOT NULL DEFAULT ('')  " & vbNewLine &
                                                        " 	    END " & vbNewLine &
                                                        " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_ATENDENTE' AND OBJECT_ID =  " & vbNewLine &
                                                        " 							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_ORCAMENTOS')) " & vbNewLine &

@@ -40,19 +40,19 @@ Partial Public Class Script
                         " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PONTO')) " & vbNewLine &
                         " 		BEGIN " & vbNewLine &
                         " 			 ALTER TABLE TB_PONTO  " & vbNewLine &
-                        " 				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                        " 				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                         " 		END " & vbNewLine &
                         " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_USUARIO_SISTEMA' AND " & vbNewLine &
                         " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PONTO')) " & vbNewLine &
                         " 		BEGIN " & vbNewLine &
                         " 			 ALTER TABLE TB_PONTO  " & vbNewLine &
-                        " 				ADD COD_USUARIO_SISTEMA VARCHAR(5) NOT NULL " & vbNewLine &
+                        " 				ADD COD_USUARIO_SISTEMA VARCHAR(5) NOT NULL DEFAULT ('') " & vbNewLine &
                         " 		END " & vbNewLine &
                         " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_PONTO' AND " & vbNewLine &
                         " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PONTO')) " & vbNewLine &
                         " 		BEGIN " & vbNewLine &
                         " 			 ALTER TABLE TB_PONTO  " & vbNewLine &
-                        " 				ADD  DTA_PONTO DATE NOT NULL " & vbNewLine &
+                        " 				ADD  DTA_PONTO DATE NOT NULL DEFAULT (GETDATE()) " & vbNewLine &
                         " 		END " & vbNewLine &
                         " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'HRA_ENTRADA_1' AND " & vbNewLine &
                         " 							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PONTO')) " & vbNewLine &
@@ -168,19 +168,19 @@ Partial Public Class Script
                                     " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRECO')) " & vbNewLine &
                                     " 		BEGIN " & vbNewLine &
                                     " 				ALTER TABLE TB_PRECO  " & vbNewLine &
-                                    " 					ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                                    " 					ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                                     " 		END " & vbNewLine &
                                     " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_PRODUTO' AND  " & vbNewLine &
                                     " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRECO')) " & vbNewLine &
                                     " 		BEGIN " & vbNewLine &
                                     " 				ALTER TABLE TB_PRECO  " & vbNewLine &
-                                    " 					ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine &
+                                    " 					ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbNewLine &
                                     " 		END " & vbNewLine &
                                     " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_VALIDADE' AND  " & vbNewLine &
                                     " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRECO')) " & vbNewLine &
                                     " 		BEGIN " & vbNewLine &
                                     " 				ALTER TABLE TB_PRECO  " & vbNewLine &
-                                    " 					ADD DTA_VALIDADE DATETIME NOT NULL " & vbNewLine &
+                                    " 					ADD DTA_VALIDADE DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine &
                                     " 		END " & vbNewLine &
                                     " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_PRODUTO' AND  " & vbNewLine &
                                     " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRECO')) " & vbNewLine &
@@ -279,13 +279,13 @@ Partial Public Class Script
                                   "							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRECO_FORNECEDOR')) " & vbNewLine &
                                   "		BEGIN " & vbNewLine &
                                   "			ALTER TABLE TB_PRECO_FORNECEDOR " & vbNewLine &
-                                  "				ADD COD_FABRICANTE VARCHAR(7) NOT NULL " & vbNewLine &
+                                  "				ADD COD_FABRICANTE VARCHAR(7) NOT NULL DEFAULT ('') " & vbNewLine &
                                   "		END " & vbNewLine &
                                   "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbNewLine &
                                   "							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRECO_FORNECEDOR')) " & vbNewLine &
                                   "		BEGIN " & vbNewLine &
                                   "			ALTER TABLE TB_PRECO_FORNECEDOR " & vbNewLine &
-                                  "				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                                  "				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                                   "		END " & vbNewLine &
                                   "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_USUARIO' AND  " & vbNewLine &
                                   "							 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRECO_FORNECEDOR')) " & vbNewLine &
@@ -352,7 +352,7 @@ Partial Public Class Script
                   "								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PREMIO'))" & vbNewLine &
                   "		BEGIN" & vbNewLine &
                   "			   ALTER TABLE TB_PREMIO" & vbNewLine &
-                  "				  ADD COD_PREMIO VARCHAR(3) NOT NULL " & vbNewLine &
+                  "				  ADD COD_PREMIO VARCHAR(3) NOT NULL DEFAULT ('') " & vbNewLine &
                   "		END" & vbNewLine &
                   "		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                   "								 WHERE NAME = 'DSC_PREMIO' AND " & vbNewLine &
@@ -373,7 +373,7 @@ Partial Public Class Script
                   "								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PREMIO'))" & vbNewLine &
                   "		BEGIN" & vbNewLine &
                   "			   ALTER TABLE TB_PREMIO" & vbNewLine &
-                  "				  ADD COD_TIPO_PREMIO VARCHAR(3) NOT NULL" & vbNewLine &
+                  "				  ADD COD_TIPO_PREMIO VARCHAR(3) NOT NULL DEFAULT ('')" & vbNewLine &
                   "		END" & vbNewLine &
                   "		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                   "								 WHERE NAME = 'FLAG_GERAL' AND " & vbNewLine &
@@ -437,21 +437,21 @@ Partial Public Class Script
                   "								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PREMIO_LOJA'))" & vbNewLine &
                   "		BEGIN" & vbNewLine &
                   "			   ALTER TABLE TB_PREMIO_LOJA" & vbNewLine &
-                  "				  ADD COD_PREMIO VARCHAR(3) NOT NULL" & vbNewLine &
+                  "				  ADD COD_PREMIO VARCHAR(3) NOT NULL DEFAULT ('')" & vbNewLine &
                   "		END" & vbNewLine &
                   "		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                   "								 WHERE NAME = 'COD_LOJA' AND " & vbNewLine &
                   "								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PREMIO_LOJA'))" & vbNewLine &
                   "		BEGIN" & vbNewLine &
                   "			   ALTER TABLE TB_PREMIO_LOJA" & vbNewLine &
-                  "				  ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine &
+                  "				  ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbNewLine &
                   "		END" & vbNewLine &
                   "		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                   "								 WHERE NAME = 'COD_TIPO_PREMIO' AND " & vbNewLine &
                   "								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PREMIO_LOJA'))" & vbNewLine &
                   "		BEGIN" & vbNewLine &
                   "			   ALTER TABLE TB_PREMIO_LOJA" & vbNewLine &
-                  "				  ADD COD_TIPO_PREMIO VARCHAR(3) NOT NULL" & vbNewLine &
+                  "				  ADD COD_TIPO_PREMIO VARCHAR(3) NOT NULL DEFAULT ('')" & vbNewLine &
                   "		END" & vbNewLine &
                   "		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                   "								 WHERE NAME = 'DTA_ULT_ALTERACAO' AND " & vbNewLine &

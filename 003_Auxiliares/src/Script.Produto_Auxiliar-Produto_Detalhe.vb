@@ -39,13 +39,13 @@ Partial Public Class Script
                  "						 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRODUTO_AUXILIAR'))" & vbNewLine & _
                  "	 BEGIN" & vbNewLine & _
                  "			ALTER TABLE TB_PRODUTO_AUXILIAR " & vbNewLine & _
-                 "				ADD COD_PRODUTO VARCHAR(14) NOT NULL" & vbNewLine & _
+                 "				ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT('')" & vbNewLine & _
                  "	 END" & vbNewLine & _
                  "	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND " & vbNewLine & _
                  "						 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRODUTO_AUXILIAR'))" & vbNewLine & _
                  "	 BEGIN" & vbNewLine & _
                  "			ALTER TABLE TB_PRODUTO_AUXILIAR " & vbNewLine & _
-                 "				ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine & _
+                 "				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT('')" & vbNewLine & _
                  "	 END" & vbNewLine & _
                  "	 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_PRODUTO' AND " & vbNewLine & _
                  "						 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_PRODUTO_AUXILIAR'))" & vbNewLine & _
@@ -174,7 +174,7 @@ Partial Public Class Script
                      "						  NAME = 'COD_PRODUTO') " & vbNewLine & _
                      "		BEGIN   " & vbNewLine & _
                      "			ALTER TABLE  TB_PRODUTO_BASICO" & vbNewLine & _
-                     "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine & _
+                     "				ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT('') " & vbNewLine & _
                      " " & vbNewLine & _
                      "		END   " & vbNewLine & _
                      "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine & _
@@ -433,7 +433,7 @@ Partial Public Class Script
                      "						  NAME = 'COD_DETALHE') " & vbNewLine & _
                      "		BEGIN   " & vbNewLine & _
                      "			ALTER TABLE  TB_PRODUTO_DETALHE " & vbNewLine & _
-                     "				ADD  COD_DETALHE VARCHAR(14) NOT NULL " & vbNewLine & _
+                     "				ADD  COD_DETALHE VARCHAR(14) NOT NULL DEFAULT('') " & vbNewLine & _
                      " " & vbNewLine & _
                      "		END   " & vbNewLine & _
                      "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine & _
@@ -442,7 +442,7 @@ Partial Public Class Script
                      "						  NAME = 'DSC_DETALHE') " & vbNewLine & _
                      "		BEGIN   " & vbNewLine & _
                      "			ALTER TABLE  TB_PRODUTO_DETALHE " & vbNewLine & _
-                     "				ADD  DSC_DETALHE VARCHAR(100) NOT NULL " & vbNewLine & _
+                     "				ADD  DSC_DETALHE VARCHAR(100) NOT NULL DEFAULT('') " & vbNewLine & _
                      " " & vbNewLine & _
                      "		END   " & vbNewLine & _
                      "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine & _

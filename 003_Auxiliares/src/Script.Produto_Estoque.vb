@@ -107,7 +107,7 @@ Partial Public Class Script
                                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_PRODUTO') " & vbNewLine &
                                         vbTab & vbTab & "BEGIN   " & vbNewLine &
                                             vbTab & vbTab & vbTab & "ALTER TABLE  TB_PRODUTO_ESTOQUE" & vbNewLine &
-                                            vbTab & vbTab & vbTab & vbTab & "ADD  COD_PRODUTO VARCHAR(14) NOT NULL " & vbNewLine & vbNewLine &
+                                            vbTab & vbTab & vbTab & vbTab & "ADD  COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbNewLine & vbNewLine &
                                         vbTab & vbTab & "END   " & vbNewLine &
                                     vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
                                             vbTab & vbTab & vbTab & vbTab & vbTab & "WHERE OBJECT_ID =   " & vbNewLine &
@@ -115,7 +115,7 @@ Partial Public Class Script
                                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_LOJA') " & vbNewLine &
                                         vbTab & vbTab & "BEGIN   " & vbNewLine &
                                             vbTab & vbTab & vbTab & "ALTER TABLE  TB_PRODUTO_ESTOQUE" & vbNewLine &
-                                            vbTab & vbTab & vbTab & vbTab & "ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine & vbNewLine &
+                                            vbTab & vbTab & vbTab & vbTab & "ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine & vbNewLine &
                                         vbTab & vbTab & "END   " & vbNewLine &
                                     vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
                                             vbTab & vbTab & vbTab & vbTab & vbTab & "WHERE OBJECT_ID =   " & vbNewLine &

@@ -24,13 +24,13 @@ Partial Public Class Script
                                  " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_RAMO')) " & vbCrLf &
                                  " 		 BEGIN " & vbCrLf &
                                  " 				ALTER TABLE TB_RAMO " & vbCrLf &
-                                 " 					ADD COD_RAMO VARCHAR(2) NOT NULL " & vbCrLf &
+                                 " 					ADD COD_RAMO VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                                  " 		 END " & vbCrLf &
                                  " 		 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_RAMO' AND  " & vbCrLf &
                                  " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_RAMO')) " & vbCrLf &
                                  " 		 BEGIN " & vbCrLf &
                                  " 				ALTER TABLE TB_RAMO " & vbCrLf &
-                                 " 					ADD DSC_RAMO VARCHAR(50) NOT NULL " & vbCrLf &
+                                 " 					ADD DSC_RAMO VARCHAR(50) NOT NULL DEFAULT ('') " & vbCrLf &
                                  " 		 END " & vbCrLf &
                                  " 		 IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND  " & vbCrLf &
                                  " 						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_RAMO')) " & vbCrLf &
@@ -82,7 +82,7 @@ Partial Public Class Script
                                  " 														WHERE NAME = 'TB_RECEITUARIO')) " & vbCrLf &
                                  " 		BEGIN " & vbCrLf &
                                  " 			  ALTER TABLE TB_RECEITUARIO " & vbCrLf &
-                                 " 				ADD COD_RECEITUARIO VARCHAR(2) NOT NULL " & vbCrLf &
+                                 " 				ADD COD_RECEITUARIO VARCHAR(2) NOT NULL DEFAULT ('') " & vbCrLf &
                                  " 		END " & vbCrLf &
                                  " 		IF NOT EXISTS(SELECT NAME FROM sys.columns WHERE name = 'DSC_RECEITUARIO' AND  " & vbCrLf &
                                  " 								   OBJECT_ID = (SELECT OBJECT_ID FROM sys.tables  " & vbCrLf &
@@ -162,7 +162,7 @@ Partial Public Class Script
                                  " 		BEGIN " & vbCrLf &
                                  " 		 " & vbCrLf &
                                  " 			ALTER TABLE TB_REDUCAO  " & vbCrLf &
-                                 " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL " & vbCrLf &
+                                 " 				ADD COD_PRODUTO VARCHAR(14) NOT NULL DEFAULT ('') " & vbCrLf &
                                  "  " & vbCrLf &
                                  " 		END " & vbCrLf &
                                  " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
@@ -172,7 +172,7 @@ Partial Public Class Script
                                  " 		BEGIN " & vbCrLf &
                                  " 		 " & vbCrLf &
                                  " 			ALTER TABLE TB_REDUCAO  " & vbCrLf &
-                                 " 				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf &
+                                 " 				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                                  " 					  " & vbCrLf &
                                  " 		END " & vbCrLf &
                                  " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS  " & vbCrLf &
@@ -274,13 +274,13 @@ Partial Public Class Script
                                  " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_REGIME'))" & vbCrLf &
                                  " 		BEGIN" & vbCrLf &
                                  " 				ALTER TABLE TB_REGIME " & vbCrLf &
-                                 " 					ADD COD_REGIME VARCHAR(2) NOT NULL" & vbCrLf &
+                                 " 					ADD COD_REGIME VARCHAR(2) NOT NULL DEFAULT ('')" & vbCrLf &
                                  " 		END" & vbCrLf &
                                  " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_REGIME' AND" & vbCrLf &
                                  " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_REGIME'))" & vbCrLf &
                                  " 		BEGIN" & vbCrLf &
                                  " 				ALTER TABLE TB_REGIME " & vbCrLf &
-                                 " 					ADD DSC_REGIME VARCHAR(100) NOT NULL" & vbCrLf &
+                                 " 					ADD DSC_REGIME VARCHAR(100) NOT NULL DEFAULT ('')" & vbCrLf &
                                  " 		END" & vbCrLf &
                                  " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND" & vbCrLf &
                                  " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_REGIME'))" & vbCrLf &
@@ -322,7 +322,7 @@ Partial Public Class Script
                                  "						  NAME = 'COD_SETOR') " & vbCrLf &
                                  "        BEGIN " & vbCrLf &
                                  "			ALTER TABLE TB_SETOR " & vbCrLf &
-                                 "				ADD  COD_SETOR varchar(2) not null " & vbCrLf &
+                                 "				ADD  COD_SETOR varchar(2) not null DEFAULT ('') " & vbCrLf &
                                  " " & vbCrLf &
                                  "        END " & vbCrLf &
                                  "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -331,7 +331,7 @@ Partial Public Class Script
                                  "						  NAME = 'DSC_SETOR') " & vbCrLf &
                                  "        BEGIN " & vbCrLf &
                                  "			ALTER TABLE TB_SETOR " & vbCrLf &
-                                 "				ADD  DSC_SETOR varchar(40) not null " & vbCrLf &
+                                 "				ADD  DSC_SETOR varchar(40) not null DEFAULT ('') " & vbCrLf &
                                  " " & vbCrLf &
                                  "        END " & vbCrLf &
                                  "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &
@@ -383,7 +383,7 @@ Partial Public Class Script
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_SHP')) " & vbCrLf &
                                 " 		BEGIN " & vbCrLf &
                                 " 				ALTER TABLE TB_SHP " & vbCrLf &
-                                " 					ADD COD_LOJA VARCHAR(4) NOT NULL " & vbCrLf &
+                                " 					ADD COD_LOJA VARCHAR(4) NOT NULL DEFAULT ('') " & vbCrLf &
                                 " 		END " & vbCrLf &
                                 " 		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'FLG_SHP' AND  " & vbCrLf &
                                 " 							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_SHP')) " & vbCrLf &
@@ -445,7 +445,7 @@ Partial Public Class Script
                                 "						  NAME = 'COD_SITUACAO') " & vbCrLf &
                                 "		BEGIN   " & vbCrLf &
                                 "			ALTER TABLE  TB_SITUACAO " & vbCrLf &
-                                "				ADD  COD_SITUACAO VARCHAR(10) NOT NULL " & vbCrLf &
+                                "				ADD  COD_SITUACAO VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf &
                                 " " & vbCrLf &
                                 "		END   " & vbCrLf &
                                 "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf &

@@ -30,21 +30,21 @@ Partial Public Class Script
                                 "								 AND NAME = 'COD_TIPO_CONCILIACAO') " & vbNewLine &
                                 "   BEGIN " & vbNewLine &
                                 "			ALTER TABLE TB_TIPO_CONCILIACAO " & vbNewLine &
-                                "				ADD COD_TIPO_CONCILIACAO int NOT NULL " & vbNewLine &
+                                "				ADD COD_TIPO_CONCILIACAO int NOT NULL DEFAULT (0) " & vbNewLine &
                                 "   END " & vbNewLine &
                                 "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                 "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_TIPO_CONCILIACAO') " & vbNewLine &
                                 " 								 AND NAME = 'DSC_TIPO_CONCILIACAO') " & vbNewLine &
                                 "   BEGIN " & vbNewLine &
                                 "			ALTER TABLE TB_TIPO_CONCILIACAO " & vbNewLine &
-                                "				ADD  DSC_TIPO_CONCILIACAO varchar(100) NOT NULL " & vbNewLine &
+                                "				ADD  DSC_TIPO_CONCILIACAO varchar(100) NOT NULL DEFAULT ('') " & vbNewLine &
                                 "    END " & vbNewLine &
                                 "	 IF NOT EXISTS (SELECT NAME FROM sys.columns WHERE OBJECT_ID = " & vbNewLine &
                                 "								(SELECT OBJECT_ID FROM sys.tables WHERE name = 'TB_TIPO_CONCILIACAO') " & vbNewLine &
                                 "								 AND NAME = 'DSC_SUBTIPO_CONCILIACAO') " & vbNewLine &
                                 "   BEGIN " & vbNewLine &
                                 "			ALTER TABLE TB_TIPO_CONCILIACAO " & vbNewLine &
-                                "				ADD DSC_SUBTIPO_CONCILIACAO varchar(100) NOT NULL " & vbNewLine &
+                                "				ADD DSC_SUBTIPO_CONCILIACAO varchar(100) NOT NULL DEFAULT ('') " & vbNewLine &
                                 "   END " & vbNewLine &
                                 "END " & vbNewLine
 
@@ -124,7 +124,7 @@ Partial Public Class Script
                            " 						  NAME = 'COD_TIPO_CONTATO')  " & vbNewLine &
                            "        BEGIN  " & vbNewLine &
                            "			ALTER TABLE TB_TIPO_CONTATO  " & vbNewLine &
-                           "				ADD COD_TIPO_CONTATO decimal(2,0) not null  " & vbNewLine &
+                           "				ADD COD_TIPO_CONTATO decimal(2,0) not null DEFAULT (0)  " & vbNewLine &
                            "  " & vbNewLine &
                            "        END  " & vbNewLine &
                            "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -133,7 +133,7 @@ Partial Public Class Script
                            "						  NAME = 'DSC_TIPO_CONTATO')  " & vbNewLine &
                            "        BEGIN  " & vbNewLine &
                            "			ALTER TABLE TB_TIPO_CONTATO  " & vbNewLine &
-                           "				ADD  DSC_TIPO_CONTATO varchar(20) not null  " & vbNewLine &
+                           "				ADD  DSC_TIPO_CONTATO varchar(20) not null DEFAULT ('')  " & vbNewLine &
                            "  " & vbNewLine &
                            "        END  " & vbNewLine &
                            "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -184,13 +184,13 @@ Partial Public Class Script
                      "					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_CUPOM')) " & vbNewLine &
                      "		BEGIN " & vbNewLine &
                      "				ALTER TABLE TB_TIPO_CUPOM " & vbNewLine &
-                     "					ADD COD_TIPO_CUPOM VARCHAR(3) NOT NULL " & vbNewLine &
+                     "					ADD COD_TIPO_CUPOM VARCHAR(3) NOT NULL DEFAULT ('') " & vbNewLine &
                      "		END " & vbNewLine &
                      "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_TIPO_CUPOM' AND " & vbNewLine &
                      "					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_CUPOM')) " & vbNewLine &
                      "		BEGIN " & vbNewLine &
                      "				ALTER TABLE TB_TIPO_CUPOM " & vbNewLine &
-                     "					ADD DSC_TIPO_CUPOM VARCHAR (50) NOT NULL " & vbNewLine &
+                     "					ADD DSC_TIPO_CUPOM VARCHAR (50) NOT NULL DEFAULT ('') " & vbNewLine &
                      "		END " & vbNewLine &
                      "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND " & vbNewLine &
                      "					  OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_CUPOM')) " & vbNewLine &
@@ -228,7 +228,7 @@ Partial Public Class Script
                             "							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.tables WHERE name = 'TB_TIPO_DELETADO')) " & vbNewLine &
                             "		BEGIN " & vbNewLine &
                             "				ALTER TABLE TB_TIPO_DELETADO " & vbNewLine &
-                            "					ADD COD_TIPO_DELETADO VARCHAR(1) NOT NULL " & vbNewLine &
+                            "					ADD COD_TIPO_DELETADO VARCHAR(1) NOT NULL DEFAULT ('') " & vbNewLine &
                             "				 " & vbNewLine &
                             "		END " & vbNewLine &
                             "" & vbNewLine &
@@ -289,7 +289,7 @@ Partial Public Class Script
                             "						  NAME = 'COD_TIPO_DESCONTO')  " & vbNewLine &
                             "        BEGIN  " & vbNewLine &
                             "			ALTER TABLE TB_TIPO_DESCONTO  " & vbNewLine &
-                            "				ADD  COD_TIPO_DESCONTO decimal(3,0) not null  " & vbNewLine &
+                            "				ADD  COD_TIPO_DESCONTO decimal(3,0) not null DEFAULT (0)  " & vbNewLine &
                             "  " & vbNewLine &
                             "        END  " & vbNewLine &
                             "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -298,7 +298,7 @@ Partial Public Class Script
                             "						  NAME = 'DSC_TIPO_DESCONTO')  " & vbNewLine &
                             "        BEGIN  " & vbNewLine &
                             "			ALTER TABLE TB_TIPO_DESCONTO  " & vbNewLine &
-                            "				ADD  DSC_TIPO_DESCONTO varchar(40) not null  " & vbNewLine &
+                            "				ADD  DSC_TIPO_DESCONTO varchar(40) not null DEFAULT ('')  " & vbNewLine &
                             "  " & vbNewLine &
                             "        END  " & vbNewLine &
                             "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -354,7 +354,7 @@ Partial Public Class Script
                              "						  NAME = 'COD_TIPO_DOCUMENTO')  " & vbNewLine &
                              "        BEGIN  " & vbNewLine &
                              "			ALTER TABLE TB_TIPO_DOCUMENTO  " & vbNewLine &
-                             "				ADD  COD_TIPO_DOCUMENTO varchar(5) not null  " & vbNewLine &
+                             "				ADD  COD_TIPO_DOCUMENTO varchar(5) not null DEFAULT ('')  " & vbNewLine &
                              "  " & vbNewLine &
                              "        END  " & vbNewLine &
                              "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -363,7 +363,7 @@ Partial Public Class Script
                              "						  NAME = 'DSC_TIPO_DOCUMENTO')  " & vbNewLine &
                              "        BEGIN  " & vbNewLine &
                              "			ALTER TABLE TB_TIPO_DOCUMENTO  " & vbNewLine &
-                             "				ADD  DSC_TIPO_DOCUMENTO varchar(25) not null  " & vbNewLine &
+                             "				ADD  DSC_TIPO_DOCUMENTO varchar(25) not null DEFAULT ('')  " & vbNewLine &
                              "  " & vbNewLine &
                              "        END  " & vbNewLine &
                              "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -417,7 +417,7 @@ Partial Public Class Script
                             "						  NAME = 'COD_TIPO_ENDERECO')  " & vbNewLine &
                             "        BEGIN  " & vbNewLine &
                             "			ALTER TABLE TB_TIPO_ENDERECO  " & vbNewLine &
-                            "				ADD  COD_TIPO_ENDERECO decimal(2,0) not null  " & vbNewLine &
+                            "				ADD  COD_TIPO_ENDERECO decimal(2,0) not null DEFAULT (0)  " & vbNewLine &
                             "  " & vbNewLine &
                             "        End  " & vbNewLine &
                             "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS   " & vbNewLine &
@@ -426,7 +426,7 @@ Partial Public Class Script
                             "						  NAME = 'DSC_TIPO_ENDERECO')  " & vbNewLine &
                             "        BEGIN  " & vbNewLine &
                             "			ALTER TABLE TB_TIPO_ENDERECO  " & vbNewLine &
-                            "				ADD  DSC_TIPO_ENDERECO varchar(40) not null  " & vbNewLine &
+                            "				ADD  DSC_TIPO_ENDERECO varchar(40) not null DEFAULT ('')  " & vbNewLine &
                             "  " & vbNewLine &
                             "        End  " & vbNewLine &
                             "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS   " & vbNewLine &
@@ -482,7 +482,7 @@ Partial Public Class Script
                               "						  NAME = 'COD_TIPO_FABRICANTE') " & vbNewLine &
                               "		BEGIN   " & vbNewLine &
                               "			ALTER TABLE  TB_TIPO_FABRICANTE " & vbNewLine &
-                              "				ADD  COD_TIPO_FABRICANTE CHAR(1) NOT NULL " & vbNewLine &
+                              "				ADD  COD_TIPO_FABRICANTE CHAR(1) NOT NULL DEFAULT ('') " & vbNewLine &
                               " " & vbNewLine &
                               "		END   " & vbNewLine &
                               "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -491,7 +491,7 @@ Partial Public Class Script
                               "						  NAME = 'DSC_TIPO_FABRICANTE') " & vbNewLine &
                               "		BEGIN   " & vbNewLine &
                               "			ALTER TABLE  TB_TIPO_FABRICANTE " & vbNewLine &
-                              "				ADD  DSC_TIPO_FABRICANTE VARCHAR(40) NOT NULL " & vbNewLine &
+                              "				ADD  DSC_TIPO_FABRICANTE VARCHAR(40) NOT NULL DEFAULT ('') " & vbNewLine &
                               " " & vbNewLine &
                               "		END   " & vbNewLine &
                               "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -542,13 +542,13 @@ Partial Public Class Script
                           "							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_FIDELIDADE'))" & vbNewLine &
                           "		BEGIN" & vbNewLine &
                           "				ALTER TABLE TB_TIPO_FIDELIDADE" & vbNewLine &
-                          "					ADD COD_TIPO_FIDELIDADE VARCHAR(2) NOT NULL" & vbNewLine &
+                          "					ADD COD_TIPO_FIDELIDADE VARCHAR(2) NOT NULL DEFAULT ('')" & vbNewLine &
                           "		END" & vbNewLine &
                           "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_TIPO_FIDELIDADE' AND " & vbNewLine &
                           "							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_FIDELIDADE'))" & vbNewLine &
                           "		BEGIN" & vbNewLine &
                           "				ALTER TABLE TB_TIPO_FIDELIDADE" & vbNewLine &
-                          "					ADD DSC_TIPO_FIDELIDADE VARCHAR(100) NOT NULL" & vbNewLine &
+                          "					ADD DSC_TIPO_FIDELIDADE VARCHAR(100) NOT NULL DEFAULT ('')" & vbNewLine &
                           "		END" & vbNewLine &
                           "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND " & vbNewLine &
                           "							OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_FIDELIDADE'))" & vbNewLine &

@@ -107,7 +107,7 @@ Partial Public Class Script
                             "						  NAME = 'COD_TP_MOVCAIXA') " & vbNewLine &
                             "        BEGIN " & vbNewLine &
                             "			ALTER TABLE TB_TIPO_MOVCAIXA " & vbNewLine &
-                            "				ADD COD_TP_MOVCAIXA VARCHAR(15) NOT NULL  " & vbNewLine &
+                            "				ADD COD_TP_MOVCAIXA VARCHAR(15) NOT NULL DEFAULT ''  " & vbNewLine &
                             "        END " & vbNewLine
             ' The trailing END closes the ELSE block, which leaves the key check that follows
             ' outside both branches.
@@ -118,7 +118,7 @@ Partial Public Class Script
                             "						  NAME = 'DSC_TP_MOVCAIXA') " & vbNewLine &
                             "        BEGIN " & vbNewLine &
                             "			ALTER TABLE TB_TIPO_MOVCAIXA " & vbNewLine &
-                            "				ADD DSC_TP_MOVCAIXA VARCHAR(20) NOT NULL  " & vbNewLine &
+                            "				ADD DSC_TP_MOVCAIXA VARCHAR(20) NOT NULL DEFAULT ''  " & vbNewLine &
                             "        END " & vbNewLine &
                             " END " & vbNewLine
 
@@ -163,13 +163,13 @@ Partial Public Class Script
                                 "						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_MOVIMENTACAO'))" & vbNewLine &
                                 "		BEGIN" & vbNewLine &
                                 "				ALTER TABLE TB_TIPO_MOVIMENTACAO" & vbNewLine &
-                                "					ADD COD_MOVIMENTACAO VARCHAR(2) NOT NULL" & vbNewLine &
+                                "					ADD COD_MOVIMENTACAO VARCHAR(2) NOT NULL DEFAULT ''" & vbNewLine &
                                 "		END " & vbNewLine &
                                 "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_MOVIMENTACAO' AND " & vbNewLine &
                                 "						OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_MOVIMENTACAO'))" & vbNewLine &
                                 "		BEGIN" & vbNewLine &
                                 "				ALTER TABLE TB_TIPO_MOVIMENTACAO" & vbNewLine &
-                                "					ADD DSC_MOVIMENTACAO VARCHAR(50) NOT NULL" & vbNewLine &
+                                "					ADD DSC_MOVIMENTACAO VARCHAR(50) NOT NULL DEFAULT ''" & vbNewLine &
                                 "			" & vbNewLine &
                                 "		END " & vbNewLine &
                                 "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_ULT_ALTERACAO' AND " & vbNewLine &
@@ -219,7 +219,7 @@ Partial Public Class Script
                                  "						  NAME = 'COD_TIPO_OCORRENCIA') " & vbNewLine &
                                  "		BEGIN   " & vbNewLine &
                                  "			ALTER TABLE  TB_TIPO_OCORRENCIA " & vbNewLine &
-                                 "				ADD  COD_TIPO_OCORRENCIA VARCHAR(2) NOT NULL " & vbNewLine &
+                                 "				ADD  COD_TIPO_OCORRENCIA VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                                  " " & vbNewLine &
                                  "		END   " & vbNewLine &
                                  "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -282,7 +282,7 @@ Partial Public Class Script
                                 "						  NAME = 'COD_TIPO_OPERACAO') " & vbNewLine &
                                 "		   BEGIN   " & vbNewLine &
                                 "			      ALTER TABLE  TB_TIPO_OPERACAO " & vbNewLine &
-                                "				      ADD   COD_TIPO_OPERACAO VARCHAR(2) NOT NULL " & vbNewLine &
+                                "				      ADD   COD_TIPO_OPERACAO VARCHAR(2) NOT NULL DEFAULT '' " & vbNewLine &
                                 "		   END   " & vbNewLine &
                             "	      IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
                             "					WHERE OBJECT_ID =   " & vbNewLine &
@@ -290,7 +290,7 @@ Partial Public Class Script
                             "						  NAME = 'DSC_TIPO_OPERACAO') " & vbNewLine &
                             "		   BEGIN   " & vbNewLine &
                             "			      ALTER TABLE  TB_TIPO_OPERACAO " & vbNewLine &
-                            "				      ADD  DSC_TIPO_OPERACAO VARCHAR(50) NOT NULL " & vbNewLine &
+                            "				      ADD  DSC_TIPO_OPERACAO VARCHAR(50) NOT NULL DEFAULT '' " & vbNewLine &
                             "		   END   " & vbNewLine &
                             "	      IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
                             "					WHERE OBJECT_ID =   " & vbNewLine &
@@ -338,21 +338,21 @@ Partial Public Class Script
                                 " 								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_PLANO_CONTAS'))" & vbNewLine &
                                 " 		BEGIN" & vbNewLine &
                                 " 			   ALTER TABLE TB_TIPO_PLANO_CONTAS" & vbNewLine &
-                                " 				  ADD COD_TIPO_PLANO_CONTAS VARCHAR(5) NOT NULL" & vbNewLine &
+                                " 				  ADD COD_TIPO_PLANO_CONTAS VARCHAR(5) NOT NULL DEFAULT ''" & vbNewLine &
                                 " 		END" & vbNewLine &
                                 " 		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                                 " 								 WHERE NAME = 'DSC_TIPO_PLANO_CONTAS' AND " & vbNewLine &
                                 " 								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_PLANO_CONTAS'))" & vbNewLine &
                                 " 		BEGIN" & vbNewLine &
                                 " 			   ALTER TABLE TB_TIPO_PLANO_CONTAS" & vbNewLine &
-                                " 				  ADD DSC_TIPO_PLANO_CONTAS VARCHAR(50) NOT NULL" & vbNewLine &
+                                " 				  ADD DSC_TIPO_PLANO_CONTAS VARCHAR(50) NOT NULL DEFAULT ''" & vbNewLine &
                                 " 		END" & vbNewLine &
                                 " 		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                                 " 								 WHERE NAME = 'FLG_TIPO' AND " & vbNewLine &
                                 " 								 OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_PLANO_CONTAS'))" & vbNewLine &
                                 " 		BEGIN" & vbNewLine &
                                 " 			   ALTER TABLE TB_TIPO_PLANO_CONTAS" & vbNewLine &
-                                " 				  ADD FLG_TIPO VARCHAR(2) NOT NULL" & vbNewLine &
+                                " 				  ADD FLG_TIPO VARCHAR(2) NOT NULL DEFAULT ''" & vbNewLine &
                                 " 		END" & vbNewLine &
                                 " 		IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                                 " 								 WHERE NAME = 'DTA_ULT_ALTERACAO' AND " & vbNewLine &
@@ -395,7 +395,7 @@ Partial Public Class Script
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TIPO_PREMIO'))" & vbNewLine &
                             vbTab & vbTab & "BEGIN" & vbNewLine &
                             vbTab & vbTab & vbTab & "   ALTER TABLE TB_TIPO_PREMIO" & vbNewLine &
-                            vbTab & vbTab & vbTab & vbTab & "  ADD COD_TIPO_PREMIO VARCHAR(3) NOT NULL " & vbNewLine &
+                            vbTab & vbTab & vbTab & vbTab & "  ADD COD_TIPO_PREMIO VARCHAR(3) NOT NULL DEFAULT '' " & vbNewLine &
                             vbTab & vbTab & "END" & vbNewLine &
                             vbTab & vbTab & "IF NOT EXISTS ( SELECT NAME FROM SYS.COLUMNS " & vbNewLine &
                             vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & " WHERE NAME = 'DSC_TIPO_PREMIO' AND " & vbNewLine &
@@ -455,7 +455,7 @@ Partial Public Class Script
                         "						  NAME = 'COD_TIPO_PRODUTO')" & vbNewLine &
                         "		BEGIN   " & vbNewLine &
                         "			ALTER TABLE  TB_TIPO_PRODUTO" & vbNewLine &
-                        "				ADD  COD_TIPO_PRODUTO NVARCHAR(2) NOT NULL" & vbNewLine &
+                        "				ADD  COD_TIPO_PRODUTO NVARCHAR(2) NOT NULL DEFAULT ''" & vbNewLine &
                         "" & vbNewLine &
                         "		END   " & vbNewLine &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -518,7 +518,7 @@ Partial Public Class Script
                         vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'COD_TIPO_OBS') " & vbNewLine &
                         "        BEGIN " & vbNewLine &
                         vbTab & vbTab & vbTab & "ALTER TABLE TB_TIPO_OBS " & vbNewLine &
-                        vbTab & vbTab & vbTab & vbTab & "ADD  COD_TIPO_OBS varchar(2) not null  " & vbNewLine &
+                        vbTab & vbTab & vbTab & vbTab & "ADD  COD_TIPO_OBS varchar(2) not null DEFAULT ''  " & vbNewLine &
                         " " & vbNewLine &
                         "        END " & vbNewLine &
                         vbTab & vbTab & "IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
@@ -527,7 +527,7 @@ Partial Public Class Script
                         vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & "  NAME = 'DESC_TIPO_OBS') " & vbNewLine &
                         "        BEGIN " & vbNewLine &
                         vbTab & vbTab & vbTab & "ALTER TABLE TB_TIPO_OBS " & vbNewLine &
-                        vbTab & vbTab & vbTab & vbTab & "ADD  DESC_TIPO_OBS varchar(25) not null " & vbNewLine &
+                        vbTab & vbTab & vbTab & vbTab & "ADD  DESC_TIPO_OBS varchar(25) not null DEFAULT '' " & vbNewLine &
                         " " & vbNewLine &
                         "        END " & vbNewLine &
                         "END " & vbNewLine

@@ -83,25 +83,25 @@ Partial Public Class Script
          "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
          "		BEGIN" & vbNewLine &
          "			 ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-         "				ADD NRO_TITULO_FINANCEIRO VARCHAR(15) NOT NULL" & vbNewLine &
+         "				ADD NRO_TITULO_FINANCEIRO VARCHAR(15) NOT NULL DEFAULT ('')" & vbNewLine &
          "		END" & vbNewLine &
          "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_RELACIONADO' AND OBJECT_ID = " & vbNewLine &
          "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
          "		BEGIN" & vbNewLine &
          "			 ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-         "				ADD COD_RELACIONADO VARCHAR(10) NOT NULL" & vbNewLine &
+         "				ADD COD_RELACIONADO VARCHAR(10) NOT NULL DEFAULT ('')" & vbNewLine &
          "		END" & vbNewLine &
          "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND OBJECT_ID = " & vbNewLine &
          "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
          "		BEGIN" & vbNewLine &
          "			 ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-         "				ADD COD_LOJA VARCHAR(10) NOT NULL" & vbNewLine &
+         "				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('')" & vbNewLine &
          "		END" & vbNewLine &
          "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_TITULO_FINANCEIRO' AND OBJECT_ID = " & vbNewLine &
          "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
          "		BEGIN" & vbNewLine &
          "			 ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-         "				ADD DTA_TITULO_FINANCEIRO DATETIME NOT NULL" & vbNewLine &
+         "				ADD DTA_TITULO_FINANCEIRO DATETIME NOT NULL DEFAULT (GETDATE())" & vbNewLine &
          "		END" & vbNewLine &
          "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DTA_VENCIMENTO' AND OBJECT_ID = " & vbNewLine &
          "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
@@ -246,7 +246,7 @@ Partial Public Class Script
          "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &
          "		BEGIN" & vbNewLine &
          "			 ALTER TABLE TB_TITULO_FINANCEIRO" & vbNewLine &
-         "				ADD NRO_PARCELA_ATUAL INT NOT NULL" & vbNewLine &
+         "				ADD NRO_PARCELA_ATUAL INT NOT NULL DEFAULT (0)" & vbNewLine &
          "		END" & vbNewLine &
          "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'NRO_PERIODO' AND OBJECT_ID = " & vbNewLine &
          "							 (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_TITULO_FINANCEIRO'))" & vbNewLine &

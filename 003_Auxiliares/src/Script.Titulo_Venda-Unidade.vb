@@ -32,7 +32,7 @@ BEGIN
 						  NAME = 'NRO_TITULO') 
         BEGIN 
 			ALTER TABLE TB_TITULO_VENDA 
-				ADD  NRO_TITULO VARCHAR(15) not null 
+				ADD  NRO_TITULO VARCHAR(15) not null DEFAULT ('') 
  
         END 
 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -41,7 +41,7 @@ BEGIN
 						  NAME = 'DTA_GERACAO_TITULO') 
         BEGIN 
 			ALTER TABLE TB_TITULO_VENDA 
-				ADD  DTA_GERACAO_TITULO datetime not null 
+				ADD  DTA_GERACAO_TITULO datetime not null DEFAULT (GETDATE()) 
  
         END 
 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -50,7 +50,7 @@ BEGIN
 						  NAME = 'COD_CLIENTE') 
         BEGIN 
 			ALTER TABLE TB_TITULO_VENDA 
-				ADD COD_CLIENTE varchar(7) not null 
+				ADD COD_CLIENTE varchar(7) not null DEFAULT ('') 
  
         END 
 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -59,7 +59,7 @@ BEGIN
 						  NAME = 'COD_CONSUMIDOR') 
         BEGIN 
  			ALTER TABLE TB_TITULO_VENDA 
-				ADD COD_CONSUMIDOR varchar(10) not null 
+				ADD COD_CONSUMIDOR varchar(10) not null DEFAULT ('') 
  
         END 
 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -68,7 +68,7 @@ BEGIN
 						  NAME = 'NRO_VENDA') 
         BEGIN 
 			ALTER TABLE TB_TITULO_VENDA 
-				ADD  NRO_VENDA varchar(7) not null  
+				ADD  NRO_VENDA varchar(7) not null DEFAULT ('')  
  
         END 
 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -77,7 +77,7 @@ BEGIN
 						  NAME = 'DTA_HRA_VENDA') 
         BEGIN 
 			ALTER TABLE TB_TITULO_VENDA 
-				ADD  DTA_HRA_VENDA datetime not null 
+				ADD  DTA_HRA_VENDA datetime not null DEFAULT (GETDATE()) 
  
         END 
 		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -86,7 +86,7 @@ BEGIN
 						  NAME = 'COD_LOJA') 
         BEGIN 
 			ALTER TABLE TB_TITULO_VENDA 
-				ADD  COD_LOJA varchar(4) not null 
+				ADD  COD_LOJA varchar(4) not null DEFAULT ('') 
  
         END 
 END 
@@ -344,7 +344,7 @@ BEGIN
 						  NAME = 'COD_TRIBUTACAO') 
 		BEGIN   
 			ALTER TABLE  TB_TRIBUTACAO 
-				ADD  COD_TRIBUTACAO CHAR(1) NOT NULL 
+				ADD  COD_TRIBUTACAO CHAR(1) NOT NULL DEFAULT ('') 
  
 		END   
 	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -441,7 +441,7 @@ BEGIN
 						  NAME = 'UF') 
 		BEGIN   
 			ALTER TABLE  TB_UF 
-				ADD  UF VARCHAR(2) NOT NULL 
+				ADD  UF VARCHAR(2) NOT NULL DEFAULT ('') 
  
 		END   
 	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -450,7 +450,7 @@ BEGIN
 						  NAME = 'DSC_UF') 
 		BEGIN   
 			ALTER TABLE  TB_UF 
-				ADD  DSC_UF VARCHAR(50) NOT NULL 
+				ADD  DSC_UF VARCHAR(50) NOT NULL DEFAULT ('') 
  
 		END   
 	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  
@@ -518,7 +518,7 @@ BEGIN
 						  NAME = 'COD_UNIDADE') 
 		BEGIN   
 			ALTER TABLE  TB_UNIDADE 
-				ADD  COD_UNIDADE NVARCHAR(2) NOT NULL 
+				ADD  COD_UNIDADE NVARCHAR(2) NOT NULL DEFAULT ('') 
  
 		END   
 	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  

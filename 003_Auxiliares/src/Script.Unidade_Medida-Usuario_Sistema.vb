@@ -39,7 +39,7 @@ Partial Public Class Script
                      & "						  NAME = 'DSC_UNIDADE_MEDIDA') " & vbCrLf _
                      & "		BEGIN   " & vbCrLf _
                      & "			ALTER TABLE  TB_UNIDADE_MEDIDA " & vbCrLf _
-                     & "				ADD  DSC_UNIDADE_MEDIDA VARCHAR(30) NOT NULL " & vbCrLf _
+                     & "				ADD  DSC_UNIDADE_MEDIDA VARCHAR(30) NOT NULL DEFAULT ('') " & vbCrLf _
                      & " " & vbCrLf _
                      & "		END   " & vbCrLf _
                      & "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbCrLf _
@@ -101,13 +101,13 @@ Partial Public Class Script
                  & "		                     OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_USUARIOS')) " & vbCrLf _
                  & "		BEGIN " & vbCrLf _
                  & "			ALTER TABLE TB_USUARIOS " & vbCrLf _
-                 & "				ADD COD_USUARIO VARCHAR(5) NOT NULL " & vbCrLf _
+                 & "				ADD COD_USUARIO VARCHAR(5) NOT NULL DEFAULT ('') " & vbCrLf _
                  & "		END " & vbCrLf _
                  & "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'COD_LOJA' AND  " & vbCrLf _
                  & "		                     OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_USUARIOS')) " & vbCrLf _
                  & "		BEGIN " & vbCrLf _
                  & "			ALTER TABLE TB_USUARIOS " & vbCrLf _
-                 & "				ADD COD_LOJA VARCHAR(10) NOT NULL " & vbCrLf _
+                 & "				ADD COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbCrLf _
                  & "		END " & vbCrLf _
                  & "		IF NOT EXISTS(SELECT NAME FROM SYS.COLUMNS WHERE NAME = 'DSC_USUARIO' AND  " & vbCrLf _
                  & "		                     OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_USUARIOS')) " & vbCrLf _
@@ -189,7 +189,7 @@ Partial Public Class Script
                                 & "						  NAME = 'COD_USUARIO_SISTEMA')  " & vbCrLf _
                                 & "    BEGIN " & vbCrLf _
                                 & "          ALTER TABLE TB_USUARIO_SISTEMA " & vbCrLf _
-                                & "             ADD  COD_USUARIO_SISTEMA varchar(5) NOT NULL" & vbCrLf _
+                                & "             ADD  COD_USUARIO_SISTEMA varchar(5) NOT NULL DEFAULT ('')" & vbCrLf _
                                 & "    END " & vbCrLf _
                                 & "	   IF NOT EXISTS (SELECT * FROM SYS.COLUMNS   " & vbCrLf _
                                 & "					WHERE OBJECT_ID =   " & vbCrLf _
@@ -197,7 +197,7 @@ Partial Public Class Script
                                 & "						  NAME = 'DSC_USUARIO_SISTEMA')  " & vbCrLf _
                                 & "    BEGIN " & vbCrLf _
                                 & "          ALTER TABLE TB_USUARIO_SISTEMA " & vbCrLf _
-                                & "             ADD  DSC_USUARIO_SISTEMA varchar(20) NOT NULL" & vbCrLf _
+                                & "             ADD  DSC_USUARIO_SISTEMA varchar(20) NOT NULL DEFAULT ('')" & vbCrLf _
                                 & "    END " & vbCrLf _
                                 & "	   IF NOT EXISTS (SELECT * FROM SYS.COLUMNS   " & vbCrLf _
                                 & "					WHERE OBJECT_ID =   " & vbCrLf _
@@ -285,7 +285,7 @@ Partial Public Class Script
                                 & "						  NAME = 'COD_FABRICANTE')  " & vbCrLf _
                                 & "    BEGIN " & vbCrLf _
                                 & "          ALTER TABLE TB_USUARIO_SISTEMA " & vbCrLf _
-                                & "             ADD  COD_FABRICANTE varchar(7) NOT NULL" & vbCrLf _
+                                & "             ADD  COD_FABRICANTE varchar(7) NOT NULL DEFAULT ('')" & vbCrLf _
                                 & "    END " & vbCrLf _
                                 & "	   IF NOT EXISTS (SELECT * FROM SYS.COLUMNS   " & vbCrLf _
                                 & "					WHERE OBJECT_ID =   " & vbCrLf _
@@ -301,7 +301,7 @@ Partial Public Class Script
                                 & "						  NAME = 'MASTER')  " & vbCrLf _
                                 & "    BEGIN " & vbCrLf _
                                 & "          ALTER TABLE TB_USUARIO_SISTEMA " & vbCrLf _
-                                & "             ADD  MASTER char(1) NOT NULL" & vbCrLf _
+                                & "             ADD  MASTER char(1) NOT NULL DEFAULT ('')" & vbCrLf _
                                 & "    END " & vbCrLf _
                                 & "	   IF NOT EXISTS (SELECT * FROM SYS.COLUMNS   " & vbCrLf _
                                 & "					WHERE OBJECT_ID =   " & vbCrLf _

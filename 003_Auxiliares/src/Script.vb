@@ -37,7 +37,7 @@ Partial Public Class Script
                      "						  NAME = 'COD_USUARIO_SISTEMA') " & vbNewLine &
                      "  BEGIN " & vbNewLine &
                      "			ALTER TABLE TB_ACESSOS " & vbNewLine &
-                     "				ADD COD_USUARIO_SISTEMA varchar(5) NOT NULL " & vbNewLine &
+                     "				ADD COD_USUARIO_SISTEMA varchar(5) NOT NULL DEFAULT ('') " & vbNewLine &
                      "  END " & vbNewLine &
                      "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                      "					WHERE OBJECT_ID =   " & vbNewLine &
@@ -45,7 +45,7 @@ Partial Public Class Script
                      "						  NAME = 'ID_MODULO')  " & vbNewLine &
                      "  BEGIN " & vbNewLine &
                      "			ALTER TABLE TB_ACESSOS " & vbNewLine &
-                     "				ADD ID_MODULO INT NOT NULL " & vbNewLine &
+                     "				ADD ID_MODULO INT NOT NULL DEFAULT (0) " & vbNewLine &
                      "  END " & vbNewLine &
                      "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                      "					WHERE OBJECT_ID =   " & vbNewLine &
@@ -53,7 +53,7 @@ Partial Public Class Script
                      "						  NAME = 'COD_LOJA')  " & vbNewLine &
                      "  BEGIN " & vbNewLine &
                      "			ALTER TABLE TB_ACESSOS " & vbNewLine &
-                     "				ADD  COD_LOJA VARCHAR(10) NOT NULL " & vbNewLine &
+                     "				ADD  COD_LOJA VARCHAR(10) NOT NULL DEFAULT ('') " & vbNewLine &
                      "  END " & vbNewLine &
                      "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                      "					WHERE OBJECT_ID =   " & vbNewLine &
@@ -61,7 +61,7 @@ Partial Public Class Script
                      "						  NAME = 'ACESSO_TOTAL')  " & vbNewLine &
                      "  BEGIN " & vbNewLine &
                      "			ALTER TABLE TB_ACESSOS " & vbNewLine &
-                     "				ADD  ACESSO_TOTAL CHAR(1) NOT NULL " & vbNewLine &
+                     "				ADD  ACESSO_TOTAL CHAR(1) NOT NULL DEFAULT ('') " & vbNewLine &
                      "  END " & vbNewLine &
                      "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &
                      "					WHERE OBJECT_ID =   " & vbNewLine &
@@ -257,7 +257,7 @@ Partial Public Class Script
                     "						  NAME = 'DTA_ACOMPANHAMENTO') " & vbNewLine &
                     "        BEGIN " & vbNewLine &
                     "			ALTER TABLE TB_ACOMPANHAMENTO " & vbNewLine &
-                    "				ADD  DTA_ACOMPANHAMENTO DATETIME NOT NULL " & vbNewLine &
+                    "				ADD  DTA_ACOMPANHAMENTO DATETIME NOT NULL DEFAULT (GETDATE()) " & vbNewLine &
                     " " & vbNewLine &
                     "        End " & vbNewLine &
                     "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -275,7 +275,7 @@ Partial Public Class Script
                     "						  NAME = 'COD_LOJA') " & vbNewLine &
                     "        BEGIN " & vbNewLine &
                     "			ALTER TABLE TB_ACOMPANHAMENTO " & vbNewLine &
-                    "				ADD  COD_LOJA VARCHAR(4) NOT NULL " & vbNewLine &
+                    "				ADD  COD_LOJA VARCHAR(4) NOT NULL DEFAULT ('') " & vbNewLine &
                     " " & vbNewLine &
                     "        End " & vbNewLine &
                     "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -284,7 +284,7 @@ Partial Public Class Script
                     "						  NAME = 'COD_CLIENTE') " & vbNewLine &
                     "        BEGIN " & vbNewLine &
                     "			ALTER TABLE TB_ACOMPANHAMENTO " & vbNewLine &
-                    "				ADD COD_CLIENTE VARCHAR(7) NOT NULL  " & vbNewLine &
+                    "				ADD COD_CLIENTE VARCHAR(7) NOT NULL DEFAULT ('')  " & vbNewLine &
                     " " & vbNewLine &
                     "        End " & vbNewLine &
                     "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -293,7 +293,7 @@ Partial Public Class Script
                     "						  NAME = 'COD_CONSUMIDOR') " & vbNewLine &
                     "        BEGIN " & vbNewLine &
                     "			ALTER TABLE TB_ACOMPANHAMENTO " & vbNewLine &
-                    "				ADD  COD_CONSUMIDOR VARCHAR(15) NOT NULL " & vbNewLine &
+                    "				ADD  COD_CONSUMIDOR VARCHAR(15) NOT NULL DEFAULT ('') " & vbNewLine &
                     " " & vbNewLine &
                     "        End " & vbNewLine &
                     "		IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -416,7 +416,7 @@ Partial Public Class Script
                         "						  NAME = 'COD_ACOMP_PRODUTO') " & vbNewLine &
                         "        BEGIN " & vbNewLine &
                         "			ALTER TABLE TB_ACOMP_PRODUTO " & vbNewLine &
-                        "				ADD  COD_ACOMP_PRODUTO VARCHAR(3) NOT NULL " & vbNewLine &
+                        "				ADD  COD_ACOMP_PRODUTO VARCHAR(3) NOT NULL DEFAULT ('') " & vbNewLine &
                         " " & vbNewLine &
                         "        END " & vbNewLine &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -434,7 +434,7 @@ Partial Public Class Script
                         "						  NAME = 'FLAG_ACOMP') " & vbNewLine &
                         "        BEGIN " & vbNewLine &
                         "			ALTER TABLE TB_ACOMP_PRODUTO " & vbNewLine &
-                        "				ADD  FLAG_ACOMP CHAR(1) NOT NULL " & vbNewLine &
+                        "				ADD  FLAG_ACOMP CHAR(1) NOT NULL DEFAULT ('') " & vbNewLine &
                         " " & vbNewLine &
                         "        END " & vbNewLine &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS  " & vbNewLine &
@@ -443,7 +443,7 @@ Partial Public Class Script
                         "						  NAME = 'COD_GRUPO_PRODUTO') " & vbNewLine &
                         "        BEGIN " & vbNewLine &
                         "			ALTER TABLE TB_ACOMP_PRODUTO " & vbNewLine &
-                        "				ADD  COD_GRUPO_PRODUTO NVARCHAR(2) NOT NULL " & vbNewLine &
+                        "				ADD  COD_GRUPO_PRODUTO NVARCHAR(2) NOT NULL DEFAULT ('') " & vbNewLine &
                         " " & vbNewLine &
                         "        END " & vbNewLine &
                         "	IF NOT EXISTS (SELECT * FROM SYS.COLUMNS " & vbNewLine &

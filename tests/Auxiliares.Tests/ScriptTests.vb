@@ -50,7 +50,7 @@ Public Class ScriptTests
     Public Sub Script_GeralAlteracaoCargasEVisoes()
         Dim sGeral As String = ComoWindows(Script.ScriptGeral(True))
         Assert.Contains("    CREATE TABLE TB_ECOMD" & vbCrLf, sGeral)
-        Assert.Contains("          STATUS_ECOMMERCE VARCHAR(1) NOT NULL, " & vbCrLf & "          COD_LOJA VARCHAR(10) NOT NULL, " & vbCrLf &
+        Assert.Contains("          STATUS_ECOMMERCE VARCHAR(1) NOT NULL DEFAULT '', " & vbCrLf & "          COD_LOJA VARCHAR(10) NOT NULL DEFAULT '', " & vbCrLf &
                         "          DTA_ULT_ALTERACAO DATETIME" & vbCrLf & "       ) " & vbCrLf, sGeral)
 
         ' One settings row per online-store platform, for the store bound to @CODLOJA.
