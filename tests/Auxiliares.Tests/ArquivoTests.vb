@@ -55,6 +55,8 @@ Public Class ArquivoTests
         Assert.True(Directory.Exists(Arq("SAT/XML")))
 
         Assert.Equal("CFe123.rsp", oAUX.ForceExt("CFe123.xml", "rsp"))
+        Assert.Equal("CFe123.v2.rsp", oAUX.ForceExt("CFe123.v2.xml", "rsp"))
+        Assert.Equal(".\SAT\XML\CFe123.rsp", oAUX.ForceExt(".\SAT\XML\CFe123", "rsp"))
         File.WriteAllText(Arq("a.txt"), "12345")
         Assert.Equal(5L, oAUX.GetFileSize(Arq("a.txt")))
     End Sub
@@ -66,6 +68,12 @@ Public Class ArquivoTests
         File.WriteAllText(Arq("xml/a.xml"), "<a/>")
 
         Assert.True(oAUX.Compactar(Arq("venda.dat"), Arq("dados.zip"), True))
+        ' A file added again to an archive replaces its entry, byte for byte.
+        Dim abFoto As Byte() = {0, 200, 13, 10, 255}
+        File.WriteAllBytes(Arq("foto.bin"), {1})
+        Assert.True(oAUX.Compactar(Arq("foto.bin"), Arq("dados.zip"), False))
+        File.WriteAllBytes(Arq("foto.bin"), abFoto)
+        Assert.True(oAUX.Compactar(Arq("foto.bin"), Arq("dados.zip"), False))
         Assert.True(oAUX.Compactar(Arq("xml") & Path.DirectorySeparatorChar, Arq("xml.zip"), False))
         Using oZip As ZipArchive = ZipFile.OpenRead(Arq("xml.zip"))
             Assert.Equal("a.xml", oZip.Entries.Single().FullName)
@@ -73,6 +81,7 @@ Public Class ArquivoTests
 
         Assert.True(oAUX.descompactar(Arq("dados.zip"), Arq("saida")))
         Assert.Equal({"linha 1", "linha 2"}, File.ReadAllLines(Arq("saida/venda.dat")))
+        Assert.Equal(abFoto, File.ReadAllBytes(Arq("saida/foto.bin")))
 
         Assert.Contains("Caminho de Arquivo Incorreto", Assert.Throws(Of Exception)(Function() oAUX.Compactar(Arq("naoexiste.dat"), Arq("d.zip"), True)).Message)
         Assert.Contains("Arquivo de Destino Incorreto", Assert.Throws(Of Exception)(Function() oAUX.Compactar(Arq("venda.dat"), sPasta & Path.DirectorySeparatorChar, True)).Message)

@@ -66,6 +66,17 @@ Public Class JsonXmlTests
         Assert.Equal("{""cod"":2," & vbCrLf & """vlr"":3," & vbCrLf & """ativo"":false" & vbCrLf & "}",
                      oAUX.MontaJson(dtItens.Rows(1), False))
         Assert.Equal("", oAUX.MontaJson(dtItens.Clone(), "itens").ToString())
+        ' A null number is written as null, quotes and backslashes are escaped, and a row whose
+        ' last columns are left out ends without a comma.
+        Dim dtNulos As New DataTable
+        dtNulos.Columns.Add("cod", GetType(Integer))
+        dtNulos.Columns.Add("dsc", GetType(String))
+        dtNulos.Columns.Add("obs", GetType(String))
+        dtNulos.Rows.Add(DBNull.Value, "Caixa ""2"" em C:\SAT", "")
+        Assert.Equal("{""itens"":[{""cod"":null,""dsc"":""Caixa \""2\"" em C:\\SAT"",""obs"":""""}]}", oAUX.MontaJson(dtNulos, "itens").ToString())
+        Assert.Equal("{""itens"":[{""dsc"":""Caixa \""2\"" em C:\\SAT""}]}", oAUX.MontaJson(dtNulos, "itens", False).ToString())
+        Assert.Equal("{""cod"":null," & vbCrLf & """dsc"":""Caixa \""2\"" em C:\\SAT""," & vbCrLf & """obs"":""""" & vbCrLf & "}",
+                     oAUX.MontaJson(dtNulos.Rows(0)))
 
         ' DesmontaJson reads MontaJson's layout back into XML, one element per row.
         Dim sbJson As StringBuilder = oAUX.MontaJson(dtItens, "itens")

@@ -1,4 +1,5 @@
 Imports Auxiliares
+Imports Microsoft.SqlServer.TransactSql.ScriptDom
 Imports Xunit
 
 ''' <summary>
@@ -64,6 +65,28 @@ Public Class ScriptTests
         Dim sVisoes As String = Script.BiRenvotra("LOJA", "bi", "s3nha")
         Assert.Contains("create login [bi] with password ='s3nha', DEFAULT_DATABASE = [LOJA]", sVisoes)
         Assert.Contains("EXEC sp_addrolemember N'db_datareader', N'bi'", sVisoes)
+    End Sub
+
+    <Fact>
+    Public Sub Script_CadaTextoELidoPeloSqlServerEAsColunasNovasTemDefault()
+        ' Each text is one batch that SQL Server's own parser reads without an error.
+        Dim oParser As New TSql160Parser(False)
+        For Each sSql As String In {Script.ScriptGeral(True), Script.Alteracao(), Script.Alimenta_Tabelas(), Script.Alimenta_Tef(),
+                                    Script.BiRenvotra(), Script.BiRenvotra("LOJA", "bi", "s3nha")}
+            Dim lsErros As IList(Of ParseError) = Nothing
+            oParser.Parse(New IO.StringReader(ComoWindows(sSql)), lsErros)
+            Assert.True(lsErros.Count = 0, String.Join(vbLf, lsErros.Select(Function(e) e.Line & ": " & e.Message)))
+        Next
+
+        ' A NOT NULL column added to a table that holds rows needs a default. The one without is
+        ' COD_UNIDADE_MEDIDA, which AltUnidadeMedida may drop and add again.
+        Dim asSemDefault = Text.RegularExpressions.Regex.Matches(Script.ScriptGeral(True), "\bADD\s+(\w+)\s+\w+(\s*\([\d, ]+\))?\s+NOT\s+NULL(?!\s+(DEFAULT|IDENTITY))",
+                                                                 Text.RegularExpressions.RegexOptions.IgnoreCase).Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value.ToUpper()).Distinct()
+        Assert.Equal({"COD_UNIDADE_MEDIDA"}, asSemDefault)
+
+        ' Both loyalty types are seeded.
+        Assert.Contains("WHERE COD_TIPO_FIDELIDADE = 'C'", Script.Alimenta_Tabelas())
+        Assert.Contains("WHERE COD_TIPO_FIDELIDADE = 'E'", Script.Alimenta_Tabelas())
     End Sub
 
 End Class

@@ -22,6 +22,8 @@ Public Class TextoNumeroTests
         Assert.Equal(4, oSTR.At(";"c, "a;b;c", 2))
         Assert.True(oSTR.InList("B", "A; B ;C"))
         Assert.False(oSTR.InList("b", "A; B ;C"))
+        Assert.True(oSTR.InList("C", "A; B ;C"))
+        Assert.True(oSTR.InList("A", "A"))
 
         Assert.Equal("007", oSTR.PadL("7", 3, "0"c))
         Assert.Equal("ab..", oSTR.PadR("ab", 4, "."c))
@@ -91,6 +93,8 @@ Public Class TextoNumeroTests
         Assert.Equal("UM MIL, DUZENTOS E TRINTA E QUATRO REAIS E CINCOENTA E SEIS CENTAVOS", oAUX.Extenso("1234.56"))
         Assert.Equal("UM REAL", oAUX.Extenso("1"))
         Assert.Equal("DOIS MILHÕES DE REAIS", oAUX.Extenso("2000000"))
+        Assert.Equal("CEM REAIS", oAUX.Extenso("100"))
+        Assert.Equal("CENTO E UM REAIS", oAUX.Extenso("101"))
     End Sub
 
     <Fact>
@@ -113,6 +117,25 @@ Public Class TextoNumeroTests
         FormatVal.Valor(eTecla, sValor, 10)
         Assert.Equal("531,23", sValor)
         Assert.Equal(ChrW(0), eTecla.KeyChar)
+    End Sub
+
+    <Fact>
+    Public Sub FormatVal_CaixaDeTexto_DigitoEntraNoCursorEMenosTrocaOSinal()
+        Dim txtValor As New TextBox With {.Text = "12,00"}
+        txtValor.SelectionStart = 1
+        FormatVal.Valor(New KeyPressEventArgs("5"c), txtValor, False)
+        Assert.Equal("152,00", txtValor.Text)
+        Assert.Equal(2, txtValor.SelectionStart)
+
+        ' The comma is the decimal separator whatever the machine's culture.
+        Dim oCultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            FormatVal.Valor(New KeyPressEventArgs("-"c), txtValor, False)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCultura
+        End Try
+        Assert.Equal("-152,00", txtValor.Text)
     End Sub
 
 End Class

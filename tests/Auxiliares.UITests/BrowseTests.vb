@@ -84,6 +84,20 @@ Public Class BrowseTests
     End Sub
 
     <Fact>
+    Public Sub BrowseTable_FormaReusadaFechadaSemEscolhaDevolveMenosUm()
+        NaTela(
+            Sub()
+                Using frmBusca As New browseForm
+                    Conduzir(Of browseForm)(Sub(frm) Teclar("Down Return"))
+                    Assert.Equal(1, frmBusca.BrowseTable(Nothing, Tabela("COD_PRODUTO,DSC_PRODUTO"), "Produtos", "P"c))
+                    ' Closed from the title bar, not by Escape.
+                    Conduzir(Of browseForm)(Sub(frm) frm.Close())
+                    Assert.Equal(-1, frmBusca.BrowseTable(Nothing, Tabela("COD_PRODUTO,DSC_PRODUTO"), "Produtos", "P"c))
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FncBrowse_CliqueEEnter_Escape_LeiauteOuColunaErrados()
         NaTela(
             Sub()
@@ -107,6 +121,7 @@ Public Class BrowseTests
                 Assert.Equal(-2, iLinha)
                 Assert.False(oBrowse.fncBrowse("", dt, "Produtos", "P"c, sMsg, iLinha))
                 Assert.Equal(-2, iLinha)
+                Assert.NotEqual("", sMsg)
             End Sub)
     End Sub
 
