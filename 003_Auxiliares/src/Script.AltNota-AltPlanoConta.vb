@@ -48,9 +48,8 @@ Partial Public Class Script
                   "                     DROP COLUMN COD_FABRICANTE " & vbCrLf & _
                   "        END " & vbCrLf & _
                   " END " & vbCrLf
-        ' The < 20 test skips a column that is already 20 wide, so reruns leave it alone.
-        ' No NULL or NOT NULL is given, so the column's nullability follows
-        ' the session default.
+        ' The < 20 test skips a column that is already 20 wide, so reruns leave it alone. No NULL
+        ' or NOT NULL is given, so the column's nullability follows the session default.
         strSql += " IF EXISTS(SELECT NAME FROM SYS.TABLES WHERE NAME = 'TB_NOTA') AND " & vbCrLf & _
                   "    (SELECT MAX_LENGTH FROM SYS.COLUMNS WHERE NAME = 'DSC_INSCRICAO_TRANS' AND  " & vbCrLf & _
                   " 					OBJECT_ID = (SELECT OBJECT_ID FROM SYS.TABLES WHERE NAME = 'TB_NOTA') ) < 20  " & vbCrLf & _

@@ -147,8 +147,8 @@ Partial Public Class Script
  		END 
  END 
 "
-            ' The key is on the IDENTITY column, which both the CREATE and the ALTER branch define. The
-            ' existence check looks only at the constraint name, so the name must stay
+            ' The key is on the IDENTITY column, which both the CREATE and the ALTER branch
+            ' define. The existence check looks only at the constraint name, so the name must stay
             ' TB_FORNECEDOR_DESCONTO_PK or the block will try to add the key again.
             Script += " IF NOT EXISTS(SELECT NAME FROM SYS.OBJECTS WHERE NAME = 'TB_FORNECEDOR_DESCONTO_PK') 
  BEGIN 
