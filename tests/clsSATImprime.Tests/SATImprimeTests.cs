@@ -79,10 +79,13 @@ namespace clsSATImprime.Tests
         [Fact]
         public void CupomPeloConteudoXml_SemArquivo()
         {
-            var oRet = Executar("PrintiD", "DanfeSAT", 'V', "", File.ReadAllText(Path.Combine(sDados, "AD" + cstVenda + ".xml")));
+            // The municipal registration comes with the dots and dash it is written with.
+            var oRet = Executar("PrintiD", "DanfeSAT", 'V', "", File.ReadAllText(Path.Combine(sDados, "AD" + cstVenda + ".xml"))
+                .Replace("<IE>111111111111</IE>", "<IE>111111111111</IE><IM>1.234.567-8</IM>"));
 
             Assert.True(oRet.bRet, oRet.sMensagem);
             Assert.Contains("RUA DAS FLORES, 100 - LOJA 1 - SAO PAULO/SP", Impresso());
+            Assert.Contains("IM 0000.012.345.678", Impresso());
             Assert.Contains("CAFE 500G", Impresso());
         }
 

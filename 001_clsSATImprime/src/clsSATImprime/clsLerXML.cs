@@ -334,7 +334,7 @@ namespace clsSATImprime
 
                 if ((!string.IsNullOrEmpty(oEMIT.IM)) && (!string.IsNullOrEmpty(oEMIT.IM.Replace(".", "").Replace("-", "")) && (oEMIT.IM.Count() > 6)))
                 {
-                    sTexto += " IM " + Convert.ToUInt64(oEMIT.IM).ToString(@"0000\.000\.000\.000");
+                    sTexto += " IM " + Convert.ToUInt64(oEMIT.IM.Replace(".", "").Replace("-", "")).ToString(@"0000\.000\.000\.000");
                 }
 
                 if (sTexto != string.Empty)
