@@ -480,6 +480,8 @@ Public Class Data
                     Dif.ShortTimePattern = "HH:mm:ss"
                     Dif.LongTimePattern = "HH:mm:ss"
                 Case "B"
+                    ' A copy of the number format in effect, so that only the currency fields change.
+                    vDif = CType(My.Application.Culture.NumberFormat.Clone(), System.Globalization.NumberFormatInfo)
                     sDigi = vDif.CurrencyDecimalDigits
                     sSepa = vDif.CurrencyDecimalSeparator
                     sGrup = vDif.CurrencyGroupSeparator
@@ -505,6 +507,8 @@ Public Class Data
             ' patterns is installed as the date format of the culture in effect on each call.
             ' Convert.ToDateTime, CDate and DateTime.ToString then use those patterns.
             If cFuncao <> "V"c Then My.Application.Culture.DateTimeFormat = Dif
+            ' "B" and "C" install vDif as the number format of the culture in effect.
+            If cFuncao = "B"c OrElse cFuncao = "C"c Then My.Application.Culture.NumberFormat = vDif
             CultureChange = True
         Catch ex As Exception
             ' Nothing assigned to a Boolean gives False, so a failed switch reports False instead

@@ -56,6 +56,18 @@ Public Class DataTests
         Assert.Equal(New DateTime(2024, 3, 5), CDate("05/03/2024"))
         Assert.Equal("março", dData.ToString("MMMM"))
         Assert.Same(oCultura, CultureInfo.CurrentCulture)
+
+        ' "B" gives the currency the American separators and "C" gives back the ones before.
+        Threading.Thread.CurrentThread.CurrentCulture = CType(oCultura.Clone(), CultureInfo)
+        Try
+            Assert.True(oData.CultureChange("B"c))
+            Assert.EndsWith(" 1234.50", 1234.5.ToString("C"))
+            Assert.Equal("1,5", 1.5.ToString())
+            Assert.True(oData.CultureChange("C"c))
+            Assert.Equal(1234.5.ToString("C", oCultura), 1234.5.ToString("C"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCultura
+        End Try
     End Sub
 
     <Fact>
